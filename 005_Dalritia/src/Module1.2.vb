@@ -1,0 +1,269 @@
+Imports ADODB
+
+Partial Module Module1
+
+
+    Public xpass_net As String
+
+
+    ''' <summary>
+    ''' Status is passed to the host through record 1 of result.dat and back_clud.dat, and each
+    ''' write replaces the one before.
+    ''' </summary>
+    Public Sub back_cluod()
+        On Error GoTo back
+
+        Dim j As xdist_s
+        Dim f_bian As Short
+        Dim xtx As ztype
+        Dim xtex2 As New xresult_txt
+        Dim mm As Short
+
+        write_log("Start Cloud")
+        Dim xpath As String = My.Application.Info.DirectoryPath
+        On Error Resume Next
+        Kill(xpath & "\back_clud.dat")
+        On Error GoTo 0
+        On Error GoTo jjj
+        xtex2.xpath = "جاري رفع قاعدة البيانات"
+        Dim fil As Integer = FreeFile()
+
+        ' The record length comes from Len(xtex2), so the host has to read the file using the same
+        ' structure.
+        FileOpen(fil, xpath & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(xtex2))
+        FilePut(fil, xtex2, 1)
+        FileClose(fil)
+        write_log("Cloud  ===  1")
+
+        Dim xcb As ADODB.Connection
+        Dim xtxt As String
+        Dim n_filename As String
+        Dim Process1 As New Process
+        Dim xrc As Recordset
+        Dim xs As String
+        Dim buffer As New System.Text.StringBuilder(256)
+        Dim nphpt As Integer
+        Dim bbb As String
+        Dim ipath As String
+        Dim cr As String
+        Dim stxt As String
+        Dim srvr As String
+        Dim nx As String
+        Dim newf, newIP, xmm As String
+
+
+        Dim f1 As Integer = FreeFile()
+
+        FileOpen(f1, xpath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(f_bian))
+        FileGet(f1, f_bian, 1)
+        FileClose(f1)
+        mm = f_bian
+        f1 = FreeFile()
+
+        ' bian3.FIL holds a zero-based index. A value of 0 opens datacon1.stk.
+        FileOpen(f1, xpath & "\datacon" & Trim(Str(mm + 1)) & ".stk", OpenMode.Random, , OpenShare.Default, Len(xtx))
+
+        FileGet(f1, xtx, 1)
+        FileClose(f1)
+        srvr = decod_txt(Trim(xtx.xdata))
+        nx = decod_txt(Trim(xtx.xserver))
+        newIP = decod_txt(Trim(xtx.xip))
+        ' This keeps any instance suffix and swaps the host part for the stored IP. For example,
+        ' "PC\INST" with IP "ADDR" becomes "ADDR\INST".
+        If InStr(1, Trim(nx), "\") > 0 Then
+            nphpt = InStr(1, Trim(nx), "\")
+            newf = Mid(Trim(nx), nphpt, Len(Trim(nx)) - nphpt + 1)
+        Else
+            newf = ""
+        End If
+        xmm = Trim(newIP)
+        nx = xmm & newf
+        write_log("Cloud  ===  " & xtx.xdata)
+        write_log("Cloud  ===  " & xtx.xserver)
+
+        xcb = New Connection()
+
+        xcb.CursorLocation = CursorLocationEnum.adUseClient
+        xcb.CommandTimeout = 0
+        nx = Trim(nx)
+        sa_pass()
+        ' A trailing "C" is removed in any case, so "ADDR\INSTc" becomes "ADDR\INST". An empty nx
+        ' throws here.
+        cr = UCase(nx.Substring(nx.Length - 1, 1))
+        If cr = "C" Then
+            nx = Mid(Trim(nx), 1, Len(Trim(nx)) - 1)
+        Else
+        End If
+        xcb.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & Trim(srvr) & ";Data Source=" & Trim(nx))
+        xrc = New Recordset
+
+        xrc.Open("select * from basic", xcb)
+
+        Dim bb As String = Left(Trim(xrc.Fields("aname").Value), 20)
+        xrc.Close()
+        On Error GoTo 0
+        xrc.Open("select * from sys.databases where name='" & Replace(Trim(srvr), "'", "''") & "'", xcb)
+
+        Dim ndata As Integer = Trim(xrc.Fields("database_id").Value)
+        xrc.Close()
+        ' By SQL Server convention, file_id 2 is the first log file.
+        xrc.Open("select * from SYS.MASTER_FILES where database_id =" & ndata & " AND file_id =2", xcb)
+
+        Dim ndatalog As String = Trim(xrc.Fields("Name").Value)
+
+        xcb.Execute("use [" & Replace(Trim(srvr), "]", "]]") & "]")
+        ' Simple recovery has to come before the shrink so the log can be truncated. The shrink
+        ' target is 1 MB.
+        xcb.Execute("ALTER DATABASE [" & Replace(Trim(srvr), "]", "]]") & "] SET RECOVERY SIMPLE WITH NO_WAIT")
+        xcb.Execute("DBCC SHRINKFILE([" & Replace(ndatalog, "]", "]]") & "] , 1)")
+        xcb.Close()
+
+        write_log("Cloud  ===  3")
+
+        Dim f11 As Integer = FreeFile()
+
+        FileOpen(f11, xpath & "\bian5.FIL", OpenMode.Random, , OpenShare.Default, Len(j))
+        FileGet(f11, j, 1)
+        FileClose(f11)
+
+        ipath = Trim(j.xpath)
+
+        write_log("Cloud  ===  4")
+        ' When no folder is set, both status files get the message and no backup is made.
+        If ipath = "" Then
+            xtex2.xpath = "لم يتم تحديد مكان النسخ"
+            Dim fil2 As Integer = FreeFile()
+            FileOpen(fil2, xpath & "\back_clud.dat", OpenMode.Random, , OpenShare.Shared, Len(xtex2))
+            FilePut(fil2, xtex2, 1)
+            FileClose(fil2)
+
+            write_log("Cloud  ===  5")
+            xtex2.xpath = "لم يتم تحديد مكان النسخ"
+            Dim fil1 As Integer = FreeFile()
+            FileOpen(fil1, xpath & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(xtex2))
+            FilePut(fil1, xtex2, 1)
+            FileClose(fil1)
+
+            write_log("فشل رفع قاعدة البيانات")
+            Exit Sub
+        End If
+
+        ' This is the remote name. The local name bbb has an extra "-" before the time, as in
+        ' "DB-7-yy-MM-dd--3-05-PM.rar".
+        n_filename = Trim(srvr) & "-" & Trim(Str(fcust)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm-tt") & ".rar"
+
+        xtxt = IIf(Right(Trim(j.xpath), 1) <> "\", Trim(j.xpath) & "\", Trim(j.xpath)) & Trim(srvr) & "-" & Trim(Str(fcust)) & ".dat"
+
+        bbb = Trim(srvr) & "-" & Trim(Str(fcust)) & "-" & Format(Now.Date, "yy-MM-dd-") & "-" & TimeOfDay.ToString("h-mm-tt") & ".rar"
+        write_log("Cloud  ===  6")
+
+        stxt = xtxt
+
+
+        ' A new connection is needed because the first one was closed after the shrink.
+        xcb = New Connection()
+        xcb.CursorLocation = CursorLocationEnum.adUseClient
+        xcb.CommandTimeout = 0
+
+        write_log("Cloud  ===  66")
+        nx = Trim(nx)
+        sa_pass()
+        cr = UCase(nx.Substring(nx.Length - 1, 1))
+        If cr = "C" Then
+            nx = Mid(Trim(nx), 1, Len(Trim(nx)) - 1)
+        Else
+        End If
+
+        xcb.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & Trim(srvr) & ";Data Source=" & Trim(nx))
+
+        write_log("Cloud  ===  " & xtxt)
+        ' A backup failure is only logged, so the status files stay as they were.
+        On Error GoTo back
+
+        xrc.Open("select SERVERPROPERTY('MachineName')as 'Host Name',SERVERPROPERTY('ServerName') as 'Instance Name' ,SERVERPROPERTY('IsClustered') as 'Cluster' ,SERVERPROPERTY('Edition') as 'Edition',SERVERPROPERTY('ProductVersion') as 'version',SERVERPROPERTY('Productlevel') as 'Service Pack',SERVERPROPERTY('LicenseType') as 'LicenseType' ,SERVERPROPERTY('NumLicenses') as 'NumLicenses'", xcb)
+
+        Dim vers As String
+        vers = xrc.Fields("Edition").Value
+        xrc.Close()
+
+        ' COMPRESSION is only added when the edition string contains "Enterprise Edition".
+        If InStr(1, vers, "Enterprise Edition") <> 0 Then
+
+            write_log("Cloud  clud  === 55  " & vers)
+            xcb.Execute("BACKUP Database [" & Replace(Trim(srvr), "]", "]]") & "] to DISK = '" & Replace(xtxt, "'", "''") & "' with COMPRESSION ")
+        Else
+            write_log("Cloud  clud  === 66  " & vers)
+            xcb.Execute("BACKUP Database [" & Replace(Trim(srvr), "]", "]]") & "] to DISK = '" & Replace(xtxt, "'", "''") & "' ")
+        End If
+        On Error GoTo 0
+
+        xcb.Close()
+        write_log("Cloud  ===  67")
+
+        buffer = New System.Text.StringBuilder(256)
+        buffer = New System.Text.StringBuilder(256)
+        Dim nround As Integer
+
+        ' Short 8.3 paths keep spaces out of the Shell command line. The folder must already
+        ' exist.
+        GetShortPathName(IIf(Right(Trim(j.xpath), 1) <> "\", Trim(j.xpath) & "\", Trim(j.xpath)), buffer, buffer.Capacity)
+
+        Dim xbuf As String = buffer.ToString()
+        xbuf = xbuf & bbb
+
+        write_log("Cloud  ===  68")
+        xs = Environ("ProgramFiles")
+        Dim xdir As String = Dir(xs & "\winrar\rar.exe", FileAttribute.Normal)
+        ' If rar.exe is not under ProgramFiles, the fixed C:\Program Files path is used.
+        If xdir = "" Then
+            xs = "C:\Program Files"
+        End If
+
+        xs = IIf(Right(xs, 1) = "\", xs, xs & "\")
+        write_log("Cloud  ===  " & xs)
+        buffer = New System.Text.StringBuilder(256)
+
+        GetShortPathName(xs, buffer, buffer.Capacity)
+        ipath = buffer.ToString()
+        GetShortPathName(stxt, buffer, buffer.Capacity)
+        xtxt = buffer.ToString()
+        ' Wait=True blocks until rar exits. -ep stores only the file name, without its folder.
+        nround = Shell(ipath & "winrar\rar.exe a -ep """ & xbuf & """ """ & xtxt & """", AppWinStyle.Hide, True)
+        write_log("Cloud  ===  7")
+        Dim upld As String
+
+        upld = fast_upload("ftp://203.0.113.10:450/", xbuf, Trim(n_filename), "<ftp-user>", "<ftp-password>")
+
+        write_log("Cloud  ===  8")
+        ' A failed upload writes nothing, so result.dat still shows the starting message.
+        If upld Then
+
+            xtex2.xpath = "تم رفع قاعدة البيانات"
+            Dim fil1 As Integer = FreeFile()
+            FileOpen(fil1, xpath & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(xtex2))
+            FilePut(fil1, xtex2, 1)
+            FileClose(fil1)
+            write_log("تم رفع قاعدة البيانات")
+            xtex2.xpath = "تم"
+            Dim fil2 As Integer = FreeFile()
+            FileOpen(fil2, xpath & "\back_clud.dat", OpenMode.Random, , OpenShare.Shared, Len(xtex2))
+            FilePut(fil2, xtex2, 1)
+            FileClose(fil2)
+
+            write_log("End Cloud")
+            write_log("Cloud  ===  9")
+        End If
+        Exit Sub
+' After saving the error text, execution falls through to back and logs it as well.
+jjj:
+        xtex2.xpath = Err.Description
+        Dim fil3 As Integer = FreeFile()
+        FileOpen(fil3, xpath & "\back_clud.dat", OpenMode.Random, , OpenShare.Shared, Len(xtex2))
+        FilePut(fil3, xtex2, 1)
+        FileClose(fil3)
+back:
+        write_log("cloud ===== " & Err.Description)
+    End Sub
+
+
+End Module

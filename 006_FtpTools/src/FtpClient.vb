@@ -572,7 +572,7 @@ L0:
         Dim FTPUpdates As FtpWebRequest
 
 
-        FTPUpdates = CType(WebRequest.Create("ftp://203.0.113.10/Updates"), FtpWebRequest)
+        FTPUpdates = CType(WebRequest.Create("ftp://" & My.Settings.UpdatesServer & "/Updates"), FtpWebRequest)
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
         FTPUpdates.Proxy = myproxy
@@ -747,7 +747,7 @@ L0:
 
     Public Function creat_folder(ByRef filepathinftp As String, ByRef password As String, ByRef username As String, ByRef xport As String)
 
-        Dim ftpreq As FtpWebRequest = FtpWebRequest.Create("ftp://203.0.113.20:" & Trim(xport) & "/" & filepathinftp)
+        Dim ftpreq As FtpWebRequest = FtpWebRequest.Create("ftp://" & My.Settings.FolderServer & ":" & Trim(xport) & "/" & filepathinftp)
         Try
 
             ftpreq.Credentials = New NetworkCredential(username, password)
@@ -841,7 +841,7 @@ L0:
     End Function
     Public Function chk_folder(ByRef filepathinftp As String, ByRef password As String, ByRef username As String, ByRef xport As String) As Boolean
 
-        Dim ftpreq As Object = FtpWebRequest.Create("ftp://203.0.113.20:" & Trim(xport) & "/" & filepathinftp)
+        Dim ftpreq As Object = FtpWebRequest.Create("ftp://" & My.Settings.FolderServer & ":" & Trim(xport) & "/" & filepathinftp)
         ftpreq.Credentials = New NetworkCredential(username, password)
         ftpreq.Method = "NLST"
 

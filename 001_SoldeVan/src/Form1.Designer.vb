@@ -1,5 +1,9 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Form1
     Inherits System.Windows.Forms.Form
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -828,4 +832,83 @@ Partial Class Form1
 
     End Sub
 
+    Friend WithEvents NotifyIcon1 As System.Windows.Forms.NotifyIcon
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents c1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents txtResults As System.Windows.Forms.Label
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents Button11 As System.Windows.Forms.Button
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents Timer3 As System.Windows.Forms.Timer
+    Friend WithEvents Timer4 As System.Windows.Forms.Timer
+    Friend WithEvents Timer5 As System.Windows.Forms.Timer
+    Friend WithEvents Timer6 As System.Windows.Forms.Timer
+    Friend WithEvents Timer7 As System.Windows.Forms.Timer
+    Friend WithEvents Button13 As System.Windows.Forms.Button
+    Friend WithEvents Timer8 As System.Windows.Forms.Timer
+    Friend WithEvents Timer9 As System.Windows.Forms.Timer
+    Friend WithEvents Button16 As System.Windows.Forms.Button
+    Friend WithEvents Timer10 As System.Windows.Forms.Timer
+    Friend WithEvents Button17 As System.Windows.Forms.Button
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Timer11 As System.Windows.Forms.Timer
+    Friend WithEvents Timer12 As System.Windows.Forms.Timer
+    Friend WithEvents Timer13 As System.Windows.Forms.Timer
+    Friend WithEvents Timer14 As System.Windows.Forms.Timer
+    Friend WithEvents Timer15 As System.Windows.Forms.Timer
+    Friend WithEvents Timer16 As System.Windows.Forms.Timer
+    Friend WithEvents Button25 As System.Windows.Forms.Button
+    Friend WithEvents Timer17 As System.Windows.Forms.Timer
+    Friend WithEvents Button26 As System.Windows.Forms.Button
+    Friend WithEvents Timer18 As System.Windows.Forms.Timer
+    Friend WithEvents Button27 As System.Windows.Forms.Button
+    Friend WithEvents Timer19 As System.Windows.Forms.Timer
+    Friend WithEvents Timer20 As System.Windows.Forms.Timer
+    Friend WithEvents Timer21 As System.Windows.Forms.Timer
+    Friend WithEvents Timer22 As System.Windows.Forms.Timer
+    Friend WithEvents Timer23 As System.Windows.Forms.Timer
+    Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents Copy1ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Copy2ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents O1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents Button29 As System.Windows.Forms.Button
+    Friend WithEvents ContextMenuStrip2 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Button30 As System.Windows.Forms.Button
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents Timer24 As System.Windows.Forms.Timer
+    Friend WithEvents Button31 As System.Windows.Forms.Button
+    Friend WithEvents Timer25 As System.Windows.Forms.Timer
+    Friend WithEvents Timer26 As System.Windows.Forms.Timer
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Timer27 As System.Windows.Forms.Timer
+    Friend WithEvents Timer28 As System.Windows.Forms.Timer
+    Friend WithEvents Button35 As System.Windows.Forms.Button
+    Friend WithEvents Button36 As System.Windows.Forms.Button
+    Friend WithEvents Button33 As System.Windows.Forms.Button
+    Friend WithEvents Button34 As System.Windows.Forms.Button
+    Friend WithEvents Button32 As System.Windows.Forms.Button
+    Friend WithEvents Button28 As System.Windows.Forms.Button
+    Friend WithEvents Button23 As System.Windows.Forms.Button
+    Friend WithEvents Button24 As System.Windows.Forms.Button
+    Friend WithEvents Button19 As System.Windows.Forms.Button
+    Friend WithEvents Button21 As System.Windows.Forms.Button
+    Friend WithEvents Button22 As System.Windows.Forms.Button
+    Friend WithEvents Button18 As System.Windows.Forms.Button
+    Friend WithEvents Button20 As System.Windows.Forms.Button
+    Friend WithEvents Button15 As System.Windows.Forms.Button
+    Friend WithEvents Button12 As System.Windows.Forms.Button
+    Friend WithEvents Button9 As System.Windows.Forms.Button
+    Friend WithEvents Button10 As System.Windows.Forms.Button
+    Friend WithEvents Button14 As System.Windows.Forms.Button
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Button7 As System.Windows.Forms.Button
+    Friend WithEvents Button8 As System.Windows.Forms.Button
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Timer29 As System.Windows.Forms.Timer
+    Friend WithEvents Button37 As System.Windows.Forms.Button
 End Class

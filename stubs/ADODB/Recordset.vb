@@ -16,7 +16,7 @@ Public Class Recordset
     Public Sub Open(Source As Object, ActiveConnection As Object, Optional CursorType As CursorTypeEnum = CursorTypeEnum.adOpenUnspecified, Optional LockType As LockTypeEnum = LockTypeEnum.adLockUnspecified)
         Close()
         conn = ActiveConnection
-        Dim m = Regex.Match(CStr(Source), "^\s*select\s+\*\s+from\s+(?:\[(?<t>[^\]]+)\]|(?<t>\w+))(?<rest>(?:\s+(?:where|order)\b.*)?)$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        Dim m = Regex.Match(CStr(Source), "^\s*select\s+\*\s+from\s+(?:\[(?<t>[^\]]+)\]|(?<t>\w+))(?<rest>(?:\s+(?:where|order)\b.*)?)\s*$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
         Dim reader As SqliteDataReader = Nothing
         If m.Success Then
             ' The same query with the rowid in front, so that Update finds each row again.

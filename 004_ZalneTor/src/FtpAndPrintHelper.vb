@@ -767,7 +767,7 @@ error_:
         Dim ylen, yt_l As Integer
         up_file = ""
         Dim reqFTP As FtpWebRequest
-        reqFTP = CType(FtpWebRequest.Create("ftp://203.0.113.10/Updates"), FtpWebRequest)
+        reqFTP = CType(FtpWebRequest.Create("ftp://" & My.Settings.UpdateLServer & "/Updates"), FtpWebRequest)
         reqFTP.Credentials = New NetworkCredential("backup@lan-server.example", "<BACKUP_FTP_PASSWORD>")
         reqFTP.Method = WebRequestMethods.Ftp.ListDirectoryDetails
         Dim yres_dt As FtpWebResponse

@@ -111,7 +111,7 @@ Public Class FtpAndPrintHelper
         file_no = FreeFile()
 
         Dim x_udat As Date
-        If Dir(WORK_DIR & Trim(Str(prg)) & ".TAM") = "" Then
+        If Dir(WORK_DIR & "Update" & Trim(Str(prg)) & ".TAM") = "" Then
 
         Else
             FileOpen(file_no, WORK_DIR + "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(my_d))
@@ -166,7 +166,7 @@ error_:
 
         Try
             Dim arrDown() As Byte
-            arrDown = dloadrq.DownloadData(xsvr & "\" & my_s)
+            arrDown = dloadrq.DownloadData(xsvr & "/" & my_s)
             Dim wFil As IO.FileStream
             wFil = IO.File.Create(down_p & my_s)
             wFil.Write(arrDown, 0, arrDown.Length)
@@ -184,7 +184,7 @@ error_:
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential(xuser_n, xpass)
-        arrDown = dloadrq.DownloadData(xserver & "\" & my_s)
+        arrDown = dloadrq.DownloadData(xserver & "/" & my_s)
         Try
             Dim wFil As IO.FileStream
             wFil = IO.File.Create(down_p & my_s)
@@ -839,7 +839,7 @@ error_:
         file_no = FreeFile()
 
         Dim x_udat As Date
-        If Dir(WORK_DIR & Trim(Str(prg)) & ".TAM") = "" Then
+        If Dir(WORK_DIR & "Update" & Trim(Str(prg)) & ".TAM") = "" Then
 
         Else
             FileOpen(file_no, WORK_DIR + "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(my_d))

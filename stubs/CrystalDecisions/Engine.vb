@@ -5,7 +5,7 @@
 '   section NAME [HEIGHT]       a section (Section1, Section2, ...), its height in twips
 '   field NAME                  a field object (FieldObject, takes ApplyFont)
 '   text NAME [TEXT]            a text object (TextObject) and its text
-'   parameter NAME              a parameter field, which must have a value to print
+'   parameter NAME              a parameter field, given its values with ApplyCurrentValues
 '   subreport NAME ... end      a subreport: the lines up to "end" are its parts
 ' Load reads it; an unknown table, object, section, parameter or subreport name fails with
 ' "Invalid index." as the engine does. PrintToPrinter writes what it would print to a print record,
@@ -277,10 +277,8 @@ Namespace CrystalDecisions.CrystalReports.Engine
             Return lines.Select(Function(l) indent & l).ToList()
         End Function
 
-        ''' <summary>Writes the print record; a parameter with no value fails as the engine does.</summary>
+        ''' <summary>Writes the print record (see the top of this file).</summary>
         Public Sub PrintToPrinter(nCopies As Integer, collated As Boolean, startPageN As Integer, endPageN As Integer)
-            Dim missing = DataDefinition.ParameterFields.FirstOrDefault(Function(p) p.CurrentValues.Count = 0)
-            If missing IsNot Nothing Then Throw New InvalidOperationException("Missing parameter values: " & missing.Name)
             Dim folder = Environment.GetEnvironmentVariable("CRYSTAL_PRINTS")
             If String.IsNullOrEmpty(folder) Then folder = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "prints")
             Directory.CreateDirectory(folder)

@@ -360,9 +360,7 @@ upError:
         End Try
     End Function
     Public Function down_updatep(ByVal xup_f As String, ByVal down_p As String) As Boolean
-
-
-
+        Return down_upd(xup_f, down_p)
     End Function
     Public Function get_updateL(ByVal yt As String, ByVal path As String, ByVal prg As Integer) As String
         up_file = ""
@@ -372,7 +370,7 @@ upError:
         Dim sx, file_n As String
         Dim x_date, x_dated As Date
         Dim objftp As FtpWebRequest
-        objftp = WebRequest.Create("ftp://203.0.113.10/Updates")
+        objftp = WebRequest.Create("ftp://" & My.Settings.UpdateLServer & "/Updates")
         Dim objResponse As FtpWebResponse
         Dim reader As System.IO.StreamReader
         Dim strLine As String

@@ -67,7 +67,7 @@ Partial Module Module1
             FileOpen(ffs, xpath1 & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
             FilePut(ffs, xres, 1)
             FileClose(ffs)
-            xerror = down_file(Ymsg_Server, xf, temp_path, Ymsg_User, Ymsg_Pass)
+            xerror = xcxx.down_file(Ymsg_Server, xf, temp_path, Ymsg_User, Ymsg_Pass)
         End If
 
         xerror1 = get_file(Ymsg_Server, Ymsg_User, Ymsg_Pass, "", "", xfilename2)
@@ -84,7 +84,7 @@ Partial Module Module1
             FileOpen(ffs, xpath1 & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
             FilePut(ffs, xres, 1)
             FileClose(ffs)
-            xerror1 = down_file(Ymsg_Server, xfilename2, temp_path, Ymsg_User, Ymsg_Pass)
+            xerror1 = xcxx.down_file(Ymsg_Server, xfilename2, temp_path, Ymsg_User, Ymsg_Pass)
         End If
 
         If xerror = True Then
@@ -412,7 +412,7 @@ xxxx1:
                 Dim xres22 As Boolean
 
 
-                xres22 = down_upd(xfile, xpass)
+                xres22 = xcxx.down_upd(xfile, xpass)
 
                 xres.xpath = "تم البحث عن التحديثات"
                 ffyy = FreeFile()

@@ -342,12 +342,12 @@ out_:
             FileClose(xfn)
             xf = "Barcode_sit.exe"
             write_log("down _rep 455 ")
-            xresf = down_file(yp_rep_Server, xf, xdir1, yp_rep_User, yp_rep_Pass)
+            xresf = New tmkfun.Class1().down_file(yp_rep_Server, xf, xdir1, yp_rep_User, yp_rep_Pass)
             write_log("down _rep  455 " & xresf)
             xf = "Bar_sit.mdb"
             write_log("down _rep  555 ")
             write_log("down _rep " & xf)
-            xresdf = down_file(yp_rep_Server, xf, xdir1, yp_rep_User, yp_rep_Pass)
+            xresdf = New tmkfun.Class1().down_file(yp_rep_Server, xf, xdir1, yp_rep_User, yp_rep_Pass)
             write_log("down _rep  555 " & xresdf)
         End If
         If xresf = True And xresdf = True Then

@@ -136,7 +136,7 @@ Module Module1
 
                         If UCase(xxf_name) = UCase(xfile) Then
 
-                            If down_file(xsvr, xxf_name, path, xuser, xpass) Then read_f = True Else read_f = False
+                            If New tmkfun.Class1().down_file(xsvr, xxf_name, path, xuser, xpass) Then read_f = True Else read_f = False
                             GoTo out2
 
 

@@ -296,7 +296,7 @@ Partial Module Module1
             write_log("10")
             Dim xcheck As String
             ' The archive is uploaded from the short local path under the readable save_file_name.
-            xcheck = fast_upload(cloud_Server, ShP_1, Trim(save_file_name), cloud_User, cloud_Pass)
+            xcheck = fr.fast_upload(cloud_Server, ShP_1, Trim(save_file_name), cloud_User, cloud_Pass)
 
             write_log("11")
             write_log(xcheck)

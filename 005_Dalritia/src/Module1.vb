@@ -282,10 +282,10 @@ Partial Module Module1
         Upd_Port = Upd_T_Port
         attr = Dir(xpath_s & xupdfil, FileAttribute.Normal)
         If attr = "" Then
-            xres1 = down_upd(xupdfil, xpath_s)
+            xres1 = actv_info.down_upd(xupdfil, xpath_s)
             If xres1 = False Then
                 Dim xupd1 As String
-                xupd1 = get_updateL(xfil_u, xpath_s, xid)
+                xupd1 = actv_info.get_updateL(xfil_u, xpath_s, xid)
                 If xupd1 = "" Or Left(xupd1, 3) = "XXX" Then
                     Dim iresponse As Short
                     iresponse = MsgBox("لا يوجد اصدارات احدث ، هل تريد اعادة التنزيل؟", MsgBoxStyle.Critical + MsgBoxStyle.YesNo, "Solrilio Utility")
@@ -307,7 +307,7 @@ Partial Module Module1
                 End If
                 write_log(xpath_s)
                 write_log(xupdfil)
-                xres1 = down_updl(xupdfil, xpath_s, "ftp://203.0.113.10/Updates", "UPDATE_FTP_USER", "UPDATE_FTP_PASSWORD")
+                xres1 = actv_info.down_updl(xupdfil, xpath_s, "ftp://203.0.113.10/Updates", "UPDATE_FTP_USER", "UPDATE_FTP_PASSWORD")
 
             End If
         Else

@@ -15,7 +15,7 @@ Public Class pdf_view
         ' A backslash is added only when the folder path lacks one, so "C:\App" gives
         ' "C:\App\L_1.jpg". Str(1) returns " 1" with a leading sign space, which Trim removes.
         ' Image.FromFile throws if the file is missing.
-        ff = IIf(Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & Trim(Str(xp_no)) & ".jpg"
+        ff = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & Trim(Str(xp_no)) & ".jpg"
         PictureBox1.Image = Image.FromFile(ff)
         chk_p()
     End Sub
@@ -51,7 +51,7 @@ Public Class pdf_view
         ' Paging stops at 3 because only L_1 to L_3 are loaded.
         If xp_no >= 1 And xp_no < 3 Then
             xp_no = xp_no + 1
-            ff = IIf(Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & Trim(Str(xp_no)) & ".jpg"
+            ff = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & Trim(Str(xp_no)) & ".jpg"
             PictureBox1.Image = Image.FromFile(ff)
             If xp_no = 3 Then Button1.Enabled = True
         End If
@@ -61,7 +61,7 @@ Public Class pdf_view
         Dim ff As String
         If xp_no > 1 Then
             xp_no = xp_no - 1
-            ff = IIf(Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & Trim(Str(xp_no)) & ".jpg"
+            ff = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & Trim(Str(xp_no)) & ".jpg"
             PictureBox1.Image = Image.FromFile(ff)
         End If
     End Sub
@@ -69,7 +69,7 @@ Public Class pdf_view
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Dim ff As String
         xp2 = True
-        ff = IIf(Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & "2.jpg"
+        ff = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & "2.jpg"
         PictureBox1.Image = Image.FromFile(ff)
         chk_p()
     End Sub
@@ -77,7 +77,7 @@ Public Class pdf_view
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         Dim ff As String
         xp3 = True
-        ff = IIf(Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & "3.jpg"
+        ff = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & "3.jpg"
         PictureBox1.Image = Image.FromFile(ff)
         chk_p()
     End Sub
@@ -85,7 +85,7 @@ Public Class pdf_view
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         Dim ff As String
         xp1 = True
-        ff = IIf(Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & "1.jpg"
+        ff = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & "1.jpg"
         PictureBox1.Image = Image.FromFile(ff)
         chk_p()
     End Sub

@@ -232,7 +232,7 @@ Partial Module Module1
         write_log("Cloud  ===  7")
         Dim upld As String
 
-        upld = New tmkfun.Class1().fast_upload("ftp://203.0.113.10:450/", xbuf, Trim(n_filename), "<ftp-user>", "<ftp-password>")
+        upld = New tmkfun.Class1().fast_upload(My.Settings.cloud_back_Server, xbuf, Trim(n_filename), "<ftp-user>", "<ftp-password>")
 
         write_log("Cloud  ===  8")
         ' A failed upload writes nothing, so result.dat still shows the starting message.

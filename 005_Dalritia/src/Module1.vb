@@ -307,7 +307,7 @@ Partial Module Module1
                 End If
                 write_log(xpath_s)
                 write_log(xupdfil)
-                xres1 = actv_info.down_updl(xupdfil, xpath_s, "ftp://203.0.113.10/Updates", "UPDATE_FTP_USER", "UPDATE_FTP_PASSWORD")
+                xres1 = actv_info.down_updl(xupdfil, xpath_s, My.Settings.Upd_L_Server, "UPDATE_FTP_USER", "UPDATE_FTP_PASSWORD")
 
             End If
         Else

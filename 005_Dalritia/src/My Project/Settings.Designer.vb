@@ -277,6 +277,24 @@ Namespace My
                 Return CType(Me("pub_ip_service"),String)
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("ftp://203.0.113.10:450/")>  _
+        Public ReadOnly Property cloud_back_Server() As String
+            Get
+                Return CType(Me("cloud_back_Server"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("ftp://203.0.113.10/Updates")>  _
+        Public ReadOnly Property Upd_L_Server() As String
+            Get
+                Return CType(Me("Upd_L_Server"),String)
+            End Get
+        End Property
     End Class
 
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _

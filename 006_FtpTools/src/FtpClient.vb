@@ -103,9 +103,9 @@ Public Class FtpClient
             End Using
 
         Catch ex As Exception
-
+            Return False
         End Try
-
+        Return True
     End Function
 
     Public Function get_file(ByVal xsvr As String, ByVal xuser As String, ByVal xpass As String, ByVal yt As String, ByVal path As String, ByVal xfile As String) As Boolean

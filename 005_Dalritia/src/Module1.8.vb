@@ -354,7 +354,7 @@ Err1:
         Next
         ' A missing update or Daily Backup folder throws here, which is not caught, and the later
         ' steps are skipped.
-        src = dest_file & "\" & "update"
+        src = dest_file & "\" & "Update"
         FsO = New DirectoryInfo(src)
         ' Only .rar files are pruned in update.
         FsOFiles = FsO.GetFiles("*.rar")

@@ -48,7 +48,9 @@ Public Class UpdateClient
         objFileStream = Nothing
 
         'UPLOADING FILE INTO FTP
-        objFtpReq.GetRequestStream.Write(buffer, 0, buffer.Length)
+        Dim objStream As System.IO.Stream = objFtpReq.GetRequestStream
+        objStream.Write(buffer, 0, buffer.Length)
+        objStream.Close()
 
         System.Threading.Thread.Sleep(5000)
         objFtpReq = Nothing
@@ -166,7 +168,7 @@ error_g:
         Dim u_date As Integer
         Dim x_dd As New my_date
         u_date = FreeFile()
-        If Dir(p & "update" & Trim(Str(prg)) & ".TAM") = "" Then
+        If Dir(p & "Update" & Trim(Str(prg)) & ".TAM") = "" Then
         Else
             FileOpen(u_date, p & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(x_dd))
             FileGet(u_date, x_dd, 1)
@@ -303,7 +305,7 @@ upError:
         If Not IsPlainFileName(xsec_f) Then
             Return False
         End If
-        fileData = wclient.DownloadData(xserver & "\" & xsec_f)
+        fileData = wclient.DownloadData(xserver & "/" & xsec_f)
         Try
             'create a new file and write the updated contents into the file   
             Dim s As FileStream = File.Create(down_p & xsec_f)
@@ -426,7 +428,7 @@ upError:
         Dim x_dd As New my_date
         u_date = FreeFile()
 
-        If Dir(p & Trim(Str(prg)) & ".TAM") = "" Then
+        If Dir(p & "Update" & Trim(Str(prg)) & ".TAM") = "" Then
         Else
             FileOpen(u_date, p & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(x_dd))
             FileGet(u_date, x_dd, 1)

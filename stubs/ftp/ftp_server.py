@@ -12,6 +12,7 @@ import threading
 
 from pyftpdlib.authorizers import AuthenticationFailed, DummyAuthorizer
 from pyftpdlib.handlers import FTPHandler
+from pyftpdlib.ioloop import IOLoop
 from pyftpdlib.servers import ThreadedFTPServer
 
 
@@ -50,7 +51,7 @@ def main():
     handler = FTPHandler
     handler.authorizer = PairAuthorizer(accounts, root)
     handler.permit_foreign_addresses = True
-    servers = [ThreadedFTPServer(("127.0.0.1", port), handler) for port in ports]
+    servers = [ThreadedFTPServer(("127.0.0.1", port), handler, ioloop=IOLoop()) for port in ports]
     for server in servers[1:]:
         threading.Thread(target=server.serve_forever, daemon=True).start()
     servers[0].serve_forever()

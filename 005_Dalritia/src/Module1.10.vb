@@ -120,7 +120,7 @@ Partial Module Module1
         Dim xserver As String = Trim(decod_txt(Trim(xd5.xserver)))
         ' The server is the stored address with the name's instance part, less a trailing "C", as
         ' the other routines make it.
-        xserver = Trim(decod_txt(Trim(xd5.xip))) & IIf(InStr(xserver, "\") > 0, Mid(xserver, InStr(xserver, "\")), "")
+        xserver = Trim(decod_txt(Trim(xd5.xip))) & If(InStr(xserver, "\") > 0, Mid(xserver, InStr(xserver, "\")), "")
         If UCase(Microsoft.VisualBasic.Right(xserver, 1)) = "C" Then xserver = Mid(xserver, 1, Len(xserver) - 1)
         Dim xbak As String = IIf(Microsoft.VisualBasic.Right(Trim(xms.xpath), 1) <> "\", Trim(xms.xpath) & "\", Trim(xms.xpath)) & xdata & "-ما-قبل-التحديث-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm-tt") & ".dat"
         sa_pass()

@@ -87,6 +87,27 @@ Public Class DalritiaTests
     End Sub
 
     <Fact>
+    Public Sub ChkUpdateAsksTheTmkServerWhenTheUpdateServerHasNone()
+        Dim work = NewProgram(47)
+        SetSetting(work, "Upd_Server", "ftp://files.example/" & Stamp)
+        SetSetting(work, "Upd_folder", Stamp)
+        FtpHome("updates@files.example", Stamp)
+        PutFile("tmk@updates.example", Stamp, "Tclinic2026-01-06-10-30.rar")
+        Run(work, "chk_update")
+        Assert.Equal("بوجد اصدار احدث من برنامج تمكين .. يمكن عمل تحديث الان", Status(work, "chk_upt.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub DwnUpdateWithNoUpdateSaysSo()
+        Dim work = NewProgram(47)
+        SetSetting(work, "Upd_Server", "ftp://files.example/" & Stamp)
+        FtpHome("updates@files.example", Stamp)
+        Run(work, "dwn_update")
+        Assert.Equal("تم", Status(work, "down_u.dat"))
+        Assert.Empty(Directory.GetFiles(Path.Combine(work, "backup", "Update")))
+    End Sub
+
+    <Fact>
     Public Sub DwnUpdateDownloadsTheNewestUpdate()
         Dim work = NewProgram(42)
         Dim older = PutFile("updates@files.example", "", "clincx2025-03-04-05-06.rar", "old")

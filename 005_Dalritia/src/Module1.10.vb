@@ -208,9 +208,11 @@ Partial Module Module1
         Try
             Dim xreq As FtpWebRequest = WebRequest.Create(xserver & "/" & xfile)
             xreq.Credentials = New NetworkCredential(xuser, xpass)
-            xreq.Method = WebRequestMethods.Ftp.GetFileSize
-            Using xresp As FtpWebResponse = xreq.GetResponse()
-                Return xresp.ContentLength
+            ' The file's listing line (Unix form: rights, links, owner, group, size, date, name): Mono
+            ' asks SIZE in ASCII mode, which servers refuse.
+            xreq.Method = WebRequestMethods.Ftp.ListDirectoryDetails
+            Using xresp As WebResponse = xreq.GetResponse(), xrd As New StreamReader(xresp.GetResponseStream())
+                Return CLng(xrd.ReadLine().Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)(4))
             End Using
         Catch ex As Exception
             write_log("file size --- " & ex.Message)

@@ -1,0 +1,133 @@
+''' <summary>
+''' Dalritia's update, cloud backup and clean-up (D1, D7, D9), run as the other jobs are, with the
+''' stand-ins laid where the code looks for them: rar.exe under ProgramFiles, net on PATH,
+''' installutil.exe under its Windows path in the current folder, the SQL Server's catalog in the
+''' ADODB stand-in's folder beside the program.
+''' </summary>
+Partial Public Class DalritiaTests
+    Private Const InstallUtil As String = "C:\Windows\Microsoft.NET\Framework\v4.0.30319\installutil.exe"
+
+    ''' <summary>The catalog SalesDB of the server 127.0.0.1\INST (datacon's), with a basic table.</summary>
+    Private Function MakeCatalog(work As String) As String
+        Dim folder = Path.Combine(work, "sqlserver", "127.0.0.1_inst")
+        Directory.CreateDirectory(folder)
+        Dim db = Path.Combine(folder, "SalesDB.db")
+        File.Create(db).Close()
+        Dim connection As Object = Activator.CreateInstance(Reflection.Assembly.LoadFrom(Path.Combine(work, "ADODB.dll")).GetType("ADODB.Connection"))
+        connection.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & db)
+        connection.Execute("create table basic (aname text)")
+        connection.Execute("insert into basic values ('Shop')")
+        connection.Close()
+        Return db
+    End Function
+
+    ''' <summary>Runs a job with rar.exe under ProgramFiles, net on PATH and installutil.exe in the work folder.</summary>
+    Private Sub RunLaid(work As String, job As String)
+        Dim nested = Path.Combine(work, InstallUtil.Replace("\", "/"))
+        Directory.CreateDirectory(Path.GetDirectoryName(nested))
+        Dim stub = Path.Combine(Environment.GetEnvironmentVariable("SUITE_ROOT"), "stubs", "installutil", "installutil.sh")
+        ' Mono looks for the literal name and runs the nested one; this process maps \ to / itself.
+        File.Copy(stub, nested)
+        Process.Start("cp", "-p " & stub & " '" & Path.Combine(work, InstallUtil) & "'").WaitForExit()
+        Dim start As New ProcessStartInfo("mono", "Dalritia.exe " & job) With {.WorkingDirectory = work, .UseShellExecute = False}
+        start.EnvironmentVariables("MONO_IOMAP") = "all"
+        start.EnvironmentVariables("LANG") = "ar_EG.UTF-8"
+        start.EnvironmentVariables("LC_ALL") = "ar_EG.UTF-8"
+        start.EnvironmentVariables("ProgramFiles") = BuildFolder("ProgramFiles")
+        start.EnvironmentVariables("PATH") = BuildFolder("record") & ":" & Environment.GetEnvironmentVariable("PATH")
+        Using program = Process.Start(start)
+            Assert.True(program.WaitForExit(120000), job & " did not end")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewUpdateInstallsTheNewerUpdate()
+        Dim work = NewProgram(26)
+        MakeCatalog(work)
+        ' The update archive, made by the rar stand-in, holds the recording stand-in as solrilio.exe.
+        Dim program = Path.Combine(NewWorkFolder(), "solrilio.exe")
+        File.Copy(Path.Combine(BuildFolder("record"), "record.exe"), program)
+        Dim archive = Path.Combine(FtpHome("updates@files.example"), "mater2026-01-02-03-04.rar")
+        Process.Start("mono", Path.Combine(BuildFolder("ProgramFiles"), "winrar", "rar.exe") & " a -ep " & archive & " " & program).WaitForExit()
+        Try
+            RunLaid(work, "new_update")
+        Finally
+            File.Delete(archive)
+        End Try
+        If Year(DateAdd("d", 15, Today)) > Year(Today) Then
+            ' Near the year's end the activation server is asked first: a licence check that refuses here.
+            Assert.Equal("لا يمكن التحديث في الوقت الحالي", Status(work, "active.dat"))
+            Return
+        End If
+        Dim update = Path.Combine(work, "backup", "Update")
+        Assert.Equal("تمت عملية التحديث", Status(work, "active.dat"))
+        Assert.Equal("لم يتم العثور علي ملف التنشيط", Status(work, "result.dat"))
+        Assert.Single(Directory.GetFiles(Path.Combine(work, "backup"), "SalesDB-ما-قبل-التحديث-*.dat"))
+        Assert.True(File.Exists(Path.Combine(update, "mater2026-01-02-03-04.rar")))
+        ' solrilio.exe is started without waiting for it.
+        For i = 1 To 50
+            If File.ReadAllLines(Path.Combine(work, "calls.txt")).Length = 2 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal({"net stop first_service", "solrilio.exe"}, File.ReadAllLines(Path.Combine(work, "calls.txt")))
+        Assert.Equal("/u D:\stk\first_service.exe", File.ReadAllText(Path.Combine(work, "installutil.log")).Trim())
+        Dim tam = File.ReadAllBytes(Path.Combine(update, "Update26.TAM"))
+        Assert.Equal(New Date(2026, 1, 2, 3, 4, 0), Date.FromOADate(BitConverter.ToDouble(tam, 0)))
+    End Sub
+
+    <Fact>
+    Public Sub NewUpdateTellsWhenTheServersHoldNoUpdate()
+        Dim work = NewProgram(26)
+        MakeCatalog(work)
+        SetSetting(work, "Upd_Server", "ftp://files.example/" & Stamp)
+        SetSetting(work, "Upd_folder", Stamp)
+        FtpHome("updates@files.example", Stamp) : FtpHome("tmk@updates.example", Stamp)
+        RunLaid(work, "new_update")
+        Assert.Equal("لا يوجد ملفات تحديث لهذا البرنامج", Status(work, "active.dat"))
+        Assert.Equal("لا يوجد ملفات تحديث لهذا البرنامج", Status(work, "result.dat"))
+        Assert.False(File.Exists(Path.Combine(work, "calls.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub BackCluodBacksUpArchivesAndUploadsTheDatabase()
+        Dim work = NewProgram(26)
+        Dim db = MakeCatalog(work)
+        Dim customer = New Random().Next(10000, 99999).ToString()
+        SetSetting(work, "fcust", customer)
+        SetSetting(work, "cloud_back_Server", "ftp://127.0.0.1:450/")
+        RunLaid(work, "back_cluod")
+        Assert.Equal("تم رفع قاعدة البيانات", Status(work, "result.dat"))
+        Assert.Equal("تم", Status(work, "back_clud.dat"))
+        Assert.Equal(File.ReadAllBytes(db), File.ReadAllBytes(Path.Combine(work, "backup", "SalesDB-" & customer & ".dat")))
+        Dim local = Directory.GetFiles(Path.Combine(work, "backup"), "SalesDB-" & customer & "-*.rar").Single()
+        Dim uploaded = Directory.GetFiles(FtpHome("<ftp-user>"), "SalesDB-" & customer & "-*.rar").Single()
+        Assert.Equal(File.ReadAllBytes(local), File.ReadAllBytes(uploaded))
+    End Sub
+
+    <Fact>
+    Public Sub BackCluodTellsWhenNoBackupFolderIsSet()
+        Dim work = NewProgram(26)
+        MakeCatalog(work)
+        File.WriteAllBytes(Path.Combine(work, "bian5.FIL"), Fixed("", 250))
+        RunLaid(work, "back_cluod")
+        Assert.Equal("لم يتم تحديد مكان النسخ", Status(work, "result.dat"))
+        Assert.Equal("لم يتم تحديد مكان النسخ", Status(work, "back_clud.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub CleanHdDeletesOnlyOldBackups()
+        Dim work = NewProgram(26)
+        Dim backup = Path.Combine(work, "backup")
+        Dim names = {"old.dat", "old-ما-قبل-التحديث.dat", "new.dat", "Update/old.rar", "Update/old.txt", "Update/new.rar",
+                     "Daily Backup/old.dat", "Daily Backup/old.rar", "Daily Backup/new.dat"}
+        For Each name In names
+            Dim file = Path.Combine(backup, name)
+            Directory.CreateDirectory(Path.GetDirectoryName(file))
+            IO.File.WriteAllText(file, "x")
+            IO.File.SetLastWriteTime(file, If(name.Contains("old"), Now.AddDays(-31), Now.AddDays(-30)))
+        Next
+        Run(work, "clean_hd")
+        Assert.Equal({"Daily Backup/new.dat", "Daily Backup/old.rar", "Update/new.rar", "Update/old.txt", "new.dat", "old-ما-قبل-التحديث.dat"},
+                     names.Where(Function(n) File.Exists(Path.Combine(backup, n))).OrderBy(Function(n) n, StringComparer.Ordinal))
+    End Sub
+End Class

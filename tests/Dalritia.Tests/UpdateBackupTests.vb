@@ -36,8 +36,13 @@ Partial Public Class DalritiaTests
         start.EnvironmentVariables("ProgramFiles") = BuildFolder("ProgramFiles")
         start.EnvironmentVariables("PATH") = BuildFolder("record") & ":" & Environment.GetEnvironmentVariable("PATH")
         Using program = Process.Start(start)
-            Assert.True(program.WaitForExit(120000), job & " did not end")
+            For waited = 0 To 120000 Step 500
+                If program.WaitForExit(500) Then Return
+                ' The job's question box is answered No (Escape).
+                Process.Start("sh", "-c 'for w in $(xdotool search --onlyvisible --name ""Solrilio Utility""); do xdotool key --window $w Escape; done'").WaitForExit()
+            Next
         End Using
+        Assert.True(False, job & " did not end")
     End Sub
 
     <Fact>
@@ -85,6 +90,22 @@ Partial Public Class DalritiaTests
         RunLaid(work, "new_update")
         Assert.Equal("لا يوجد ملفات تحديث لهذا البرنامج", Status(work, "active.dat"))
         Assert.Equal("لا يوجد ملفات تحديث لهذا البرنامج", Status(work, "result.dat"))
+        Assert.False(File.Exists(Path.Combine(work, "calls.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub NewUpdateAsksWhenNoUpdateIsNewerAndStopsOnNo()
+        Dim work = NewProgram(26)
+        MakeCatalog(work)
+        SetSetting(work, "Upd_Server", "ftp://files.example/" & Stamp)
+        SetSetting(work, "Upd_folder", Stamp)
+        PutFile("updates@files.example", Stamp, "mater2026-01-02-03-04.rar")
+        FtpHome("tmk@updates.example", Stamp)
+        ' The installed version's date: d:\stk\PROGRAM-ver.txt, named by the program number less one.
+        Directory.CreateDirectory(Path.Combine(work, "d:", "stk"))
+        File.WriteAllBytes(Path.Combine(work, "d:", "stk", "furni-ver.txt"), Fixed("2026-02-01", 50))
+        RunLaid(work, "new_update")
+        Assert.Equal("تم الغاء التحديث", Status(work, "active.dat"))
         Assert.False(File.Exists(Path.Combine(work, "calls.txt")))
     End Sub
 

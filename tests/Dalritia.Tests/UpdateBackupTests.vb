@@ -22,7 +22,7 @@ Partial Public Class DalritiaTests
     End Function
 
     ''' <summary>Runs a job with rar.exe under ProgramFiles, net on PATH and installutil.exe in the work folder.</summary>
-    Private Sub RunLaid(work As String, job As String)
+    Private Sub RunLaid(work As String, job As String, Optional answerNo As Boolean = False)
         Dim nested = Path.Combine(work, InstallUtil.Replace("\", "/"))
         Directory.CreateDirectory(Path.GetDirectoryName(nested))
         Dim stub = Path.Combine(Environment.GetEnvironmentVariable("SUITE_ROOT"), "stubs", "installutil", "installutil.sh")
@@ -35,14 +35,12 @@ Partial Public Class DalritiaTests
         start.EnvironmentVariables("LC_ALL") = "ar_EG.UTF-8"
         start.EnvironmentVariables("ProgramFiles") = BuildFolder("ProgramFiles")
         start.EnvironmentVariables("PATH") = BuildFolder("record") & ":" & Environment.GetEnvironmentVariable("PATH")
+        ' The job's question box is answered No (Escape) by one waiting xdotool.
+        Dim answer = If(answerNo, Process.Start("xdotool", "search --sync --onlyvisible --name ""Solrilio Utility"" key --window %1 Escape"), Nothing)
         Using program = Process.Start(start)
-            For waited = 0 To 120000 Step 500
-                If program.WaitForExit(500) Then Return
-                ' The job's question box is answered No (Escape).
-                Process.Start("sh", "-c 'for w in $(xdotool search --onlyvisible --name ""Solrilio Utility""); do xdotool key --window $w Escape; done'").WaitForExit()
-            Next
+            Assert.True(program.WaitForExit(120000), job & " did not end")
         End Using
-        Assert.True(False, job & " did not end")
+        If answer IsNot Nothing AndAlso Not answer.HasExited Then answer.Kill()
     End Sub
 
     <Fact>
@@ -104,7 +102,7 @@ Partial Public Class DalritiaTests
         ' The installed version's date: d:\stk\PROGRAM-ver.txt, named by the program number less one.
         Directory.CreateDirectory(Path.Combine(work, "d:", "stk"))
         File.WriteAllBytes(Path.Combine(work, "d:", "stk", "furni-ver.txt"), Fixed("2026-02-01", 50))
-        RunLaid(work, "new_update")
+        RunLaid(work, "new_update", True)
         Assert.Equal("تم الغاء التحديث", Status(work, "active.dat"))
         Assert.False(File.Exists(Path.Combine(work, "calls.txt")))
     End Sub

@@ -15,8 +15,9 @@ Public Class pdf_view
         ' A backslash is added only when the folder path lacks one, so "C:\App" gives
         ' "C:\App\L_1.jpg". Str(1) returns " 1" with a leading sign space, which Trim removes.
         ' Image.FromFile throws if the file is missing.
+        ' GDI+ opens the path itself, which MONO_IOMAP doesn't map: / for \ (Windows takes both).
         ff = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & Trim(Str(xp_no)) & ".jpg"
-        PictureBox1.Image = Image.FromFile(ff)
+        PictureBox1.Image = Image.FromFile(ff.Replace("\", "/"))
         chk_p()
     End Sub
     Public Sub chk_p()
@@ -52,7 +53,7 @@ Public Class pdf_view
         If xp_no >= 1 And xp_no < 3 Then
             xp_no = xp_no + 1
             ff = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & Trim(Str(xp_no)) & ".jpg"
-            PictureBox1.Image = Image.FromFile(ff)
+            PictureBox1.Image = Image.FromFile(ff.Replace("\", "/"))
             If xp_no = 3 Then Button1.Enabled = True
         End If
     End Sub
@@ -62,7 +63,7 @@ Public Class pdf_view
         If xp_no > 1 Then
             xp_no = xp_no - 1
             ff = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & Trim(Str(xp_no)) & ".jpg"
-            PictureBox1.Image = Image.FromFile(ff)
+            PictureBox1.Image = Image.FromFile(ff.Replace("\", "/"))
         End If
     End Sub
 
@@ -70,7 +71,7 @@ Public Class pdf_view
         Dim ff As String
         xp2 = True
         ff = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & "2.jpg"
-        PictureBox1.Image = Image.FromFile(ff)
+        PictureBox1.Image = Image.FromFile(ff.Replace("\", "/"))
         chk_p()
     End Sub
 
@@ -78,7 +79,7 @@ Public Class pdf_view
         Dim ff As String
         xp3 = True
         ff = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & "3.jpg"
-        PictureBox1.Image = Image.FromFile(ff)
+        PictureBox1.Image = Image.FromFile(ff.Replace("\", "/"))
         chk_p()
     End Sub
 
@@ -86,7 +87,7 @@ Public Class pdf_view
         Dim ff As String
         xp1 = True
         ff = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath)) & "L_" & "1.jpg"
-        PictureBox1.Image = Image.FromFile(ff)
+        PictureBox1.Image = Image.FromFile(ff.Replace("\", "/"))
         chk_p()
     End Sub
 End Class

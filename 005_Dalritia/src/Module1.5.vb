@@ -549,7 +549,8 @@ jj:
         g.Save()
 
         'Save to disk
-        bmp.Save(ff_file, ImageFormat.Png)
+        ' GDI+ opens the path itself, which MONO_IOMAP doesn't map: / for \ (Windows takes both).
+        bmp.Save(Replace(ff_file, "\", "/"), ImageFormat.Png)
 
         Dim port1 As Integer
         port1 = FreeFile()
@@ -605,6 +606,14 @@ jj:
         If xCont = 1 Then
             End
         End If
+
+        ' err.rar, made as send_err makes its report, less the database: the title and description
+        ' written beside the picture, then each chosen part and the logs folder added with rar.exe.
+        File.WriteAllText(strPath & "\err_title.txt", xerr_add & vbCrLf)
+        If xerr_desc <> "" Then File.WriteAllText(strPath & "\err_desc.txt", xerr_desc & vbCrLf)
+        For Each xs_file In {IIf(xAtt_pict <> 0, ff_file, ""), My.Application.Info.DirectoryPath & "\logs\", xExt_file, IIf(xatt_vidio = 1, My.Application.Info.DirectoryPath & "\avi\tmk_avi.avi", ""), IIf(xerr_desc <> "", strPath & "\err_desc.txt", ""), strPath & "\err_title.txt"}
+            If xs_file <> "" Then Shell(Environ("ProgramFiles") & "\winrar\rar.exe a -ep " & strPath & "\err.rar " & xs_file, vbHide, True)
+        Next
 
         port1 = FreeFile()
 

@@ -158,7 +158,8 @@ Partial Module Module1
 
 
 
-        bm.Save(tmp_dir & "\err_pict.png", System.Drawing.Imaging.ImageFormat.Png)
+        ' GDI+ opens the path itself, which MONO_IOMAP doesn't map: / for \ (Windows takes both).
+        bm.Save(Replace(tmp_dir & "\err_pict.png", "\", "/"), System.Drawing.Imaging.ImageFormat.Png)
         ff = FreeFile()
         ' bian3.FIL holds a single Short record, so the record length is 2 bytes. The value plus
         ' one selects the settings file, e.g. 0 gives datacon1.stk. Trim removes the leading space

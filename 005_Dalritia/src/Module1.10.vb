@@ -133,29 +133,14 @@ Partial Module Module1
     End Sub
 
     ''' <summary>
-    ''' This machine's activation files for program prg in xserver's folder: names beginning with one
-    ''' of this machine's MAC addresses (mac_arr) and ending in "-" &amp; prg &amp; ".sec". A licence
-    ''' check: nothing is found when the folder can't be listed.
+    ''' This machine's activation files for program prg on the activation server (xserver): a licence
+    ''' check. The activation server can't be had, and no file, name, key, setting or date stands in
+    ''' for its answer, so none is found and every check resting on it (chk_sec, get_sec, find_sec)
+    ''' refuses.
     ''' </summary>
     Function sec_files(ByVal xserver As String, ByVal xuser As String, ByVal xpass As String, ByVal prg As Integer) As List(Of String)
-        Dim xfound As New List(Of String)
-        If mac_arr Is Nothing Then GetMACAll()
-        Try
-            Dim xreq As FtpWebRequest = WebRequest.Create(xserver & "/")
-            xreq.Credentials = New NetworkCredential(xuser, xpass)
-            xreq.Method = WebRequestMethods.Ftp.ListDirectory
-            Using xresp As WebResponse = xreq.GetResponse(), xrd As New StreamReader(xresp.GetResponseStream())
-                Do While xrd.Peek() >= 0
-                    Dim xname As String = Path.GetFileName(xrd.ReadLine())
-                    For Each xmac As String In mac_arr
-                        If xmac <> "" AndAlso xname.StartsWith(xmac, StringComparison.OrdinalIgnoreCase) AndAlso xname.EndsWith("-" & prg & ".sec", StringComparison.OrdinalIgnoreCase) Then xfound.Add(xname)
-                    Next
-                Loop
-            End Using
-        Catch ex As Exception
-            write_log("sec --- " & ex.Message)
-        End Try
-        Return xfound
+        write_log("sec --- " & xserver & ": no activation file")
+        Return New List(Of String)
     End Function
 
     ''' <summary>Whether the activation server holds this machine's activation file (sec_files).</summary>

@@ -55,7 +55,9 @@ Public Class FtpClient
         MyFile.Close()
         MyFile = Nothing
 
-        NewFTPRequest.GetRequestStream.Write(ArrayObj, 0, ArrayObj.Length)
+        Dim RequestStream As System.IO.Stream = NewFTPRequest.GetRequestStream
+        RequestStream.Write(ArrayObj, 0, ArrayObj.Length)
+        RequestStream.Close()
         System.Threading.Thread.Sleep(5000)
 
         NewFTPRequest = Nothing
@@ -305,7 +307,7 @@ L1:
         Dim MY_VAL As Integer
         MY_VAL = FreeFile()
 
-        If Dir(path & "update" & Trim(Str(prg)) & ".TAM", FileAttribute.Normal) = "" Then
+        If Dir(path & "Update" & Trim(Str(prg)) & ".TAM", FileAttribute.Normal) = "" Then
 
         Else
             FileSystem.FileOpen(MY_VAL, path & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(m_mydate))
@@ -458,7 +460,7 @@ L0:
         ftp_conn.Credentials = New NetworkCredential(xuser_n, xpass)
 
 
-        Dim my_file As Byte() = ftp_conn.DownloadData(xserver & "\" & xsec_file)
+        Dim my_file As Byte() = ftp_conn.DownloadData(xserver & "/" & xsec_file)
         Try
             If Not IsInsideFolder(down_p, xsec_file) Then
                 Return False
@@ -655,7 +657,7 @@ L0:
         Dim MY_VAL As Integer
         MY_VAL = FreeFile()
 
-        If Dir(path & "update" & Trim(Str(prg)) & ".TAM", FileAttribute.Normal) = "" Then
+        If Dir(path & "Update" & Trim(Str(prg)) & ".TAM", FileAttribute.Normal) = "" Then
 
         Else
             FileSystem.FileOpen(MY_VAL, path & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(m_mydate))

@@ -28,6 +28,7 @@ Partial Class downForm
         Me.ProgressBar1.Location = New System.Drawing.Point(12, 32)
         Me.ProgressBar1.Name = "ProgressBar1"
         Me.ProgressBar1.Size = New System.Drawing.Size(300, 23)
+        Me.ProgressBar1.Style = System.Windows.Forms.ProgressBarStyle.Marquee
         Me.ProgressBar1.TabIndex = 0
         '
         'Label1

@@ -53,7 +53,7 @@ Public Class FtpClientTests
         Dim local As String = LocalFile(T & "0.txt", "hello")
         Assert.Equal("ok", Client.FtpUploadFile(local, Url & T & "1.txt", User, Pass))
         Assert.True(Client.uploadFileUsingFTP("ftp://files.example", local, "", User, Pass))
-        Client.fast_upload(Url, local, T & "3.txt", User, Pass)
+        Assert.True(Client.fast_upload(Url, local, T & "3.txt", User, Pass))
         Assert.True(Client.fast_uploadf(Url, local, T & "4.txt", User, Pass))
         Assert.True(Client.new_upload(Url, local, T & "5.txt", User, Pass))
         Assert.True(Client.upload_file(Url, local, T & "6", User, Pass, ".txt"))
@@ -66,6 +66,7 @@ Public Class FtpClientTests
     Public Sub T1_uploads_through_a_window_or_with_a_message_report_a_refused_login()
         Dim local As String = LocalFile(T & ".txt", "hello")
         Assert.False(Client.new_upload(Url, local, T & ".txt", User, "wrong"))
+        Assert.False(Client.fast_upload(Url, local, T & ".txt", User, "wrong"))
         Dim result As Boolean = True
         Assert.Equal(1, BoxesShown(Sub() result = Client.fast_uploadf(Url, local, T & ".txt", User, "wrong")))
         Assert.False(result)

@@ -127,7 +127,10 @@ Partial Module Module1
         Dim xcn As New ADODB.Connection
         xcn.CommandTimeout = 0
         xcn.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & xdata & ";Data Source=" & xserver)
-        xcn.Execute("BACKUP Database [" & Replace(xdata, "]", "]]") & "] to DISK = '" & Replace(xbak, "'", "''") & "'")
+        Dim xcmd As New ADODB.Command
+        xcmd.ActiveConnection = xcn
+        xcmd.CommandText = "BACKUP Database ? to DISK = ?"
+        xcmd.Execute(, New Object() {xdata, xbak})
         xcn.Close()
         write_log("data back --- " & xbak)
     End Sub

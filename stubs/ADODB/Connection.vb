@@ -6,7 +6,8 @@
 ' file its Data Source names, which must exist, as SQLite. Given SQL runs as written; the SQL Server
 ' statements the suite sends get plain behaviour on those files: use [db] opens the catalog db,
 ' ALTER DATABASE [db] SET RECOVERY SIMPLE sets its journal to be deleted at each commit, DBCC
-' SHRINKFILE is a VACUUM, BACKUP DATABASE [db] TO DISK = 'path' copies its file to path,
+' SHRINKFILE is a VACUUM, BACKUP DATABASE [db] TO DISK = 'path' (or "?" markers with a Command's
+' values) copies its file to path,
 ' SERVERPROPERTY('...') answers from this machine and SQLite, and sys.databases and
 ' SYS.MASTER_FILES list the catalogs of the server's folder.
 Public Class Connection
@@ -47,6 +48,11 @@ Public Class Connection
     End Sub
 
     Public Sub Execute(CommandText As String)
+        Execute(CommandText, Nothing)
+    End Sub
+
+    ''' <summary>A statement whose "?" markers take values, in order (Command.Execute's Parameters).</summary>
+    Friend Sub Execute(CommandText As String, values As Object())
         Dim m = Match(CommandText, "^\s*use\s+" & NamePattern & "\s*;?\s*$")
         If m.Success Then
             OpenFile(CatalogFile(Name(m), False))
@@ -73,12 +79,19 @@ Public Class Connection
             Command("VACUUM").ExecuteNonQuery()
             Return
         End If
-        m = Match(CommandText, "^\s*BACKUP\s+DATABASE\s+" & NamePattern & "\s+TO\s+DISK\s*=\s*N?'(?<path>(?:[^']|'')*)'\s*(?:WITH\s+[\w\s,]*)?;?\s*$")
+        m = Match(CommandText, "^\s*BACKUP\s+DATABASE\s+(?:" & NamePattern & "|(?<nameMarker>\?))\s+TO\s+DISK\s*=\s*(?:N?'(?<path>(?:[^']|'')*)'|(?<pathMarker>\?))\s*(?:WITH\s+[\w\s,]*)?;?\s*$")
         If m.Success Then
-            File.Copy(CatalogFile(Name(m), False), LocalPath(m.Groups("path").Value.Replace("''", "'")), True)
+            Dim db = If(m.Groups("nameMarker").Success, CStr(values(0)), Name(m))
+            Dim target = If(m.Groups("pathMarker").Success, CStr(values(If(m.Groups("nameMarker").Success, 1, 0))), m.Groups("path").Value.Replace("''", "'"))
+            File.Copy(CatalogFile(db, False), LocalPath(target), True)
             Return
         End If
-        Command(CommandText).ExecuteNonQuery()
+        Using c = Command(CommandText)
+            For Each value In If(values, {})
+                c.Parameters.Add(New SqliteParameter With {.Value = value})
+            Next
+            c.ExecuteNonQuery()
+        End Using
     End Sub
 
     ''' <summary>A command on the open file, with SERVERPROPERTY answered and the sys tables filled.</summary>

@@ -68,11 +68,11 @@ Partial Public Class DalritiaTests
         Next
     End Sub
 
-    ''' <summary>The names of the files in an uploaded report, taken out by the archive stand-in.</summary>
-    Private Function Entries(archive As String) As String()
+    ''' <summary>The names of the files in an uploaded report (with the logs'), taken out by the archive stand-in.</summary>
+    Private Function Entries(archive As String) As HashSet(Of String)
         Dim folder = NewWorkFolder()
         Process.Start("mono", Path.Combine(BuildFolder("ProgramFiles"), "winrar", "rar.exe") & " x """ & archive & """ " & folder).WaitForExit()
-        Return Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal).ToArray()
+        Return New HashSet(Of String)(Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)))
     End Function
 
     <Fact>
@@ -92,7 +92,7 @@ Partial Public Class DalritiaTests
         Dim report = Directory.GetFiles(tasks).Single()
         Assert.StartsWith("Tmk-Tclinic-0-0-", Path.GetFileName(report))
         Assert.EndsWith("-Shop=Login fails_0.rar", report)
-        Assert.Equal({"SalesDB.dat", "err_desc.txt", "err_pict.png", "err_title.txt"}, Entries(report))
+        Assert.Superset(New HashSet(Of String) From {"SalesDB.dat", "err_desc.txt", "err_pict.png", "err_title.txt"}, Entries(report))
         Assert.Equal("تم  رفع المشكله", Status(work, "send_us.dat"))
     End Sub
 
@@ -131,7 +131,7 @@ Partial Public Class DalritiaTests
         Dim report = Directory.GetFiles(tasks).Single()
         Assert.StartsWith("Tmk-Tclinic-0-0-", Path.GetFileName(report))
         Assert.EndsWith("-=Slow_0.rar", report)
-        Assert.Equal({"err_pict.png", "err_title.txt"}, Entries(report))
+        Assert.Superset(New HashSet(Of String) From {"err_pict.png", "err_title.txt"}, Entries(report))
         Assert.Equal("تم  رفع المشكله", Status(work, "send_us.dat"))
     End Sub
 

@@ -2,7 +2,7 @@
 ''' Stand-in for WinRAR's rar.exe (also answers as WinRAR.exe or UnRAR.exe when copied under those
 ''' names): there is no RAR archiver here, so the archive is a real zip file under the .rar name,
 ''' which this same program opens again to extract.
-'''   rar a [-ep] [-switches] ARCHIVE FILE...   adds each file (with -ep by its name alone, else by
+'''   rar a [-ep] [-switches] ARCHIVE FILE...   adds each file, or a folder's files (with -ep by its name alone, else by
 '''                                            its path less the root), replacing an entry of that name
 '''   rar x|e [-switches] ARCHIVE [FOLDER\]     extracts every entry (e: without folders) into FOLDER
 '''                                            (default: the current folder), overwriting
@@ -20,7 +20,7 @@ Module Rar
                 Case "a"
                     If names.Count < 3 Then Return 10
                     Using zip = ZipFile.Open(archive, ZipArchiveMode.Update)
-                        For Each file In names.Skip(2)
+                        For Each file In names.Skip(2).SelectMany(Function(n) If(Directory.Exists(n), Directory.GetFiles(n, "*", SearchOption.AllDirectories), {n}))
                             Dim entryName = If(switches.Contains("-ep"), Path.GetFileName(file), file.TrimStart("/"c))
                             zip.GetEntry(entryName)?.Delete()
                             zip.CreateEntryFromFile(file, entryName)

@@ -37,16 +37,23 @@ Public Class RunAdminTests
     End Function
 
     <Fact>
-    Public Sub NoArgumentUninstallsTheServiceAndEndsSqlSavedata()
+    Public Sub NoArgumentUninstallsTheServiceAndEndsSoldeVanAndSqlSavedata()
         Dim work As String = LaidFolder()
         Dim target As Process = StartNamed(work, "sql_savedata")
         Dim other As Process = StartNamed(work, "sql_savedata2")
+        ' SoldeVan as built to run under its own name (the native bundle beside SoldeVan.exe).
+        Dim soldeVan As Process = Process.Start(New ProcessStartInfo(Path.Combine(BuildFolder("SoldeVan"), "SoldeVan")) With {
+            .WorkingDirectory = BuildFolder("SoldeVan"), .UseShellExecute = False})
         Try
+            Threading.Thread.Sleep(3000)
+            Assert.False(soldeVan.HasExited)
             Assert.Equal("/u D:\stk\first_service.exe", RunAdmin(work, ""))
             Assert.True(target.WaitForExit(5000))
+            Assert.True(soldeVan.WaitForExit(5000))
             Assert.False(other.HasExited)
         Finally
             If Not target.HasExited Then target.Kill()
+            If Not soldeVan.HasExited Then soldeVan.Kill()
             other.Kill()
         End Try
     End Sub

@@ -2,14 +2,14 @@ Imports System.IO
 Imports System.Net
 
 Public Class fast_up
-    ' Uploads pCompleteLocalPath to PFtpLink as pnew_name while the bar shows how much is sent.
+    ' Uploads pCompleteLocalPath to PFtpLink as UploadName() while the bar shows how much is sent.
     Private Sub fast_up_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         xresult = False
         Try
-            Dim request As WebRequest = WebRequest.Create(PFtpLink & pnew_name)
+            Dim request As WebRequest = WebRequest.Create(PFtpLink & UploadName())
             request.Credentials = New NetworkCredential(pUName, pPWD)
             request.Method = WebRequestMethods.Ftp.UploadFile
-            Label1.Text = pnew_name
+            Label1.Text = UploadName()
             Using sourceStream As Stream = File.OpenRead(pCompleteLocalPath), requestStream As Stream = request.GetRequestStream()
                 Dim buffer As Byte() = New Byte(10239) {}
                 Dim bytesRead As Integer = sourceStream.Read(buffer, 0, buffer.Length)
@@ -26,4 +26,9 @@ Public Class fast_up
         End Try
         Me.Close()
     End Sub
+
+    ' The name the file takes on the server.
+    Protected Overridable Function UploadName() As String
+        Return pnew_name
+    End Function
 End Class

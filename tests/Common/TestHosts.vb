@@ -23,6 +23,18 @@ Public Module TestHosts
         Return path
     End Function
 
+    ''' <summary>Lays the installutil stand-in in the folder work, as Mono's Shell runs
+    ''' C:\Windows\Microsoft.NET\Framework\v4.0.30319\installutil.exe: it looks for the file of the
+    ''' literal name (laid by cp, as MONO_IOMAP maps it in this process) and runs the path with / for \.</summary>
+    Public Sub LayInstallUtil(work As String)
+        Const installUtil As String = "C:\Windows\Microsoft.NET\Framework\v4.0.30319\installutil.exe"
+        Dim stub As String = IO.Path.Combine(Environment.GetEnvironmentVariable("SUITE_ROOT"), "stubs", "installutil", "installutil.sh")
+        Dim nested As String = IO.Path.Combine(work, installUtil.Replace("\", "/"))
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(nested))
+        IO.File.Copy(stub, nested)
+        Process.Start("cp", "-p " & stub & " '" & IO.Path.Combine(work, installUtil) & "'").WaitForExit()
+    End Sub
+
     ''' <summary>The folder that holds the built parts and stand-ins (build/NAME).</summary>
     Public Function BuildFolder(name As String) As String
         Return IO.Path.Combine(Environment.GetEnvironmentVariable("SUITE_ROOT"), "build", name)

@@ -40,12 +40,17 @@ Public Class DalritiaTests
         doc.Save(config)
     End Sub
 
-    Private Sub Run(work As String, job As String)
+    ''' <summary>How the suite starts a job: mono Dalritia.exe JOB in the work folder, paths mapped, the Arabic code page.</summary>
+    Private Function JobStart(work As String, job As String) As ProcessStartInfo
         Dim start As New ProcessStartInfo("mono", "Dalritia.exe " & job) With {.WorkingDirectory = work, .UseShellExecute = False}
         start.EnvironmentVariables("MONO_IOMAP") = "all"
         start.EnvironmentVariables("LANG") = "ar_EG.UTF-8"
         start.EnvironmentVariables("LC_ALL") = "ar_EG.UTF-8"
-        Using program = Process.Start(start)
+        Return start
+    End Function
+
+    Private Sub Run(work As String, job As String)
+        Using program = Process.Start(JobStart(work, job))
             Assert.True(program.WaitForExit(120000), job & " did not end")
         End Using
     End Sub

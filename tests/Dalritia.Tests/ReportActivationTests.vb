@@ -36,10 +36,7 @@ Partial Public Class DalritiaTests
 
     ''' <summary>Starts a job with rar.exe under ProgramFiles, as the other jobs are started.</summary>
     Private Function Start(work As String, job As String) As Process
-        Dim info As New ProcessStartInfo("mono", "Dalritia.exe " & job) With {.WorkingDirectory = work, .UseShellExecute = False}
-        info.EnvironmentVariables("MONO_IOMAP") = "all"
-        info.EnvironmentVariables("LANG") = "ar_EG.UTF-8"
-        info.EnvironmentVariables("LC_ALL") = "ar_EG.UTF-8"
+        Dim info = JobStart(work, job)
         info.EnvironmentVariables("ProgramFiles") = BuildFolder("ProgramFiles")
         Return Process.Start(info)
     End Function

@@ -5,8 +5,6 @@
 ''' ADODB stand-in's folder beside the program.
 ''' </summary>
 Partial Public Class DalritiaTests
-    Private Const InstallUtil As String = "C:\Windows\Microsoft.NET\Framework\v4.0.30319\installutil.exe"
-
     ''' <summary>The catalog SalesDB of the server 127.0.0.1\INST (datacon's), with a basic table.</summary>
     Private Function MakeCatalog(work As String) As String
         Dim folder = Path.Combine(work, "sqlserver", "127.0.0.1_inst")
@@ -23,16 +21,8 @@ Partial Public Class DalritiaTests
 
     ''' <summary>Runs a job with rar.exe under ProgramFiles, net on PATH and installutil.exe in the work folder.</summary>
     Private Sub RunLaid(work As String, job As String, Optional answerNo As Boolean = False)
-        Dim nested = Path.Combine(work, InstallUtil.Replace("\", "/"))
-        Directory.CreateDirectory(Path.GetDirectoryName(nested))
-        Dim stub = Path.Combine(Environment.GetEnvironmentVariable("SUITE_ROOT"), "stubs", "installutil", "installutil.sh")
-        ' Mono looks for the literal name and runs the nested one; this process maps \ to / itself.
-        File.Copy(stub, nested)
-        Process.Start("cp", "-p " & stub & " '" & Path.Combine(work, InstallUtil) & "'").WaitForExit()
-        Dim start As New ProcessStartInfo("mono", "Dalritia.exe " & job) With {.WorkingDirectory = work, .UseShellExecute = False}
-        start.EnvironmentVariables("MONO_IOMAP") = "all"
-        start.EnvironmentVariables("LANG") = "ar_EG.UTF-8"
-        start.EnvironmentVariables("LC_ALL") = "ar_EG.UTF-8"
+        LayInstallUtil(work)
+        Dim start = JobStart(work, job)
         start.EnvironmentVariables("ProgramFiles") = BuildFolder("ProgramFiles")
         start.EnvironmentVariables("PATH") = BuildFolder("record") & ":" & Environment.GetEnvironmentVariable("PATH")
         ' The job's question box is answered No (Escape) by one waiting xdotool.

@@ -1,16 +1,9 @@
 ''' <summary>RunAdmin run as its users run it (mono RunAdmin.exe [1]), with the installutil stand-in laid in its folder.</summary>
 Public Class RunAdminTests
-    Private Const InstallUtil As String = "C:\Windows\Microsoft.NET\Framework\v4.0.30319\installutil.exe"
-
-    ''' <summary>A work folder holding the installutil stand-in: Mono's Shell needs the literal name
-    ''' (laid by cp, as MONO_IOMAP maps it) and runs the path with / for \.</summary>
+    ''' <summary>A work folder holding the installutil stand-in.</summary>
     Private Shared Function LaidFolder() As String
         Dim work As String = NewWorkFolder()
-        Dim stub As String = Path.Combine(Environment.GetEnvironmentVariable("SUITE_ROOT"), "stubs", "installutil", "installutil.sh")
-        Dim nested As String = Path.Combine(work, InstallUtil.Replace("\", "/"))
-        Directory.CreateDirectory(Path.GetDirectoryName(nested))
-        File.Copy(stub, nested)
-        Process.Start("cp", stub & " """ & Path.Combine(work, InstallUtil) & """").WaitForExit()
+        LayInstallUtil(work)
         Return work
     End Function
 

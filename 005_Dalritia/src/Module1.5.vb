@@ -611,7 +611,7 @@ jj:
         ' written beside the picture, then each chosen part and the logs folder added with rar.exe.
         File.WriteAllText(strPath & "\err_title.txt", xerr_add & vbCrLf)
         If xerr_desc <> "" Then File.WriteAllText(strPath & "\err_desc.txt", xerr_desc & vbCrLf)
-        For Each xs_file In {IIf(xAtt_pict <> 0, ff_file, ""), My.Application.Info.DirectoryPath & "\logs\", xExt_file, IIf(xatt_vidio = 1, My.Application.Info.DirectoryPath & "\avi\tmk_avi.avi", ""), IIf(xerr_desc <> "", strPath & "\err_desc.txt", ""), strPath & "\err_title.txt"}
+        For Each xs_file In {IIf(xAtt_pict <> 0, ff_file, ""), My.Application.Info.DirectoryPath & "\logs\", xExt_file, IIf(xatt_vidio = 1, My.Application.Info.DirectoryPath & "\AVI\tmk_avi.avi", ""), IIf(xerr_desc <> "", strPath & "\err_desc.txt", ""), strPath & "\err_title.txt"}
             If xs_file <> "" Then Shell(Environ("ProgramFiles") & "\winrar\rar.exe a -ep " & strPath & "\err.rar " & xs_file, vbHide, True)
         Next
 

@@ -421,7 +421,7 @@ Partial Module Module1
         End If
         P = New System.Text.StringBuilder(256)
         If xatt_vidio = 1 Then
-            xdir11 = My.Application.Info.DirectoryPath & "\avi\tmk_avi.avi"
+            xdir11 = My.Application.Info.DirectoryPath & "\AVI\tmk_avi.avi"
             GetShortPathName(xdir11, P, P.Capacity)
             ftp_file = P.ToString
             ff = Shell(bk_f & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)

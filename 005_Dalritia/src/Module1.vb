@@ -141,14 +141,14 @@ Partial Module Module1
         x_indx = Len(xfil_u)
         write_log("update 16")
         Dim xupdfil As String
-        xupdfil = get_update(xfil_u, xpath_s, xid, Upd_User, Upd_Pass)
+        xupdfil = get_update(xfil_u, xpath_s, xid + 1, Upd_User, Upd_Pass)
         If xupdfil = "" Or Left(xupdfil, 3) = "XXX" Then
             write_log("update ****************  tmk server")
             Upd_User = tmk_user
             Upd_Server = tmk_server & "/" & Upd_folder
             Upd_Pass = tmk_pass
             Upd_Port = ""
-            xupdfil = get_update(xfil_u, xpath_s, xid, Upd_User, Upd_Pass)
+            xupdfil = get_update(xfil_u, xpath_s, xid + 1, Upd_User, Upd_Pass)
             write_log("update ****************  tmk server *** " & xupdfil)
 
         End If
@@ -285,7 +285,7 @@ Partial Module Module1
             xres1 = actv_info.down_upd(xupdfil, xpath_s)
             If xres1 = False Then
                 Dim xupd1 As String
-                xupd1 = actv_info.get_updateL(xfil_u, xpath_s, xid)
+                xupd1 = actv_info.get_updateL(xfil_u, xpath_s, xid + 1)
                 If xupd1 = "" Or Left(xupd1, 3) = "XXX" Then
                     Dim iresponse As Short
                     iresponse = MsgBox("لا يوجد اصدارات احدث ، هل تريد اعادة التنزيل؟", MsgBoxStyle.Critical + MsgBoxStyle.YesNo, "Solrilio Utility")

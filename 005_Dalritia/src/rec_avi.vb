@@ -47,7 +47,7 @@ Public Class rec_avi
         ' after it finishes. At 3 frames per second, 30 frames give 10 seconds of video.
         ret = Shell(str, AppWinStyle.Hide, True, -1)
         On Error Resume Next
-        Kill(xxx & "\avi\*.png")
+        Kill(xxx & "\AVI\*.png")
         On Error GoTo 0
     End Sub
 

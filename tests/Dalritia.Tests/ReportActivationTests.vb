@@ -73,7 +73,7 @@ Partial Public Class DalritiaTests
     End Function
 
     <Fact>
-    Public Sub SendErrUploadsTheReportWithTheDatabaseWhenThisIsItsServer()
+    Public Sub SendErrUploadsTheReportWithTheDatabaseAndRecordingWhenThisIsItsServer()
         Dim work = NewProgram(47)
         ' datacon names this machine as the database server, so the database can be attached.
         Dim host = Net.Dns.GetHostName()
@@ -83,13 +83,14 @@ Partial Public Class DalritiaTests
         Directory.Move(Path.Combine(work, "sqlserver", "127.0.0.1_inst"), Path.Combine(work, "sqlserver", host.ToLower()))
         SetSetting(work, "tmk_server", "ftp://updates.example/" & Stamp)
         Dim tasks = FtpHome("tmk@updates.example", Stamp & "/EMP_tasks")
+        Record(work)
         Dim program = Start(work, "send_err")
-        AnswerReport("Login fails", "It says no", "إرفاق قاعدة البيانات", "إرسال")
+        AnswerReport("Login fails", "It says no", "إرفاق قاعدة البيانات", "إرفاق تسجيل الشاشة", "إرسال")
         Finish(program)
         Dim report = Directory.GetFiles(tasks).Single()
         Assert.StartsWith("Tmk-Tclinic-0-0-", Path.GetFileName(report))
         Assert.EndsWith("-Shop=Login fails_0.rar", report)
-        Assert.Superset(New HashSet(Of String) From {"SalesDB.dat", "err_desc.txt", "err_pict.png", "err_title.txt"}, Entries(report))
+        Assert.Superset(New HashSet(Of String) From {"SalesDB.dat", "err_desc.txt", "err_pict.png", "err_title.txt", "tmk_avi.avi"}, Entries(report))
         Assert.Equal("تم  رفع المشكله", Status(work, "send_us.dat"))
     End Sub
 
@@ -174,17 +175,23 @@ Partial Public Class DalritiaTests
         Assert.False(File.Exists(Path.Combine(work, "result.dat")))
     End Sub
 
-    <Fact>
-    Public Sub RecAviRecordsTheScreenIntoAnAvi()
-        Dim work = NewProgram(47)
+    ''' <summary>rec_avi run as the suite runs it: Record, two seconds, Stop.</summary>
+    Private Sub Record(work As String)
         Dim program = Start(work, "rec_avi")
         Window("Solrilio Record")
         Click(Window("تسجيل"))
         Threading.Thread.Sleep(2000)
         Click(Window("ايقاف"))
         Finish(program)
+    End Sub
+
+    <Fact>
+    Public Sub RecAviRecordsTheScreenIntoAnAvi()
+        Dim work = NewProgram(47)
+        Record(work)
         Dim avi = File.ReadAllBytes(Path.Combine(work, "AVI", "tmk_avi.avi"))
         Assert.Equal("RIFF", Text.Encoding.ASCII.GetString(avi, 0, 4))
         Assert.Equal("AVI ", Text.Encoding.ASCII.GetString(avi, 8, 4))
+        Assert.Empty(Directory.GetFiles(Path.Combine(work, "AVI"), "*.png"))
     End Sub
 End Class

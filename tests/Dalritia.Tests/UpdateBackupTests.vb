@@ -89,9 +89,9 @@ Partial Public Class DalritiaTests
         SetSetting(work, "Upd_folder", Stamp)
         PutFile("updates@files.example", Stamp, "mater2026-01-02-03-04.rar")
         FtpHome("tmk@updates.example", Stamp)
-        ' The installed version's date: d:\stk\PROGRAM-ver.txt, named by the program number less one.
+        ' The installed version's date: d:\stk\PROGRAM-ver.txt, named by the program's number.
         Directory.CreateDirectory(Path.Combine(work, "d:", "stk"))
-        File.WriteAllBytes(Path.Combine(work, "d:", "stk", "furni-ver.txt"), Fixed("2026-02-01", 50))
+        File.WriteAllBytes(Path.Combine(work, "d:", "stk", "mater-ver.txt"), Fixed("2026-02-01", 50))
         RunLaid(work, "new_update", True)
         Assert.Equal("تم الغاء التحديث", Status(work, "active.dat"))
         Assert.False(File.Exists(Path.Combine(work, "calls.txt")))

@@ -235,9 +235,9 @@ Public Class ZalneTorTests
         Return con
     End Function
 
-    Private Function Rows(con As ADODB.Connection) As List(Of Dictionary(Of String, Object))
+    Private Function Rows(con As ADODB.Connection, Optional table As String = "[print]") As List(Of Dictionary(Of String, Object))
         Dim rec As New ADODB.Recordset, all As New List(Of Dictionary(Of String, Object))
-        rec.Open("select * from [print]", con)
+        rec.Open("select * from " & table, con)
         Do While Not rec.EOF
             all.Add(Enumerable.Range(0, rec.Fields.Count).ToDictionary(Function(i) rec.Fields(i).Name, Function(i) rec.Fields(i).Value))
             rec.MoveNext()
@@ -245,9 +245,9 @@ Public Class ZalneTorTests
         Return all
     End Function
 
-    Private Function Picture(name As String) As String
+    Private Function Picture(name As String, Optional width As Integer = 4) As String
         Dim file = Path.Combine(work, name)
-        Using b As New Bitmap(4, 4)
+        Using b As New Bitmap(width, 4)
             b.Save(file, Imaging.ImageFormat.Png)
         End Using
         Return file
@@ -256,6 +256,30 @@ Public Class ZalneTorTests
     Private Shared Function IsPng(value As Object) As Boolean
         Return TypeOf value Is Byte() AndAlso CType(value, Byte()).Take(4).SequenceEqual(New Byte() {&H89, &H50, &H4E, &H47})
     End Function
+
+    <Fact>
+    Public Sub Z8_PictureReport_StoresEachPictureThroughSqlClientAndPrints()
+        ' SqlClient reaches the SQL Server stand-in, which serves the catalogs of SQLSERVER_DATA.
+        Environment.SetEnvironmentVariable("ADODB_DATA", Environment.GetEnvironmentVariable("SQLSERVER_DATA"))
+        Dim con = PrintTable("CLO_STK", "dbserver.example\instance1", New Dictionary(Of String, Object) From {{"f1", "a"}, {"f13", Picture("z8.png")}})
+        con.Execute("create table image (f1 text, photo blob)")
+        ' GDI+ opens the fixed pictures' paths as written: files of those names in the current folder.
+        Picture("C:\Users\User\Desktop\picture.jpg", 5)
+        Picture("C:\Users\User\Desktop\picture3.jpg", 6)
+        Dim rpt = Template("pict", "table image"), here = Environment.CurrentDirectory
+        Dim stored = Function() Rows(con, "image").Select(Function(r) r("f1").ToString() & New Bitmap(New MemoryStream(CType(r("photo"), Byte()))).Width)
+        Environment.CurrentDirectory = work
+        Try
+            AssertHolds(Assert.Single(Printed(Sub() Call New ReportPrinter().prn_pict("clo_stk", rpt))), "table image server= database=clo_stk user=sa password=YOUR_PASSWORD", dialogLine)
+            Assert.Equal({"a4", "5", "6", "6"}, stored())
+            ' A [print] row whose picture is missing ends the loop; the rows before it stay.
+            con.Execute("insert into [print] (f1, f13) values ('b', 'absent.png')")
+            Assert.Throws(Of FileNotFoundException)(Sub() Call New ReportPrinter().prn_pict("clo_stk", rpt))
+            Assert.Equal({"a4"}, stored())
+        Finally
+            Environment.CurrentDirectory = here
+        End Try
+    End Sub
 
     Private Function MedicTemplate() As String
         Return Template("medic", "table print", "text text3", "text text4", "text text6", "text text8", "text text2",

@@ -136,14 +136,29 @@ Partial Module Module1
     End Sub
 
     ''' <summary>
-    ''' This machine's activation files for program prg on the activation server (xserver): a licence
-    ''' check. The activation server can't be had, and no file, name, key, setting or date stands in
-    ''' for its answer, so none is found and every check resting on it (chk_sec, get_sec, find_sec)
-    ''' refuses.
+    ''' This machine's activation files for program prg on the activation server: the .sec names in
+    ''' the listing of the folder xserver that hold one of this machine's MAC addresses (GetMACAll), a
+    ''' licence check. A server that can't be reached or refuses gives none.
     ''' </summary>
     Function sec_files(ByVal xserver As String, ByVal xuser As String, ByVal xpass As String, ByVal prg As Integer) As List(Of String)
-        write_log("sec --- " & xserver & ": no activation file")
-        Return New List(Of String)
+        Dim xfiles As New List(Of String)
+        Try
+            GetMACAll()
+            Dim xreq As FtpWebRequest = WebRequest.Create(xserver)
+            xreq.Credentials = New NetworkCredential(xuser, xpass)
+            xreq.Method = WebRequestMethods.Ftp.ListDirectory
+            Using xresp As WebResponse = xreq.GetResponse(), xrd As New StreamReader(xresp.GetResponseStream())
+                Dim xname As String = xrd.ReadLine()
+                Do While Len(xname) > 0
+                    If UCase(xname).EndsWith(".SEC") AndAlso mac_arr.Any(Function(m) m <> "" AndAlso InStr(xname, m) > 0) Then xfiles.Add(xname)
+                    xname = xrd.ReadLine()
+                Loop
+            End Using
+        Catch ex As Exception
+            write_log("sec --- " & xserver & ": " & ex.Message)
+        End Try
+        write_log("sec --- " & xserver & ": " & xfiles.Count & " activation file(s)")
+        Return xfiles
     End Function
 
     ''' <summary>Whether the activation server holds this machine's activation file (sec_files).</summary>

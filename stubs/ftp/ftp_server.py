@@ -5,6 +5,12 @@ A real FTP server: Debian's pyftpdlib, on loopback. Every account that the parts
 part's settings) names is listed in accounts.txt beside this file as "user<TAB>password"; one
 user may have several passwords. Each user's home is ROOT/<user>, made at its first login, with
 full rights. Usage: ftp_server.py ROOT PORT [PORT ...]
+
+It also plays the activation (licence) server, which can't be had here and always refuses: the
+activation accounts (ACTIVATION_ACCOUNTS) log on, rename and delete, but listing their folder and
+reading a file from it are refused (550); so are listing and reading the activation folder
+("activation", Dalritia's actV_folder) of any other account. This holds whatever files lie there,
+also files put there by hand.
 """
 import os
 import sys
@@ -14,6 +20,23 @@ from pyftpdlib.authorizers import AuthenticationFailed, DummyAuthorizer
 from pyftpdlib.handlers import FTPHandler
 from pyftpdlib.ioloop import IOLoop
 from pyftpdlib.servers import ThreadedFTPServer
+
+
+ACTIVATION_ACCOUNTS = ("activation.user@updates.example", "activation@files.example")
+ACTIVATION_FOLDER = "activation"
+
+
+class ActivationRefusingHandler(FTPHandler):
+    """Refuses listing and reading the activation server's folders (550); everything else as pyftpdlib does."""
+
+    def process_command(self, cmd, *args, **kwargs):
+        if cmd in ("LIST", "NLST", "MLSD", "MLST", "STAT", "RETR") and args and args[0]:
+            inside = os.path.relpath(os.path.realpath(args[0]), os.path.realpath(self.fs.root)).split(os.sep)
+            if self.username in ACTIVATION_ACCOUNTS or inside[0] == ACTIVATION_FOLDER:
+                self.respond("550 Activation refused.")
+                self.log("%s %s 550 activation refused" % (cmd, args[0]))
+                return
+        FTPHandler.process_command(self, cmd, *args, **kwargs)
 
 
 class PairAuthorizer(DummyAuthorizer):
@@ -48,7 +71,7 @@ def main():
     root = os.path.abspath(sys.argv[1])
     ports = [int(p) for p in sys.argv[2:]] or [21]
     accounts = os.path.join(os.path.dirname(os.path.abspath(__file__)), "accounts.txt")
-    handler = FTPHandler
+    handler = ActivationRefusingHandler
     handler.authorizer = PairAuthorizer(accounts, root)
     handler.permit_foreign_addresses = True
     servers = [ThreadedFTPServer(("127.0.0.1", port), handler, ioloop=IOLoop()) for port in ports]

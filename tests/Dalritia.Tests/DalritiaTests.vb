@@ -67,6 +67,13 @@ Public Class DalritiaTests
         Return file
     End Function
 
+    ''' <summary>This machine's activation files, put by hand into the activation folder of user on the stand-in.</summary>
+    Private Sub PlantActivationFiles(user As String)
+        For Each nic In Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces()
+            PutFile(user, "activation", nic.GetPhysicalAddress().ToString() & "-47.sec")
+        Next
+    End Sub
+
     <Fact>
     Public Sub ChkUpdateTellsOfANewerUpdate()
         Dim work = NewProgram(47)

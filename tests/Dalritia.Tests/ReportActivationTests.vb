@@ -147,13 +147,10 @@ Partial Public Class DalritiaTests
     <Fact>
     Public Sub DoActivat2ShowsTheTermsThenTheLicenceCheckRefusesWhateverTheServerHolds()
         Dim work = NewProgram(47)
-        SetSetting(work, "actV_folder", Stamp)
-        ' Files that look like activation files do not pass the check.
+        ' This machine's activation files, put by hand on the activation server, do not pass the check.
         For Each user In {"tmk@updates.example", "tmk@files.example"}
-            For Each nic In Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces()
-                PutFile(user, Stamp, nic.GetPhysicalAddress().ToString() & "-47.sec")
-            Next
-            PutFile(user, Stamp, "autoactiv002.ttt")
+            PlantActivationFiles(user)
+            PutFile(user, "activation", "autoactiv002.ttt")
         Next
         Dim program = Start(work, "do_activat2")
         Window("شروط الترخيص")

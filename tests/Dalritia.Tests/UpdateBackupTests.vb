@@ -41,6 +41,7 @@ Partial Public Class DalritiaTests
         Dim program = Path.Combine(NewWorkFolder(), "solrilio.exe")
         File.Copy(Path.Combine(BuildFolder("record"), "record.exe"), program)
         Dim archive = Path.Combine(FtpHome("updates@files.example"), "mater2026-01-02-03-04.rar")
+        PlantActivationFiles("tmk@updates.example")
         Process.Start("mono", Path.Combine(BuildFolder("ProgramFiles"), "winrar", "rar.exe") & " a -ep " & archive & " " & program).WaitForExit()
         Try
             RunLaid(work, "new_update")

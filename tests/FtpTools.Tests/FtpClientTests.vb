@@ -213,6 +213,8 @@ Public Class FtpClientTests
         Dim folder As String = NewWorkFolder() & "/"
         File.WriteAllBytes(folder & "bian3.FIL", BitConverter.GetBytes(0S)) ' an installed program's number
         Assert.False(Client.chk_act(folder))
-        Assert.Equal("", Client.get_tmp_act(Client.GetMAC() & "=01"))
+        ' The activation server refuses even a name that lies in its folder.
+        ServerFile(ActUser, Client.GetMAC() & "=01")
+        Assert.True(String.IsNullOrEmpty(Client.get_tmp_act(Client.GetMAC() & "=01")))
     End Sub
 End Class

@@ -126,7 +126,10 @@ Public Class UpdateClientTests
 
     <Fact>
     Public Sub ActivationCheckRefuses()
-        Assert.Equal("", client.get_tmp_act(client.GetMACup() & "=[Not Present]=BFEBFBFF00020655=01"))
+        ' The activation server refuses even a name that lies in its folder.
+        Dim name As String = client.GetMACup() & "=[Not Present]=BFEBFBFF00020655=01"
+        PutFile("activation.user@updates.example", name)
+        Assert.True(String.IsNullOrEmpty(client.get_tmp_act(name)))
         Dim passed As Boolean
         Try
             passed = client.chk_act(work)

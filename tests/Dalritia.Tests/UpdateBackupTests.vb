@@ -1,22 +1,28 @@
 ''' <summary>
-''' Dalritia's update, cloud backup and clean-up (D1, D7, D9), run as the other jobs are, with the
-''' stand-ins laid where the code looks for them: rar.exe under ProgramFiles, net on PATH,
-''' installutil.exe under its Windows path in the current folder, the SQL Server's catalog in the
-''' ADODB stand-in's folder beside the program.
+''' Dalritia's update, cloud backup, sales upload and clean-up (D1, D7, D8, D9), run as the other
+''' jobs are, with the stand-ins laid where the code looks for them: rar.exe under ProgramFiles, net
+''' on PATH, installutil.exe under its Windows path in the current folder, the SQL Server's catalog in
+''' the ADODB stand-in's folder beside the program.
 ''' </summary>
 Partial Public Class DalritiaTests
-    ''' <summary>The catalog SalesDB of the server 127.0.0.1\INST (datacon's), with a basic table.</summary>
-    Private Function MakeCatalog(work As String) As String
+    ''' <summary>The catalog SalesDB of the server 127.0.0.1\INST (datacon's), with a basic table and more statements run.</summary>
+    Private Function MakeCatalog(work As String, ParamArray more() As String) As String
         Dim folder = Path.Combine(work, "sqlserver", "127.0.0.1_inst")
         Directory.CreateDirectory(folder)
         Dim db = Path.Combine(folder, "SalesDB.db")
         File.Create(db).Close()
-        Dim connection As Object = Activator.CreateInstance(Reflection.Assembly.LoadFrom(Path.Combine(work, "ADODB.dll")).GetType("ADODB.Connection"))
+        Dim connection = Ado(work, "Connection")
         connection.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & db)
-        connection.Execute("create table basic (aname text)")
-        connection.Execute("insert into basic values ('Shop')")
+        For Each statement In {"create table basic (aname text)", "insert into basic values ('Shop')"}.Concat(more)
+            connection.Execute(statement)
+        Next
         connection.Close()
         Return db
+    End Function
+
+    ''' <summary>A new object (Connection, Recordset) of the ADODB stand-in beside the program.</summary>
+    Private Function Ado(work As String, type As String) As Object
+        Return Activator.CreateInstance(Reflection.Assembly.LoadFrom(Path.Combine(work, "ADODB.dll")).GetType("ADODB." & type))
     End Function
 
     ''' <summary>Runs a job with rar.exe under ProgramFiles, net on PATH and installutil.exe in the work folder.</summary>
@@ -122,6 +128,26 @@ Partial Public Class DalritiaTests
         RunLaid(work, "back_cluod")
         Assert.Equal("لم يتم تحديد مكان النسخ", Status(work, "result.dat"))
         Assert.Equal("لم يتم تحديد مكان النسخ", Status(work, "back_clud.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub SaleTableUploadsTheSalesRowsOnceAfterEachRun()
+        Dim work = NewProgram(26)
+        MakeCatalog(work, "create table sale_rec (val1 text, date_ datetime)", "insert into sale_rec values ('tea', '2026-01-02'), ('rice', '2026-01-03')")
+        Dim customer = New Random().Next(10000, 99999).ToString()
+        SetSetting(work, "fcust", customer)
+        SetSetting(work, "pub_ip_service", "http://127.0.0.1:8081/")
+        ' The first run makes sal_.mdb and shows its DROP's error; the second drops the first's table.
+        For i = 1 To 2
+            Finish(Start(work, "sale_table"))
+            Dim archive = Path.Combine(FtpHome("cloud@backup.example"), "SalesDB-" & customer & "-127-0-0-1.rar"), folder = NewWorkFolder()
+            Process.Start("mono", Path.Combine(BuildFolder("ProgramFiles"), "winrar", "rar.exe") & " x " & archive & " " & folder).WaitForExit()
+            File.Delete(archive)
+            Dim mdb = Ado(work, "Connection"), rows = Ado(work, "Recordset")
+            mdb.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Path.Combine(folder, "SalesDB-" & customer & "-127-0-0-1.mdb"))
+            rows.Open("select group_concat(ID || val1) from sales_tbl", mdb)
+            Assert.Equal("1tea,2rice", rows.Fields(0).Value)
+        Next
     End Sub
 
     <Fact>

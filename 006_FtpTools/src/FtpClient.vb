@@ -274,7 +274,7 @@ L1:
                         xmont = Mid(Trim(yxx), zz + 6, 2)
                         xmin = Mid(Trim(yxx), zz + 15, 2)
                         xdate = DateSerial(xyear, xmont, xday)
-                        xtime = TimeSerial(xhour, xmin, xmin)
+                        xtime = TimeSerial(xhour, xmin, 0)
                         xdatetime = xdate & " " & xtime
                         If xdatetime > my_min Then
 
@@ -624,7 +624,7 @@ L0:
                         xmont = Mid(Trim(yxx), zz + 6, 2)
                         xmin = Mid(Trim(yxx), zz + 15, 2)
                         xdate = DateSerial(xyear, xmont, xday)
-                        xtime = TimeSerial(xhour, xmin, xmin)
+                        xtime = TimeSerial(xhour, xmin, 0)
                         xdatetime = xdate & " " & xtime
                         If xdatetime > my_min Then
 

@@ -110,6 +110,9 @@ Public Class FtpClientTests
         Assert.Equal("XXX" & T & "2024-05-17-10-30.rar", Client.get_update(T, folder, 1))
         WriteUpdateDate(folder, 2, #5/1/2024#)
         Assert.Equal(T & "2024-05-17-10-30.rar", Client.get_update(T, folder, 2))
+        ' The installed update itself (the time its name gives) is not older.
+        WriteUpdateDate(folder, 3, #5/17/2024 10:30:00 AM#)
+        Assert.Equal("XXX" & T & "2024-05-17-10-30.rar", Client.get_update(T, folder, 3))
 
         ' get_updateL reads the backup server's Updates folder at the UpdatesServer setting.
         FtpHome("backup@backup.example", "Updates")

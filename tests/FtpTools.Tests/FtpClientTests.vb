@@ -200,6 +200,16 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
+    Public Sub T7_the_adapter_switch_is_recorded_and_a_missing_adapter_is_none()
+        Dim record As String = Path.Combine(NewWorkFolder(), "adapters.txt")
+        Environment.SetEnvironmentVariable("MANAGEMENT_RECORD", record)
+        Client.network_ad_enab(0, False)
+        Client.network_ad_enab(0, True)
+        Client.network_ad_enab(99, True)
+        Assert.Equal({"DeviceID=0 disable", "DeviceID=0 enable"}, File.ReadAllLines(record))
+    End Sub
+
+    <Fact>
     Public Sub T8_the_mail_reaches_the_server_with_its_attachment()
         Dim spool As String = Environment.GetEnvironmentVariable("SMTP_SPOOL")
         Dim attachment As String = LocalFile(T & ".log", "attached text")

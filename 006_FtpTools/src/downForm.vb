@@ -5,6 +5,8 @@ Public Class downForm
     ' Downloads pnew_name from PFtpLink into the file pCompleteLocalPath while the label counts what came.
     Private Sub downForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         xresult = False
+        Me.Refresh()
+        ProgressBar1.Refresh()
         Try
             Dim request As WebRequest = WebRequest.Create(PFtpLink & pnew_name)
             request.Credentials = New NetworkCredential(pUName, pPWD)
@@ -15,7 +17,7 @@ Public Class downForm
                 Do While bytesRead > 0
                     targetStream.Write(buffer, 0, bytesRead)
                     Label1.Text = pnew_name & "  " & (targetStream.Position \ 1024) & " KB"
-                    Application.DoEvents()
+                    Label1.Update()
                     bytesRead = sourceStream.Read(buffer, 0, buffer.Length)
                 Loop
             End Using

@@ -6,6 +6,8 @@ Public Class fast_up
     Private Sub fast_up_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         xresult = False
         Label1.Text = UploadName()
+        Me.Refresh()
+        Label1.Refresh()
         Try
             SendFile(PFtpLink & UploadName(), pUName, pPWD, pCompleteLocalPath, ProgressBar1)
             xresult = True
@@ -30,7 +32,7 @@ Public Class fast_up
             Do While bytesRead > 0
                 requestStream.Write(buffer, 0, bytesRead)
                 bar.Value = CInt(sourceStream.Position * 100 \ sourceStream.Length)
-                Application.DoEvents()
+                bar.Update()
                 bytesRead = sourceStream.Read(buffer, 0, buffer.Length)
             Loop
         End Using

@@ -9,7 +9,7 @@ Public Class uploade_f
     Private Sub uploade_f_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Label1.Text = xstr_l
         Label2.Text = pnew_name
-        Application.DoEvents()
+        Me.Refresh()
         xdown_d = False
         Try
             FtpTools.fast_up.SendFile(PFtpLink & "/" & pnew_name, pUName, pPWD, pCompleteLocalPath, ProgressBar1)

@@ -65,11 +65,16 @@ Partial Public Class DalritiaTests
         Next
     End Sub
 
-    ''' <summary>The names of the files in an uploaded report (with the logs'), taken out by the archive stand-in.</summary>
-    Private Function Entries(archive As String) As HashSet(Of String)
+    ''' <summary>A new folder holding the files of an uploaded archive, taken out by the archive stand-in.</summary>
+    Private Function Extracted(archive As String) As String
         Dim folder = NewWorkFolder()
         Process.Start("mono", Path.Combine(BuildFolder("ProgramFiles"), "winrar", "rar.exe") & " x """ & archive & """ " & folder).WaitForExit()
-        Return New HashSet(Of String)(Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)))
+        Return folder
+    End Function
+
+    ''' <summary>The names of the files in an uploaded report (with the logs').</summary>
+    Private Function Entries(archive As String) As HashSet(Of String)
+        Return New HashSet(Of String)(Directory.GetFiles(Extracted(archive)).Select(Function(f) Path.GetFileName(f)))
     End Function
 
     <Fact>

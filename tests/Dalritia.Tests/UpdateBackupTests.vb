@@ -140,8 +140,7 @@ Partial Public Class DalritiaTests
         ' The first run makes sal_.mdb and shows its DROP's error; the second drops the first's table.
         For i = 1 To 2
             Finish(Start(work, "sale_table"))
-            Dim archive = Path.Combine(FtpHome("cloud@backup.example"), "SalesDB-" & customer & "-127-0-0-1.rar"), folder = NewWorkFolder()
-            Process.Start("mono", Path.Combine(BuildFolder("ProgramFiles"), "winrar", "rar.exe") & " x " & archive & " " & folder).WaitForExit()
+            Dim archive = Path.Combine(FtpHome("cloud@backup.example"), "SalesDB-" & customer & "-127-0-0-1.rar"), folder = Extracted(archive)
             File.Delete(archive)
             Dim mdb = Ado(work, "Connection"), rows = Ado(work, "Recordset")
             mdb.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Path.Combine(folder, "SalesDB-" & customer & "-127-0-0-1.mdb"))

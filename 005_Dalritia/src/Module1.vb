@@ -68,7 +68,7 @@ Partial Module Module1
         xml_file = "Solrilio_sec.rar"
         For Each pr2 In System.Diagnostics.Process.GetProcesses
 
-            If pr2.ProcessName = "autoactiv.exe" Then pr2.Kill() Else If pr2.ProcessName = "Solrilio.exe" Then pr2.Kill()
+            If pr2.ProcessName = "autoactiv" Then pr2.Kill() Else If pr2.ProcessName = "Solrilio" Then pr2.Kill()
 
         Next
         Dim itemp As Integer
@@ -267,7 +267,7 @@ Partial Module Module1
                     MsgBox("مساحه الهارد لا تكفي برجاء اختيار مكان اخر")
                     GoTo 100
                 Else
-                    xpath_s = selectedFolder
+                    xpath_s = IIf(Microsoft.VisualBasic.Right(selectedFolder, 1) <> "\", selectedFolder & "\", selectedFolder)
                 End If
 
             Else
@@ -282,7 +282,7 @@ Partial Module Module1
         Upd_Port = Upd_T_Port
         attr = Dir(xpath_s & xupdfil, FileAttribute.Normal)
         If attr = "" Then
-            xres1 = actv_info.down_upd(xupdfil, xpath_s)
+            xres1 = actv_info.down_updl(xupdfil, xpath_s, Upd_Server, Upd_User, Upd_Pass)
             If xres1 = False Then
                 Dim xupd1 As String
                 xupd1 = actv_info.get_updateL(xfil_u, xpath_s, xid + 1)
@@ -290,7 +290,7 @@ Partial Module Module1
                     Dim iresponse As Short
                     iresponse = MsgBox("لا يوجد اصدارات احدث ، هل تريد اعادة التنزيل؟", MsgBoxStyle.Critical + MsgBoxStyle.YesNo, "Solrilio Utility")
                     If iresponse = vbYes Then
-                        xupdfil = Mid(xupdfil, 4, Len(xupdfil) - 3)
+                        If xupd1 <> "" Then xupdfil = Mid(xupd1, 4, Len(xupd1) - 3)
 
                     Else
                         itemp2 = FreeFile()
@@ -304,6 +304,8 @@ Partial Module Module1
                         Exit Sub
 
                     End If
+                Else
+                    xupdfil = xupd1
                 End If
                 write_log(xpath_s)
                 write_log(xupdfil)
@@ -333,7 +335,7 @@ Partial Module Module1
                 System.Threading.Thread.Sleep(10000)
                 On Error Resume Next
                 Kill("D:\stk\first_service.exe")
-                On Error GoTo 0
+                On Error GoTo L4
 
                 Dim upd_year, upd_month, upd_day, upd_hour, upd_min, upd_sec As Integer
                 Dim upd_date As Date
@@ -427,6 +429,15 @@ Partial Module Module1
                 FileCopy(xpath_s & "solrilio.exe", selectedFolder & "\" & xupdfil1)
 102:
             End If
+        Else
+            itemp2 = FreeFile()
+            updT2.xpath = "فشل تنزيل ملف التحديث"
+            FileOpen(itemp2, xpath & "\active.dat", OpenMode.Random,
+                     OpenAccess.Default, OpenShare.Shared, Len(updT2))
+            FilePut(itemp2, updT2, 1)
+            FileClose(itemp2)
+            write_log("فشل تنزيل ملف التحديث")
+            Exit Sub
         End If
 
         do_activat2(1)

@@ -34,7 +34,7 @@ Partial Module Module1
         Dim temp_path As String
 
 
-        temp_path = IIf(My.Application.Info.DirectoryPath <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath))
+        temp_path = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath))
 
 
         ffs = FreeFile()
@@ -50,7 +50,7 @@ Partial Module Module1
         Kill(temp_path & xf)
         Kill(temp_path & xfilename2)
 
-        On Error GoTo 0
+        On Error GoTo xxxx1
 
         Dim xcxx As New tmkfun.Class1()
         xerror = get_file(Ymsg_Server, Ymsg_User, Ymsg_Pass, "", "", xf)
@@ -159,7 +159,7 @@ xxxx1:
         On Error Resume Next
         Kill(xpath & "activ.dat")
 
-        On Error GoTo 0
+        On Error GoTo xxxx1
         Dim xfind As String
 
         xfind = "Solrilio_sec.rar"
@@ -316,7 +316,7 @@ xxxx1:
         FileClose(ffyy)
         On Error Resume Next
         Kill(xpath & "down_u.dat")
-        On Error GoTo 0
+        On Error GoTo xxxx1
         write_log("down Updata 2 ")
 
         ffyy = FreeFile()
@@ -392,6 +392,12 @@ xxxx1:
             xad3 = 1
 
             xfile = get_update(xprg, xpass, xnum_pro + 1, Upd_User, Upd_Pass)
+            If xfile = "" Or Microsoft.VisualBasic.Left(xfile, 3) = "XXX" Then
+                Upd_Server = tmk_server & "/" & Upd_folder
+                Upd_User = tmk_user
+                Upd_Pass = tmk_pass
+                xfile = get_update(xprg, xpass, xnum_pro + 1, Upd_User, Upd_Pass)
+            End If
         End If
 
         If xfile = "" Or Microsoft.VisualBasic.Left(xfile, 3) = "XXX" Then
@@ -412,7 +418,7 @@ xxxx1:
                 Dim xres22 As Boolean
 
 
-                xres22 = xcxx.down_upd(xfile, xpass)
+                xres22 = xcxx.down_updl(xfile, xpass, Upd_Server, Upd_User, Upd_Pass)
 
                 xres.xpath = "تم البحث عن التحديثات"
                 ffyy = FreeFile()

@@ -83,7 +83,7 @@ Partial Module Module1
 
 out_:
         write_log("Chk updata End ")
-        End
+        Exit Function
 err_:
         write_log(Err.Description)
     End Function

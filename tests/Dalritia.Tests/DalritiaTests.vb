@@ -120,6 +120,17 @@ Public Class DalritiaTests
     End Sub
 
     <Fact>
+    Public Sub DwnUpdateDownloadsFromTheTmkServerWhenTheUpdateServerHasNone()
+        Dim work = NewProgram(47)
+        SetSetting(work, "Upd_Server", "ftp://files.example/" & Stamp)
+        SetSetting(work, "Upd_folder", Stamp)
+        FtpHome("updates@files.example", Stamp)
+        PutFile("tmk@updates.example", Stamp, "Tclinic2026-01-06-10-30.rar", "tmk")
+        Run(work, "dwn_update")
+        Assert.Equal("tmk", File.ReadAllText(Path.Combine(work, "backup", "Update", "Tclinic2026-01-06-10-30.rar")))
+    End Sub
+
+    <Fact>
     Public Sub DwnUpdateDownloadsTheNewestUpdate()
         Dim work = NewProgram(42)
         Dim older = PutFile("updates@files.example", "", "clincx2025-03-04-05-06.rar", "old")

@@ -530,8 +530,7 @@ jj:
         Kill(strPath & "\" & "*.dat")
         Kill(strPath & "\" & "*.rar")
 
-        ' From here on, errors are no longer routed to jj; they propagate to the caller.
-        On Error GoTo 0
+        On Error GoTo jj
 
         ''''Capture screen
 
@@ -551,6 +550,7 @@ jj:
         'Save to disk
         ' GDI+ opens the path itself, which MONO_IOMAP doesn't map: / for \ (Windows takes both).
         bmp.Save(Replace(ff_file, "\", "/"), ImageFormat.Png)
+        g.Dispose() : bmp.Dispose()
 
         Dim port1 As Integer
         port1 = FreeFile()
@@ -619,7 +619,7 @@ jj:
 
         FileOpen(port1, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(datafile))
         FileGet(port1, datafile, 1)
-
+        FileClose(port1)
 
         Dim xprg_name As String, Vsum As String
 
@@ -632,9 +632,9 @@ jj:
         ' Example: program ABC, customer 12, program 3 at 3:05 PM gives Tmk-ABC-12-3-yy-MM-dd-3-05
         ' PM-=xerr_add_xsugg.rar. cpuTemp is never assigned, so its segment is empty. The local
         ' and uploaded copy carries an extra "xxx-" prefix, which the server rename removes.
-        nfile = "Tmk-" & xprg_name & "-" & Trim(Str(fcust)) & "-" & Trim(Str(fprg)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm tt") & "-" & Trim(cpuTemp) & "=" & xerr_add & "_" & xsugg & ".rar"
+        nfile = Mid(Vsum, 5)
 
-        ff_file = strPath & "\" & "xxx-Tmk-" & xprg_name & "-" & Trim(Str(fcust)) & "-" & Trim(Str(fprg)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm tt") & "-" & Trim(cpuTemp) & "=" & xerr_add & "_" & xsugg & ".rar"
+        ff_file = strPath & "\" & Vsum
 
         sbuffer = New Text.StringBuilder(256)
 
@@ -741,11 +741,14 @@ jj:
 
         write_log("End send Us")
         Exit Sub
-' Only setup errors before the screen capture reach here. The error text is logged but not written
-' to result.dat or send_us.dat.
+' The error text is logged and written to send_us.dat, in place of the report's outcome.
 jj:
         result_txt.xpath = Err.Description
         write_log("send err --- " & result_txt.xpath)
+        port1 = FreeFile()
+        FileOpen(port1, My.Application.Info.DirectoryPath & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
+        FilePut(port1, result_txt, 1)
+        FileClose(port1)
 
     End Sub
 

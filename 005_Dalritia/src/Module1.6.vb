@@ -145,7 +145,7 @@ Partial Module Module1
         On Error Resume Next
         Kill(tmp_dir & "\*.dat")
         Kill(tmp_dir & "\*.rar")
-        On Error GoTo 0
+        On Error GoTo errLabel
 
         bm = New Bitmap(My.Computer.Screen.Bounds.Width, _
                         My.Computer.Screen.Bounds.Height)
@@ -160,6 +160,7 @@ Partial Module Module1
 
         ' GDI+ opens the path itself, which MONO_IOMAP doesn't map: / for \ (Windows takes both).
         bm.Save(Replace(tmp_dir & "\err_pict.png", "\", "/"), System.Drawing.Imaging.ImageFormat.Png)
+        G.Dispose() : bm.Dispose()
         ff = FreeFile()
         ' bian3.FIL holds a single Short record, so the record length is 2 bytes. The value plus
         ' one selects the settings file, e.g. 0 gives datacon1.stk. Trim removes the leading space
@@ -279,8 +280,8 @@ Partial Module Module1
         ' rarf is the name used for the upload. zar_err is the same name without "xxx-", and the
         ' file is renamed to it on the server only after the upload.
         rarf = "xxx-Tmk-" & prg_name & "-" & Trim(Str(fcust)) & "-" & Trim(Str(fprg)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm tt") & "-" & Trim(just_name) & "=" & xerr_add & "_" & xsugg & ".rar"
-        zar_err = "Tmk-" & prg_name & "-" & Trim(Str(fcust)) & "-" & Trim(Str(fprg)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm tt") & "-" & Trim(just_name) & "=" & xerr_add & "_" & xsugg & ".rar"
-        X_NAME = tmp_dir & "\xxx-Tmk-" & prg_name & "-" & Trim(Str(fcust)) & "-" & Trim(Str(fprg)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm tt") & "-" & Trim(just_name) & "=" & xerr_add & "_" & xsugg & ".rar"
+        zar_err = Mid(rarf, 5)
+        X_NAME = tmp_dir & "\" & rarf
         write_log("3")
         If xAtt_data = 1 Then
             write_log("----   3")
@@ -528,10 +529,14 @@ Partial Module Module1
         write_log("End send Us")
         Exit Sub
 
-' The error text is only logged. result.dat is not updated on this path.
+' The error text is logged and written to send_us.dat, in place of the report's outcome.
 errLabel:
         result_txt.xpath = Err.Description
         write_log("send err --- " & result_txt.xpath)
+        ff = FreeFile()
+        FileOpen(ff, My.Application.Info.DirectoryPath & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
+        FilePut(ff, result_txt, 1)
+        FileClose(ff)
 
     End Sub
 

@@ -124,6 +124,17 @@ Partial Public Class DalritiaTests
     End Sub
 
     <Fact>
+    Public Sub SendErrLogsAnErrorAfterTheDialogAndEnds()
+        Dim work = NewProgram(47)
+        ' No catalog was made: the server makes an empty one, where "select * from basic" fails.
+        Dim program = Start(work, "send_err")
+        AnswerReport("Login fails", "", "إرسال")
+        Finish(program)
+        Assert.Equal(0, program.ExitCode)
+        Assert.Contains("send err --- ", File.ReadAllText(Directory.GetFiles(Path.Combine(work, "logs")).Single()))
+    End Sub
+
+    <Fact>
     Public Sub SendErrNNUploadsTheShortReport()
         Dim work = NewProgram(47)
         SetSetting(work, "tmk_serverT", "ftp://files.example/" & Stamp)

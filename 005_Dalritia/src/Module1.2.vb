@@ -190,10 +190,10 @@ Partial Module Module1
         If InStr(1, vers, "Enterprise Edition") <> 0 Then
 
             write_log("Cloud  clud  === 55  " & vers)
-            xcb.Execute("BACKUP Database [" & Replace(Trim(srvr), "]", "]]") & "] to DISK = '" & Replace(xtxt, "'", "''") & "' with COMPRESSION ")
+            xcb.Execute("BACKUP Database [" & Replace(Trim(srvr), "]", "]]") & "] to DISK = '" & Replace(xtxt, "'", "''") & "' with INIT, COMPRESSION ")
         Else
             write_log("Cloud  clud  === 66  " & vers)
-            xcb.Execute("BACKUP Database [" & Replace(Trim(srvr), "]", "]]") & "] to DISK = '" & Replace(xtxt, "'", "''") & "' ")
+            xcb.Execute("BACKUP Database [" & Replace(Trim(srvr), "]", "]]") & "] to DISK = '" & Replace(xtxt, "'", "''") & "' with INIT ")
         End If
         On Error GoTo 0
 

@@ -352,12 +352,11 @@ Err1:
                 End If
             End If
         Next
-        ' A missing update or Daily Backup folder throws here, which is not caught, and the later
-        ' steps are skipped.
+        ' A missing update or Daily Backup folder has nothing to prune.
         src = dest_file & "\" & "Update"
         FsO = New DirectoryInfo(src)
         ' Only .rar files are pruned in update.
-        FsOFiles = FsO.GetFiles("*.rar")
+        FsOFiles = If(FsO.Exists, FsO.GetFiles("*.rar"), {})
 
         For Each FsOFile In FsOFiles
             Dim xdd As Date = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
@@ -368,7 +367,7 @@ Err1:
         src = dest_file & "\" & "Daily Backup"
         FsO = New DirectoryInfo(src)
         ' Only .dat files are pruned in Daily Backup.
-        FsOFiles = FsO.GetFiles("*.dat")
+        FsOFiles = If(FsO.Exists, FsO.GetFiles("*.dat"), {})
 
         For Each FsOFile In FsOFiles
             Dim xdd As Date

@@ -49,11 +49,16 @@ Partial Public Class DalritiaTests
         Dim archive = Path.Combine(FtpHome("updates@files.example"), "mater2026-01-02-03-04.rar")
         PlantActivationFiles("tmk@updates.example")
         Process.Start("mono", Path.Combine(BuildFolder("ProgramFiles"), "winrar", "rar.exe") & " a -ep " & archive & " " & program).WaitForExit()
+        ' The installed program, running, is ended before the update.
+        Dim installed = Path.Combine(NewWorkFolder(), "Solrilio")
+        Process.Start("cp", "/bin/sleep " & installed).WaitForExit()
+        Dim running = Process.Start(New ProcessStartInfo(installed, "300") With {.UseShellExecute = False})
         Try
             RunLaid(work, "new_update")
         Finally
             File.Delete(archive)
         End Try
+        Assert.True(running.HasExited)
         If Year(DateAdd("d", 15, Today)) > Year(Today) Then
             ' Near the year's end the activation server is asked first: a licence check that refuses here.
             Assert.Equal("لا يمكن التحديث في الوقت الحالي", Status(work, "active.dat"))
@@ -164,5 +169,10 @@ Partial Public Class DalritiaTests
         Run(work, "clean_hd")
         Assert.Equal({"Daily Backup/new.dat", "Daily Backup/old.rar", "Update/new.rar", "Update/old.txt", "new.dat", "old-ما-قبل-التحديث.dat"},
                      names.Where(Function(n) File.Exists(Path.Combine(backup, n))).OrderBy(Function(n) n, StringComparer.Ordinal))
+        ' With no Update folder, Daily Backup is still pruned.
+        Directory.Delete(Path.Combine(backup, "Update"), True)
+        IO.File.SetLastWriteTime(Path.Combine(backup, "Daily Backup/new.dat"), Now.AddDays(-31))
+        Run(work, "clean_hd")
+        Assert.False(File.Exists(Path.Combine(backup, "Daily Backup/new.dat")))
     End Sub
 End Class

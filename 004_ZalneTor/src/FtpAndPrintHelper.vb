@@ -143,8 +143,8 @@ error_:
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential(yuser, ypass)
-        arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
         Try
+            arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
             Dim wFil As IO.FileStream
             wFil = IO.File.Create(down_p & my_s)
             wFil.Write(arrDown, 0, arrDown.Length)
@@ -184,8 +184,8 @@ error_:
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential(xuser_n, xpass)
-        arrDown = dloadrq.DownloadData(xserver & "/" & my_s)
         Try
+            arrDown = dloadrq.DownloadData(xserver & "/" & my_s)
             Dim wFil As IO.FileStream
             wFil = IO.File.Create(down_p & my_s)
             wFil.Write(arrDown, 0, arrDown.Length)
@@ -202,8 +202,8 @@ error_:
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential("update@updates.example", "<UPDATE_DOWNLOAD_PASSWORD>")
-        arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
         Try
+            arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
             Dim wFil As IO.FileStream
             wFil = IO.File.Create(down_p & my_s)
             wFil.Write(arrDown, 0, arrDown.Length)

@@ -139,6 +139,9 @@ Public Class ZalneTorTests
         Next
         Assert.False(helper.down_file("ftp://updates.example", "no-" & name, folder("file"), UpdUser, UpdPass))
         Assert.False(helper.down_updatep("no-" & name, folder("updatep")))
+        Assert.False(helper.down_sec("no-" & name, folder("sec"), UpdUser, UpdPass))
+        Assert.False(helper.down_updl("no-" & name, folder("updl"), "ftp://updates.example", UpdUser, UpdPass))
+        Assert.False(helper.down_upd("no-" & name, folder("upd")))
     End Sub
 
     <Fact>

@@ -38,6 +38,7 @@ Public Class FtpAndPrintHelper
         Dim ysr As String
         Dim repcd As Integer
         Dim ylen, yt_l As Integer
+        up_file = ""
         Dim reqFTP As FtpWebRequest
         reqFTP = CType(FtpWebRequest.Create("ftp://updates.example"), FtpWebRequest)
         reqFTP.Credentials = New NetworkCredential("update@updates.example", "<UPDATE_FTP_PASSWORD>")

@@ -118,6 +118,8 @@ Public Class ZalneTorTests
         Assert.Equal(newest, helper.get_update(prefix, work, 7))
         WriteUpdateDate(work, 7, #6/1/2031#)
         Assert.Equal("XXX" & newest, helper.get_update(prefix, work, 7))
+        ' A prefix that no file has brings no name from the call before.
+        Assert.Equal("XXX", helper.get_update("no" & prefix, work, 7))
         ' get_updateL reaches the LAN server through the UpdateLServer setting, read from the caller's .config.
         Assert.Equal("XXX" & newest, CallerSays("get_updateL", prefix, work, "7"))
         WriteUpdateDate(work, 7, #1/1/2031#)

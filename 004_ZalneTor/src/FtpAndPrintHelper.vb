@@ -352,7 +352,7 @@ error_:
         Dim myConnectionInfo As New ConnectionInfo
 
         With myConnectionInfo
-            .DatabaseName = Trim("welmezo_stk")
+            .DatabaseName = Trim(db_name)
             .UserID = "sa"
             .Password = passw
         End With

@@ -320,7 +320,7 @@ Public Class ReportPrinter
         repo11.Load(repo_file)
 
         xx = ci
-        xx.DatabaseName = Trim("clo_stk")
+        xx.DatabaseName = Trim(db_name)
         xx.UserID = "sa"
         xx.Password = "YOUR_PASSWORD"
         tbs = repo11.Database.Tables

@@ -187,7 +187,7 @@ Public Class ZalneTorTests
         Dim add = Sub(print As Action, lines As String()) cases.Add(Tuple.Create(print, lines))
         add(Sub() helper.print_bar1("stk", label, 100, "pw"), {logOn, dialog, "margins top=100 left=0 bottom=0 right=0"})
         add(Sub() helper.print_bar1W("stk", label, 100, "pw"), {logOn, dialog, "margins top=100 left=0 bottom=0 right=0"})
-        add(Sub() helper.print_bar2W("stk", label, 100, "pw"), {"table items server= database=welmezo_stk user=sa password=pw", dialog})
+        add(Sub() helper.print_bar2W("stk", label, 100, "pw"), {logOn, dialog})
         add(Sub() helper.print_bar3N("stk", label, 100, 50, "Serif", 9, "pw"), {logOn, dialog, "margins top=100 left=50 bottom=0 right=0", font("f11", "Regular"), "field f61"})
         add(Sub() helper.print_bar1N("stk", label, 100, 50, "Serif", 9, "pw"), {logOn, dialog, font("f11", "Regular"), font("f61", "Regular")})
         add(Sub() helper.print_bar1NW("stk", label, "Serif", 9, "pw"), {logOn, dialog, "margins top=0 left=0 bottom=0 right=0", font("f11", "Regular")})
@@ -328,7 +328,7 @@ Public Class ZalneTorTests
         Dim stored = Rows(con)
         Assert.True(IsPng(stored(0)("photo")))
         Assert.IsType(Of DBNull)(stored(1)("photo"))
-        AssertHolds(record, "table print server= database=clo_stk user=sa password=YOUR_PASSWORD", dialogLine, "text text13 b1", "text text14 b4", "text text15 b2",
+        AssertHolds(record, "table print server= database=jobs user=sa password=YOUR_PASSWORD", dialogLine, "text text13 b1", "text text14 b4", "text text15 b2",
                     "text text16 b3", "text text17 b5", "text text18 b6", "text text25 b15 ", "text text2 امر شغل رقم ( b8  )")
     End Sub
 

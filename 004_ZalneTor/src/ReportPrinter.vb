@@ -79,6 +79,8 @@ Public Class ReportPrinter
 
             ' A new command each pass keeps @photo from piling up across the three inserts.
             cmd = New SqlClient.SqlCommand(strq, con)
+            ' The fixed pictures belong to no [print] row: their f1 is NULL.
+            cmd.Parameters.AddWithValue("@f1", DBNull.Value)
             ' Pass 1 stores the first fixed picture; passes 2 and 3 both store the second.
             If a = 1 Then
 

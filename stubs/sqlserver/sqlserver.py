@@ -7,8 +7,9 @@ supported, so no TLS), LOGIN7 (user and password not checked), SQL batches and R
 (sp_executesql with NVARCHAR, IMAGE/VARBINARY and INT parameters). Each statement runs on the SQLite
 catalog file that stubs/ADODB opens for the login's Data Source and catalog,
 DATA/<data source, lower case, "\\" as "_">/<catalog>.db (found whatever its case, made when
-missing); the answer is DONE with the row count, or an ERROR token for an SQLite error. No result
-sets. Usage: sqlserver.py DATA (DATA: what ADODB_DATA names for the ADODB side)
+missing); the answer is DONE with the row count, or an ERROR token for an SQLite error (a parameter
+that the statement names and the call does not send is one, as SQL Server refuses an undeclared
+variable). No result sets. Usage: sqlserver.py DATA (DATA: what ADODB_DATA names for the ADODB side)
 """
 import glob
 import os
@@ -83,13 +84,6 @@ class Reader:
         return name, self.text(size // 2) if kind == 0xE7 else self.take(size)
 
 
-class Values(dict):
-    """A statement's parameters; one that it names and the call does not send is NULL, as SQLite takes it."""
-
-    def __missing__(self, key):
-        return None
-
-
 class Session(socketserver.BaseRequestHandler):
     def receive(self):
         """A client message: its packet type and the payloads of its packets up to the last."""
@@ -130,7 +124,7 @@ class Session(socketserver.BaseRequestHandler):
                     params = []
                     while r.at < len(payload):
                         params.append(r.parameter())
-                    sql, values = params[0][1], Values((k[1:], v) for k, v in params[2:])
+                    sql, values = params[0][1], dict((k[1:], v) for k, v in params[2:])
                 end = 0xFD if kind == 1 else 0xFE
                 try:
                     self.request.sendall(packet(done(end, 0x10, max(db.execute(sql, values).rowcount, 0))))

@@ -41,7 +41,7 @@ Public Class FtpAndPrintHelper
         up_file = ""
         Dim reqFTP As FtpWebRequest
         reqFTP = CType(FtpWebRequest.Create("ftp://updates.example"), FtpWebRequest)
-        reqFTP.Credentials = New NetworkCredential("update@updates.example", "<UPDATE_FTP_PASSWORD>")
+        reqFTP.Credentials = New NetworkCredential("update@updates.example", My.Settings.UpdatePassword)
         reqFTP.Method = WebRequestMethods.Ftp.ListDirectoryDetails
         Dim yres_dt As FtpWebResponse
         yres_dt = reqFTP.GetResponse()
@@ -202,7 +202,7 @@ error_:
         my_s = xsec_f
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
-        dloadrq.Credentials = New Net.NetworkCredential("update@updates.example", "<UPDATE_DOWNLOAD_PASSWORD>")
+        dloadrq.Credentials = New Net.NetworkCredential("update@updates.example", My.Settings.UpdateDownPassword)
         Try
             arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
             Dim wFil As IO.FileStream
@@ -696,7 +696,7 @@ error_:
         With myConnectionInfo
             .DatabaseName = Trim(db_name)
             .UserID = "sa"
-            .Password = "<SA_PASSWORD>"
+            .Password = My.Settings.SaPassword
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
@@ -769,7 +769,7 @@ error_:
         up_file = ""
         Dim reqFTP As FtpWebRequest
         reqFTP = CType(FtpWebRequest.Create("ftp://" & My.Settings.UpdateLServer & "/Updates"), FtpWebRequest)
-        reqFTP.Credentials = New NetworkCredential("backup@lan-server.example", "<BACKUP_FTP_PASSWORD>")
+        reqFTP.Credentials = New NetworkCredential("backup@lan-server.example", My.Settings.UpdateLPassword)
         reqFTP.Method = WebRequestMethods.Ftp.ListDirectoryDetails
         Dim yres_dt As FtpWebResponse
         yres_dt = reqFTP.GetResponse()

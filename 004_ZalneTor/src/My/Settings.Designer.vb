@@ -27,6 +27,46 @@ Namespace My
                 Return CType(Me("UpdateLServer"),String)
             End Get
         End Property
+
+        'The password get_update lists updates.example with.
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("<UPDATE_FTP_PASSWORD>")>  _
+        Public ReadOnly Property UpdatePassword() As String
+            Get
+                Return CType(Me("UpdatePassword"),String)
+            End Get
+        End Property
+
+        'The password down_upd downloads from updates.example with.
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("<UPDATE_DOWNLOAD_PASSWORD>")>  _
+        Public ReadOnly Property UpdateDownPassword() As String
+            Get
+                Return CType(Me("UpdateDownPassword"),String)
+            End Get
+        End Property
+
+        'The password get_updateL lists the LAN server with.
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("<BACKUP_FTP_PASSWORD>")>  _
+        Public ReadOnly Property UpdateLPassword() As String
+            Get
+                Return CType(Me("UpdateLPassword"),String)
+            End Get
+        End Property
+
+        'The sa password print_bar2 logs its report's tables on with.
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("<SA_PASSWORD>")>  _
+        Public ReadOnly Property SaPassword() As String
+            Get
+                Return CType(Me("SaPassword"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -62,7 +62,7 @@ Public Class ReportPrinter
             ' Saving in RawFormat keeps the file's own encoding, so a JPEG is stored as JPEG
             ' bytes.
             frm.PictureBox1.BackgroundImage.Save(fs1, frm.PictureBox1.BackgroundImage.RawFormat)
-            imgg = fs1.GetBuffer()
+            imgg = fs1.ToArray()
             prm = New SqlClient.SqlParameter("@photo", SqlDbType.Image)
             prm.Value = imgg
             cmd.Parameters.Add(prm)
@@ -91,7 +91,7 @@ Public Class ReportPrinter
 
             fs2 = New System.IO.MemoryStream()
             frm.PictureBox1.BackgroundImage.Save(fs2, frm.PictureBox1.BackgroundImage.RawFormat)
-            imgg1 = fs2.GetBuffer()
+            imgg1 = fs2.ToArray()
             prm1 = New SqlClient.SqlParameter("@photo", SqlDbType.Image)
             prm1.Value = imgg1
             cmd.Parameters.Add(prm1)
@@ -129,6 +129,8 @@ Public Class ReportPrinter
 
         End If
 
+        con.Close()
+        DatabaseConnection.Close()
 
     End Function
     ''' <summary>
@@ -182,7 +184,7 @@ Public Class ReportPrinter
                 frm.PictureBox1.BackgroundImage = Image.FromFile(path2)
                 fs1 = New System.IO.MemoryStream()
                 frm.PictureBox1.BackgroundImage.Save(fs1, frm.PictureBox1.BackgroundImage.RawFormat)
-                imgg = fs1.GetBuffer()
+                imgg = fs1.ToArray()
                 rec1.Fields("photo").Value = imgg
                 rec1.Fields("f10").Value = "medic ph"
             End If
@@ -242,6 +244,7 @@ Public Class ReportPrinter
 
         End If
 
+        DatabaseConnection.Close()
 
     End Function
     ''' <summary>
@@ -307,7 +310,7 @@ Public Class ReportPrinter
                     frm.PictureBox1.BackgroundImage = Image.FromFile(ii)
                     fs1 = New System.IO.MemoryStream()
                     frm.PictureBox1.BackgroundImage.Save(fs1, frm.PictureBox1.BackgroundImage.RawFormat)
-                    imgg = fs1.GetBuffer()
+                    imgg = fs1.ToArray()
                     rec.Fields("photo").Value = imgg
 
                 End If
@@ -370,6 +373,7 @@ Public Class ReportPrinter
 
         End If
 
+        DatabaseConnection.Close()
 
     End Function
     ''' <summary>

@@ -109,6 +109,7 @@ error_g:
         get_file = False
     End Function
     Public Function get_update(ByVal yt As String, ByVal path As String, ByVal prg As Integer) As String
+        up_file = ""
         On Error GoTo upError
         Dim arr() As String
         Dim xc, px, len_f As Integer
@@ -305,8 +306,8 @@ upError:
         If Not IsPlainFileName(xsec_f) Then
             Return False
         End If
-        fileData = wclient.DownloadData(xserver & "/" & xsec_f)
         Try
+            fileData = wclient.DownloadData(xserver & "/" & xsec_f)
             'create a new file and write the updated contents into the file   
             Dim s As FileStream = File.Create(down_p & xsec_f)
 
@@ -334,10 +335,10 @@ upError:
         If Not IsPlainFileName(xsec_f) Then
             Return False
         End If
-        fileData = wclient.DownloadData("ftp://updates.example/" & xsec_f)
 
 
         Try
+            fileData = wclient.DownloadData("ftp://updates.example/" & xsec_f)
             'create a new file and write the updated contents into the file   
             Dim s As FileStream = File.Create(down_p & xsec_f)
 

@@ -59,6 +59,8 @@ Public Class UpdateClientTests
         Assert.Equal(tag & "-2026-12-10-09-30.rar", client.get_update(tag & "-", work, 1))
         WriteTam(1, #12/10/2026 10:00#)
         Assert.Equal("XXX" & tag & "-2026-12-10-09-30.rar", client.get_update(tag & "-", work, 1))
+        ' A prefix that no file has brings no name from the call before.
+        Assert.Equal("XXX", client.get_update("no" & tag & "-", work, 1))
     End Sub
 
     <Fact>
@@ -81,6 +83,8 @@ Public Class UpdateClientTests
         Assert.True(client.down_upd(tag & "4.upd", work))
         Assert.True(client.down_updatep(tag & "5.upd", work))
         Assert.True(client.get_sec(tag, work, 1, User, Pass))
+        Assert.False(client.down_updl(tag & "0.upd", work, Server, User, Pass))
+        Assert.False(client.down_upd(tag & "0.upd", work))
         For Each name As String In {"1.upd", "2.upd", "3.upd", "4.upd", "5.upd", "6.sec"}
             Assert.Equal("data of " & tag & name, File.ReadAllText(work & tag & name))
         Next

@@ -38,9 +38,10 @@ Public Class FtpAndPrintHelper
         Dim ysr As String
         Dim repcd As Integer
         Dim ylen, yt_l As Integer
+        up_file = ""
         Dim reqFTP As FtpWebRequest
         reqFTP = CType(FtpWebRequest.Create("ftp://updates.example"), FtpWebRequest)
-        reqFTP.Credentials = New NetworkCredential("update@updates.example", "<UPDATE_FTP_PASSWORD>")
+        reqFTP.Credentials = New NetworkCredential("update@updates.example", My.Settings.UpdatePassword)
         reqFTP.Method = WebRequestMethods.Ftp.ListDirectoryDetails
         Dim yres_dt As FtpWebResponse
         yres_dt = reqFTP.GetResponse()
@@ -143,8 +144,8 @@ error_:
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential(yuser, ypass)
-        arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
         Try
+            arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
             Dim wFil As IO.FileStream
             wFil = IO.File.Create(down_p & my_s)
             wFil.Write(arrDown, 0, arrDown.Length)
@@ -184,8 +185,8 @@ error_:
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential(xuser_n, xpass)
-        arrDown = dloadrq.DownloadData(xserver & "/" & my_s)
         Try
+            arrDown = dloadrq.DownloadData(xserver & "/" & my_s)
             Dim wFil As IO.FileStream
             wFil = IO.File.Create(down_p & my_s)
             wFil.Write(arrDown, 0, arrDown.Length)
@@ -201,9 +202,9 @@ error_:
         my_s = xsec_f
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
-        dloadrq.Credentials = New Net.NetworkCredential("update@updates.example", "<UPDATE_DOWNLOAD_PASSWORD>")
-        arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
+        dloadrq.Credentials = New Net.NetworkCredential("update@updates.example", My.Settings.UpdateDownPassword)
         Try
+            arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
             Dim wFil As IO.FileStream
             wFil = IO.File.Create(down_p & my_s)
             wFil.Write(arrDown, 0, arrDown.Length)
@@ -351,7 +352,7 @@ error_:
         Dim myConnectionInfo As New ConnectionInfo
 
         With myConnectionInfo
-            .DatabaseName = Trim("welmezo_stk")
+            .DatabaseName = Trim(db_name)
             .UserID = "sa"
             .Password = passw
         End With
@@ -695,7 +696,7 @@ error_:
         With myConnectionInfo
             .DatabaseName = Trim(db_name)
             .UserID = "sa"
-            .Password = "<SA_PASSWORD>"
+            .Password = My.Settings.SaPassword
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
@@ -768,7 +769,7 @@ error_:
         up_file = ""
         Dim reqFTP As FtpWebRequest
         reqFTP = CType(FtpWebRequest.Create("ftp://" & My.Settings.UpdateLServer & "/Updates"), FtpWebRequest)
-        reqFTP.Credentials = New NetworkCredential("backup@lan-server.example", "<BACKUP_FTP_PASSWORD>")
+        reqFTP.Credentials = New NetworkCredential("backup@lan-server.example", My.Settings.UpdateLPassword)
         reqFTP.Method = WebRequestMethods.Ftp.ListDirectoryDetails
         Dim yres_dt As FtpWebResponse
         yres_dt = reqFTP.GetResponse()

@@ -62,7 +62,7 @@ Public Class ReportPrinter
             ' Saving in RawFormat keeps the file's own encoding, so a JPEG is stored as JPEG
             ' bytes.
             frm.PictureBox1.BackgroundImage.Save(fs1, frm.PictureBox1.BackgroundImage.RawFormat)
-            imgg = fs1.GetBuffer()
+            imgg = fs1.ToArray()
             prm = New SqlClient.SqlParameter("@photo", SqlDbType.Image)
             prm.Value = imgg
             cmd.Parameters.Add(prm)
@@ -79,6 +79,8 @@ Public Class ReportPrinter
 
             ' A new command each pass keeps @photo from piling up across the three inserts.
             cmd = New SqlClient.SqlCommand(strq, con)
+            ' The fixed pictures belong to no [print] row: their f1 is NULL.
+            cmd.Parameters.AddWithValue("@f1", DBNull.Value)
             ' Pass 1 stores the first fixed picture; passes 2 and 3 both store the second.
             If a = 1 Then
 
@@ -89,7 +91,7 @@ Public Class ReportPrinter
 
             fs2 = New System.IO.MemoryStream()
             frm.PictureBox1.BackgroundImage.Save(fs2, frm.PictureBox1.BackgroundImage.RawFormat)
-            imgg1 = fs2.GetBuffer()
+            imgg1 = fs2.ToArray()
             prm1 = New SqlClient.SqlParameter("@photo", SqlDbType.Image)
             prm1.Value = imgg1
             cmd.Parameters.Add(prm1)
@@ -127,6 +129,8 @@ Public Class ReportPrinter
 
         End If
 
+        con.Close()
+        DatabaseConnection.Close()
 
     End Function
     ''' <summary>
@@ -180,7 +184,7 @@ Public Class ReportPrinter
                 frm.PictureBox1.BackgroundImage = Image.FromFile(path2)
                 fs1 = New System.IO.MemoryStream()
                 frm.PictureBox1.BackgroundImage.Save(fs1, frm.PictureBox1.BackgroundImage.RawFormat)
-                imgg = fs1.GetBuffer()
+                imgg = fs1.ToArray()
                 rec1.Fields("photo").Value = imgg
                 rec1.Fields("f10").Value = "medic ph"
             End If
@@ -240,6 +244,7 @@ Public Class ReportPrinter
 
         End If
 
+        DatabaseConnection.Close()
 
     End Function
     ''' <summary>
@@ -305,7 +310,7 @@ Public Class ReportPrinter
                     frm.PictureBox1.BackgroundImage = Image.FromFile(ii)
                     fs1 = New System.IO.MemoryStream()
                     frm.PictureBox1.BackgroundImage.Save(fs1, frm.PictureBox1.BackgroundImage.RawFormat)
-                    imgg = fs1.GetBuffer()
+                    imgg = fs1.ToArray()
                     rec.Fields("photo").Value = imgg
 
                 End If
@@ -320,7 +325,7 @@ Public Class ReportPrinter
         repo11.Load(repo_file)
 
         xx = ci
-        xx.DatabaseName = Trim("clo_stk")
+        xx.DatabaseName = Trim(db_name)
         xx.UserID = "sa"
         xx.Password = "YOUR_PASSWORD"
         tbs = repo11.Database.Tables
@@ -368,6 +373,7 @@ Public Class ReportPrinter
 
         End If
 
+        DatabaseConnection.Close()
 
     End Function
     ''' <summary>

@@ -118,6 +118,8 @@ Public Class ZalneTorTests
         Assert.Equal(newest, helper.get_update(prefix, work, 7))
         WriteUpdateDate(work, 7, #6/1/2031#)
         Assert.Equal("XXX" & newest, helper.get_update(prefix, work, 7))
+        ' A prefix that no file has brings no name from the call before.
+        Assert.Equal("XXX", helper.get_update("no" & prefix, work, 7))
         ' get_updateL reaches the LAN server through the UpdateLServer setting, read from the caller's .config.
         Assert.Equal("XXX" & newest, CallerSays("get_updateL", prefix, work, "7"))
         WriteUpdateDate(work, 7, #1/1/2031#)
@@ -139,6 +141,9 @@ Public Class ZalneTorTests
         Next
         Assert.False(helper.down_file("ftp://updates.example", "no-" & name, folder("file"), UpdUser, UpdPass))
         Assert.False(helper.down_updatep("no-" & name, folder("updatep")))
+        Assert.False(helper.down_sec("no-" & name, folder("sec"), UpdUser, UpdPass))
+        Assert.False(helper.down_updl("no-" & name, folder("updl"), "ftp://updates.example", UpdUser, UpdPass))
+        Assert.False(helper.down_upd("no-" & name, folder("upd")))
     End Sub
 
     <Fact>
@@ -182,7 +187,7 @@ Public Class ZalneTorTests
         Dim add = Sub(print As Action, lines As String()) cases.Add(Tuple.Create(print, lines))
         add(Sub() helper.print_bar1("stk", label, 100, "pw"), {logOn, dialog, "margins top=100 left=0 bottom=0 right=0"})
         add(Sub() helper.print_bar1W("stk", label, 100, "pw"), {logOn, dialog, "margins top=100 left=0 bottom=0 right=0"})
-        add(Sub() helper.print_bar2W("stk", label, 100, "pw"), {"table items server= database=welmezo_stk user=sa password=pw", dialog})
+        add(Sub() helper.print_bar2W("stk", label, 100, "pw"), {logOn, dialog})
         add(Sub() helper.print_bar3N("stk", label, 100, 50, "Serif", 9, "pw"), {logOn, dialog, "margins top=100 left=50 bottom=0 right=0", font("f11", "Regular"), "field f61"})
         add(Sub() helper.print_bar1N("stk", label, 100, 50, "Serif", 9, "pw"), {logOn, dialog, font("f11", "Regular"), font("f61", "Regular")})
         add(Sub() helper.print_bar1NW("stk", label, "Serif", 9, "pw"), {logOn, dialog, "margins top=0 left=0 bottom=0 right=0", font("f11", "Regular")})
@@ -323,7 +328,7 @@ Public Class ZalneTorTests
         Dim stored = Rows(con)
         Assert.True(IsPng(stored(0)("photo")))
         Assert.IsType(Of DBNull)(stored(1)("photo"))
-        AssertHolds(record, "table print server= database=clo_stk user=sa password=YOUR_PASSWORD", dialogLine, "text text13 b1", "text text14 b4", "text text15 b2",
+        AssertHolds(record, "table print server= database=jobs user=sa password=YOUR_PASSWORD", dialogLine, "text text13 b1", "text text14 b4", "text text15 b2",
                     "text text16 b3", "text text17 b5", "text text18 b6", "text text25 b15 ", "text text2 امر شغل رقم ( b8  )")
     End Sub
 

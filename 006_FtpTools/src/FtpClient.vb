@@ -58,6 +58,7 @@ Public Class FtpClient
         Dim RequestStream As System.IO.Stream = NewFTPRequest.GetRequestStream
         RequestStream.Write(ArrayObj, 0, ArrayObj.Length)
         RequestStream.Close()
+        NewFTPRequest.GetResponse().Close()
         System.Threading.Thread.Sleep(5000)
 
         NewFTPRequest = Nothing
@@ -383,10 +384,12 @@ L0:
             Next
 
         End While
+        FTPread.Close()
+        FTPresponse.Close()
         If xfile = "" Then
             Return False
         Else
-            Return True
+            Return get_sec
         End If
 L0:
         Return False
@@ -460,8 +463,8 @@ L0:
         ftp_conn.Credentials = New NetworkCredential(xuser_n, xpass)
 
 
-        Dim my_file As Byte() = ftp_conn.DownloadData(xserver & "/" & xsec_file)
         Try
+            Dim my_file As Byte() = ftp_conn.DownloadData(xserver & "/" & xsec_file)
             If Not IsInsideFolder(down_p, xsec_file) Then
                 Return False
             End If
@@ -487,8 +490,8 @@ L0:
         ftp_conn.Proxy = myproxy
         ftp_conn.Credentials = New NetworkCredential("updates@files.example", "<UPDATE_PASSWORD>")
 
-        Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_file)
         Try
+            Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_file)
             If Not IsInsideFolder(down_p, xsec_file) Then
                 Return False
             End If
@@ -547,6 +550,7 @@ L0:
                                                                       nicId.ToString), Nothing)
             Dim actionToTake As String = IIf(enabled, "enable", "disable")
             Dim mboStatus As Management.ManagementBaseObject = naTargetNic.InvokeMethod(actionToTake, Nothing, Nothing)
+            Return mboStatus("ReturnValue") = 0
         Catch ex As Management.ManagementException
         End Try
     End Function
@@ -857,7 +861,7 @@ L0:
         Catch ex As Net.WebException
             ftpResponse = ex.Response
 
-            If ftpResponse.StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable Then
+            If ftpResponse IsNot Nothing AndAlso ftpResponse.StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable Then
                 Return False
             End If
         End Try
@@ -1140,6 +1144,7 @@ L0:
             ftpResponse = DirectCast(ftpreq.GetResponse, FtpWebResponse)
             Dim responseDescription = ftpResponse.StatusDescription
             Dim xx = ftpResponse.StatusCode
+            ftpResponse.Close()
             Select Case xx
 
                 Case FtpStatusCode.FileActionOK

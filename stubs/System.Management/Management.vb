@@ -2,7 +2,8 @@
 ' the Nth (from 0) of this machine's adapters as NetworkInterface.GetAllNetworkInterfaces lists them.
 ' InvokeMethod("enable"/"disable") appends "DeviceID=N METHOD" as a line to the record file: the file
 ' that the environment variable MANAGEMENT_RECORD names, else adapters.txt beside the program. A
-' missing adapter or another method throws ManagementException ("Not found" / "Invalid method"), as WMI.
+' missing adapter or another method throws ManagementException ("Not found" / "Invalid method"), as WMI;
+' a recorded switch answers ReturnValue 0.
 
 ''' <summary>The object that the path names (Win32_NetworkAdapter.DeviceID='N').</summary>
 Public Class ManagementObject
@@ -24,8 +25,13 @@ Public Class ManagementObject
     End Function
 End Class
 
-''' <summary>A method's answer.</summary>
+''' <summary>A method's answer: its ReturnValue is 0 (done), as WMI's for a switch that went through.</summary>
 Public Class ManagementBaseObject
+    Default Public ReadOnly Property Item(propertyName As String) As Object
+        Get
+            Return If(propertyName = "ReturnValue", CObj(0UI), Nothing)
+        End Get
+    End Property
 End Class
 
 ''' <summary>WMI's failure.</summary>

@@ -140,11 +140,15 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T4_a_missing_file_is_no_download()
+    Public Sub T4_a_missing_file_or_folder_is_no_download()
         Dim folder As String = NewWorkFolder()
         Assert.False(Client.get_sec(T, folder, 1, User, Pass))
         Assert.False(Client.down_sec(T & ".sec", folder & "/", User, Pass))
         Assert.False(Client.down_updatep(Url, Path.Combine(folder, T), T, User, Pass))
+        Assert.False(Client.down_updl(T & ".sec", folder & "/", "ftp://files.example", User, Pass))
+        Assert.False(Client.down_upd(T & ".sec", folder & "/"))
+        ServerFile(User, T & ".sec")
+        Assert.False(Client.get_sec(T, Path.Combine(folder, "none"), 1, User, Pass))
         Assert.Empty(Directory.GetFiles(folder))
     End Sub
 
@@ -203,9 +207,9 @@ Public Class FtpClientTests
     Public Sub T7_the_adapter_switch_is_recorded_and_a_missing_adapter_is_none()
         Dim record As String = Path.Combine(NewWorkFolder(), "adapters.txt")
         Environment.SetEnvironmentVariable("MANAGEMENT_RECORD", record)
-        Client.network_ad_enab(0, False)
-        Client.network_ad_enab(0, True)
-        Client.network_ad_enab(99, True)
+        Assert.True(Client.network_ad_enab(0, False))
+        Assert.True(Client.network_ad_enab(0, True))
+        Assert.False(Client.network_ad_enab(99, True))
         Assert.Equal({"DeviceID=0 disable", "DeviceID=0 enable"}, File.ReadAllLines(record))
     End Sub
 

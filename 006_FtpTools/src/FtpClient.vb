@@ -229,7 +229,7 @@ L1:
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
         FTPUpdates.Proxy = myproxy
-        FTPUpdates.Credentials = New NetworkCredential("updates@files.example", "<UPDATE_PASSWORD>")
+        FTPUpdates.Credentials = New NetworkCredential("updates@files.example", My.Settings.UpdatesPassword)
         FTPUpdates.Method = WebRequestMethods.Ftp.ListDirectoryDetails
         Dim FTPresponse As FtpWebResponse = CType(FTPUpdates.GetResponse(), FtpWebResponse)
         Dim FTPStream As Stream = FTPresponse.GetResponseStream()
@@ -330,6 +330,7 @@ L1:
         FTPresponse.Close()
         Exit Function
 L0:
+        If FTPresponse IsNot Nothing Then FTPresponse.Close()
         Return "XXX" & up_file
 
     End Function
@@ -488,7 +489,7 @@ L0:
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
         ftp_conn.Proxy = myproxy
-        ftp_conn.Credentials = New NetworkCredential("updates@files.example", "<UPDATE_PASSWORD>")
+        ftp_conn.Credentials = New NetworkCredential("updates@files.example", My.Settings.UpdatesPassword)
 
         Try
             Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_file)
@@ -582,7 +583,7 @@ L0:
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
         FTPUpdates.Proxy = myproxy
-        FTPUpdates.Credentials = New NetworkCredential("backup@backup.example", "<BACKUP_PASSWORD>")
+        FTPUpdates.Credentials = New NetworkCredential("backup@backup.example", My.Settings.BackupPassword)
         FTPUpdates.Method = WebRequestMethods.Ftp.ListDirectoryDetails
         Dim FTPresponse As FtpWebResponse = CType(FTPUpdates.GetResponse(), FtpWebResponse)
         Dim FTPStream As Stream = FTPresponse.GetResponseStream()
@@ -683,6 +684,7 @@ L0:
         FTPresponse.Close()
         Exit Function
 L0:
+        If FTPresponse IsNot Nothing Then FTPresponse.Close()
         Return "XXX" & up_file
 
     End Function
@@ -825,20 +827,21 @@ L0:
 
             Dim x_email As String = from_addr
             Dim pass As String = from_pass
-            Dim mail As New MailMessage
-            mail.Subject = ysubject
-            mail.To.Add(to_addr)
-            mail.From = New MailAddress(x_email)
-            mail.Attachments.Add(New System.Net.Mail.Attachment(xatt))
+            Using mail As New MailMessage
+                mail.Subject = ysubject
+                mail.To.Add(to_addr)
+                mail.From = New MailAddress(x_email)
+                mail.Attachments.Add(New System.Net.Mail.Attachment(xatt))
 
-            mail.Body = xbody
+                mail.Body = xbody
 
-            Dim smtp As New SmtpClient("smtp.live.com")
-            smtp.EnableSsl = True
-            smtp.Credentials = New NetworkCredential(x_email, pass)
-            smtp.Port = 587
-            smtp.Send(mail)
-            Return True
+                Dim smtp As New SmtpClient("smtp.live.com")
+                smtp.EnableSsl = True
+                smtp.Credentials = New NetworkCredential(x_email, pass)
+                smtp.Port = 587
+                smtp.Send(mail)
+                Return True
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical, "Error")
             Return False

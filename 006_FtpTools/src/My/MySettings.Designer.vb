@@ -35,6 +35,24 @@ Namespace My
                 Return CType(Me("FolderServer"),String)
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("<UPDATE_PASSWORD>")>  _
+        Public ReadOnly Property UpdatesPassword() As String
+            Get
+                Return CType(Me("UpdatesPassword"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("<BACKUP_PASSWORD>")>  _
+        Public ReadOnly Property BackupPassword() As String
+            Get
+                Return CType(Me("BackupPassword"),String)
+            End Get
+        End Property
     End Class
     
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _

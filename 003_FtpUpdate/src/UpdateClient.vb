@@ -51,6 +51,7 @@ Public Class UpdateClient
         Dim objStream As System.IO.Stream = objFtpReq.GetRequestStream
         objStream.Write(buffer, 0, buffer.Length)
         objStream.Close()
+        objFtpReq.GetResponse().Close()
 
         System.Threading.Thread.Sleep(5000)
         objFtpReq = Nothing
@@ -122,7 +123,7 @@ error_g:
         Dim stream As System.IO.Stream
         Dim proxyObjekt As System.Net.WebProxy = System.Net.WebProxy.GetDefaultProxy()
         objftp.Proxy = proxyObjekt
-        objftp.Credentials = New Net.NetworkCredential("update.user@updates.example", "<update-password>")
+        objftp.Credentials = New Net.NetworkCredential("update.user@updates.example", My.Settings.UpdatePassword)
         objftp.Method = Net.WebRequestMethods.Ftp.ListDirectoryDetails ' gives list of files with details like size and date modified
         objResponse = objftp.GetResponse()
         stream = objResponse.GetResponseStream()
@@ -224,13 +225,13 @@ upError:
                         total_f = InStr(1, sx, ".sec")
                         file_n = Mid(sx, px, total_f + 4 + len_y)
                         up_file = file_n
-                        Dim xact As Boolean = down_file("ftp://updates.example", up_file, path, xu, xp)
+                        get_sec = down_file("ftp://updates.example", up_file, path, xu, xp)
                     End If
                 End If
             Next xc
         Loop
 
-        Return True
+        Return get_sec
 upError:
         Return False
     End Function
@@ -305,8 +306,8 @@ upError:
         If Not IsPlainFileName(xsec_f) Then
             Return False
         End If
-        fileData = wclient.DownloadData(xserver & "/" & xsec_f)
         Try
+            fileData = wclient.DownloadData(xserver & "/" & xsec_f)
             'create a new file and write the updated contents into the file   
             Dim s As FileStream = File.Create(down_p & xsec_f)
 
@@ -329,15 +330,15 @@ upError:
         Dim proxyObjekt As System.Net.WebProxy = System.Net.WebProxy.GetDefaultProxy()
         wclient.Proxy = proxyObjekt
 
-        wclient.Credentials = New NetworkCredential("update.user@updates.example", "<update-password>")
+        wclient.Credentials = New NetworkCredential("update.user@updates.example", My.Settings.UpdatePassword)
         'reads the file to be updated as byte array  
         If Not IsPlainFileName(xsec_f) Then
             Return False
         End If
-        fileData = wclient.DownloadData("ftp://updates.example/" & xsec_f)
 
 
         Try
+            fileData = wclient.DownloadData("ftp://updates.example/" & xsec_f)
             'create a new file and write the updated contents into the file   
             Dim s As FileStream = File.Create(down_p & xsec_f)
 
@@ -379,7 +380,7 @@ upError:
         Dim stream As System.IO.Stream
         Dim proxyObjekt As System.Net.WebProxy = System.Net.WebProxy.GetDefaultProxy()
         objftp.Proxy = proxyObjekt
-        objftp.Credentials = New Net.NetworkCredential("backup.user@backup.example", "<backup-password>")
+        objftp.Credentials = New Net.NetworkCredential("backup.user@backup.example", My.Settings.BackupPassword)
 
         objftp.Method = Net.WebRequestMethods.Ftp.ListDirectoryDetails ' gives list of files with details like size and date modified
         objResponse = objftp.GetResponse()

@@ -87,6 +87,14 @@ Public Class UpdateClientTests
     End Sub
 
     <Fact>
+    Public Sub DownloadsOfAMissingFileOrIntoAMissingFolderFail()
+        Assert.False(client.down_updl(tag & ".upd", work, Server, User, Pass))
+        Assert.False(client.down_upd(tag & ".upd", work))
+        PutFile(User, tag & ".sec")
+        Assert.False(client.get_sec(tag, work & "none/", 1, User, Pass))
+    End Sub
+
+    <Fact>
     Public Sub DownloadsRefuseANameThatIsNotAPlainFileName()
         ' Both the server's and the local sub folder exist, so only the name check stops the download.
         PutFile(User, tag & ".upd", tag)

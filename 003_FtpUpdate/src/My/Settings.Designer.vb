@@ -27,6 +27,26 @@ Namespace My
                 Return CType(Me("UpdateLServer"),String)
             End Get
         End Property
+
+        'The password of update.user@updates.example (get_update, down_upd).
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("<update-password>")>  _
+        Public ReadOnly Property UpdatePassword() As String
+            Get
+                Return CType(Me("UpdatePassword"),String)
+            End Get
+        End Property
+
+        'The password of backup.user@backup.example (get_updateL).
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("<backup-password>")>  _
+        Public ReadOnly Property BackupPassword() As String
+            Get
+                Return CType(Me("BackupPassword"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

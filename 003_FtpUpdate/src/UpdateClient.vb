@@ -16,6 +16,7 @@ Public Class UpdateClient
             requestStream.Write(filecontents, 0, filecontents.Length)
             requestStream.Close()
         End Using
+        ftpwebrequest.GetResponse().Close()
         Dim x As String = "ok"
         Return x
     End Function

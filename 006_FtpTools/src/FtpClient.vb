@@ -29,6 +29,7 @@ Public Class FtpClient
             ftpstrm.Write(ftpfileinftpbytes, 0, ftpfileinftpbytes.Length)
             ftpstrm.Close()
         End Using
+        ftprqst.GetResponse().Close()
         Return "ok"
     End Function
 
@@ -104,6 +105,7 @@ Public Class FtpClient
 
 
             End Using
+            request.GetResponse().Close()
 
         Catch ex As Exception
             Return False
@@ -1081,6 +1083,7 @@ L0:
 
 
             End Using
+            request.GetResponse().Close()
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly)

@@ -16,6 +16,7 @@ Public Class UpdateClient
             requestStream.Write(filecontents, 0, filecontents.Length)
             requestStream.Close()
         End Using
+        ftpwebrequest.GetResponse().Close()
         Dim x As String = "ok"
         Return x
     End Function
@@ -51,6 +52,7 @@ Public Class UpdateClient
         Dim objStream As System.IO.Stream = objFtpReq.GetRequestStream
         objStream.Write(buffer, 0, buffer.Length)
         objStream.Close()
+        objFtpReq.GetResponse().Close()
 
         System.Threading.Thread.Sleep(5000)
         objFtpReq = Nothing
@@ -123,7 +125,7 @@ error_g:
         Dim stream As System.IO.Stream
         Dim proxyObjekt As System.Net.WebProxy = System.Net.WebProxy.GetDefaultProxy()
         objftp.Proxy = proxyObjekt
-        objftp.Credentials = New Net.NetworkCredential("update.user@updates.example", "<update-password>")
+        objftp.Credentials = New Net.NetworkCredential("update.user@updates.example", My.Settings.UpdatePassword)
         objftp.Method = Net.WebRequestMethods.Ftp.ListDirectoryDetails ' gives list of files with details like size and date modified
         objResponse = objftp.GetResponse()
         stream = objResponse.GetResponseStream()
@@ -225,13 +227,13 @@ upError:
                         total_f = InStr(1, sx, ".sec")
                         file_n = Mid(sx, px, total_f + 4 + len_y)
                         up_file = file_n
-                        Dim xact As Boolean = down_file("ftp://updates.example", up_file, path, xu, xp)
+                        get_sec = down_file("ftp://updates.example", up_file, path, xu, xp)
                     End If
                 End If
             Next xc
         Loop
 
-        Return True
+        Return get_sec
 upError:
         Return False
     End Function
@@ -330,7 +332,7 @@ upError:
         Dim proxyObjekt As System.Net.WebProxy = System.Net.WebProxy.GetDefaultProxy()
         wclient.Proxy = proxyObjekt
 
-        wclient.Credentials = New NetworkCredential("update.user@updates.example", "<update-password>")
+        wclient.Credentials = New NetworkCredential("update.user@updates.example", My.Settings.UpdatePassword)
         'reads the file to be updated as byte array  
         If Not IsPlainFileName(xsec_f) Then
             Return False
@@ -380,7 +382,7 @@ upError:
         Dim stream As System.IO.Stream
         Dim proxyObjekt As System.Net.WebProxy = System.Net.WebProxy.GetDefaultProxy()
         objftp.Proxy = proxyObjekt
-        objftp.Credentials = New Net.NetworkCredential("backup.user@backup.example", "<backup-password>")
+        objftp.Credentials = New Net.NetworkCredential("backup.user@backup.example", My.Settings.BackupPassword)
 
         objftp.Method = Net.WebRequestMethods.Ftp.ListDirectoryDetails ' gives list of files with details like size and date modified
         objResponse = objftp.GetResponse()

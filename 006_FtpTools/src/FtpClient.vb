@@ -29,6 +29,7 @@ Public Class FtpClient
             ftpstrm.Write(ftpfileinftpbytes, 0, ftpfileinftpbytes.Length)
             ftpstrm.Close()
         End Using
+        ftprqst.GetResponse().Close()
         Return "ok"
     End Function
 
@@ -58,6 +59,7 @@ Public Class FtpClient
         Dim RequestStream As System.IO.Stream = NewFTPRequest.GetRequestStream
         RequestStream.Write(ArrayObj, 0, ArrayObj.Length)
         RequestStream.Close()
+        NewFTPRequest.GetResponse().Close()
         System.Threading.Thread.Sleep(5000)
 
         NewFTPRequest = Nothing
@@ -103,6 +105,7 @@ Public Class FtpClient
 
 
             End Using
+            request.GetResponse().Close()
 
         Catch ex As Exception
             Return False
@@ -228,7 +231,7 @@ L1:
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
         FTPUpdates.Proxy = myproxy
-        FTPUpdates.Credentials = New NetworkCredential("updates@files.example", "<UPDATE_PASSWORD>")
+        FTPUpdates.Credentials = New NetworkCredential("updates@files.example", My.Settings.UpdatesPassword)
         FTPUpdates.Method = WebRequestMethods.Ftp.ListDirectoryDetails
         Dim FTPresponse As FtpWebResponse = CType(FTPUpdates.GetResponse(), FtpWebResponse)
         Dim FTPStream As Stream = FTPresponse.GetResponseStream()
@@ -329,6 +332,7 @@ L1:
         FTPresponse.Close()
         Exit Function
 L0:
+        If FTPresponse IsNot Nothing Then FTPresponse.Close()
         Return "XXX" & up_file
 
     End Function
@@ -383,10 +387,12 @@ L0:
             Next
 
         End While
+        FTPread.Close()
+        FTPresponse.Close()
         If xfile = "" Then
             Return False
         Else
-            Return True
+            Return get_sec
         End If
 L0:
         Return False
@@ -460,8 +466,8 @@ L0:
         ftp_conn.Credentials = New NetworkCredential(xuser_n, xpass)
 
 
-        Dim my_file As Byte() = ftp_conn.DownloadData(xserver & "/" & xsec_file)
         Try
+            Dim my_file As Byte() = ftp_conn.DownloadData(xserver & "/" & xsec_file)
             If Not IsInsideFolder(down_p, xsec_file) Then
                 Return False
             End If
@@ -485,10 +491,10 @@ L0:
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
         ftp_conn.Proxy = myproxy
-        ftp_conn.Credentials = New NetworkCredential("updates@files.example", "<UPDATE_PASSWORD>")
+        ftp_conn.Credentials = New NetworkCredential("updates@files.example", My.Settings.UpdatesPassword)
 
-        Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_file)
         Try
+            Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_file)
             If Not IsInsideFolder(down_p, xsec_file) Then
                 Return False
             End If
@@ -547,6 +553,7 @@ L0:
                                                                       nicId.ToString), Nothing)
             Dim actionToTake As String = IIf(enabled, "enable", "disable")
             Dim mboStatus As Management.ManagementBaseObject = naTargetNic.InvokeMethod(actionToTake, Nothing, Nothing)
+            Return mboStatus("ReturnValue") = 0
         Catch ex As Management.ManagementException
         End Try
     End Function
@@ -578,7 +585,7 @@ L0:
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
         FTPUpdates.Proxy = myproxy
-        FTPUpdates.Credentials = New NetworkCredential("backup@backup.example", "<BACKUP_PASSWORD>")
+        FTPUpdates.Credentials = New NetworkCredential("backup@backup.example", My.Settings.BackupPassword)
         FTPUpdates.Method = WebRequestMethods.Ftp.ListDirectoryDetails
         Dim FTPresponse As FtpWebResponse = CType(FTPUpdates.GetResponse(), FtpWebResponse)
         Dim FTPStream As Stream = FTPresponse.GetResponseStream()
@@ -679,6 +686,7 @@ L0:
         FTPresponse.Close()
         Exit Function
 L0:
+        If FTPresponse IsNot Nothing Then FTPresponse.Close()
         Return "XXX" & up_file
 
     End Function
@@ -821,20 +829,21 @@ L0:
 
             Dim x_email As String = from_addr
             Dim pass As String = from_pass
-            Dim mail As New MailMessage
-            mail.Subject = ysubject
-            mail.To.Add(to_addr)
-            mail.From = New MailAddress(x_email)
-            mail.Attachments.Add(New System.Net.Mail.Attachment(xatt))
+            Using mail As New MailMessage
+                mail.Subject = ysubject
+                mail.To.Add(to_addr)
+                mail.From = New MailAddress(x_email)
+                mail.Attachments.Add(New System.Net.Mail.Attachment(xatt))
 
-            mail.Body = xbody
+                mail.Body = xbody
 
-            Dim smtp As New SmtpClient("smtp.live.com")
-            smtp.EnableSsl = True
-            smtp.Credentials = New NetworkCredential(x_email, pass)
-            smtp.Port = 587
-            smtp.Send(mail)
-            Return True
+                Dim smtp As New SmtpClient("smtp.live.com")
+                smtp.EnableSsl = True
+                smtp.Credentials = New NetworkCredential(x_email, pass)
+                smtp.Port = 587
+                smtp.Send(mail)
+                Return True
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical, "Error")
             Return False
@@ -857,7 +866,7 @@ L0:
         Catch ex As Net.WebException
             ftpResponse = ex.Response
 
-            If ftpResponse.StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable Then
+            If ftpResponse IsNot Nothing AndAlso ftpResponse.StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable Then
                 Return False
             End If
         End Try
@@ -1074,6 +1083,7 @@ L0:
 
 
             End Using
+            request.GetResponse().Close()
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly)
@@ -1140,6 +1150,7 @@ L0:
             ftpResponse = DirectCast(ftpreq.GetResponse, FtpWebResponse)
             Dim responseDescription = ftpResponse.StatusDescription
             Dim xx = ftpResponse.StatusCode
+            ftpResponse.Close()
             Select Case xx
 
                 Case FtpStatusCode.FileActionOK

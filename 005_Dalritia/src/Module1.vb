@@ -282,7 +282,7 @@ Partial Module Module1
         Upd_Port = Upd_T_Port
         attr = Dir(xpath_s & xupdfil, FileAttribute.Normal)
         If attr = "" Then
-            xres1 = actv_info.down_updl(xupdfil, xpath_s, Upd_Server, Upd_User, Upd_Pass)
+            xres1 = actv_info.down_upd(xupdfil, xpath_s)
             If xres1 = False Then
                 Dim xupd1 As String
                 xupd1 = actv_info.get_updateL(xfil_u, xpath_s, xid + 1)

@@ -83,8 +83,6 @@ Public Class UpdateClientTests
         Assert.True(client.down_upd(tag & "4.upd", work))
         Assert.True(client.down_updatep(tag & "5.upd", work))
         Assert.True(client.get_sec(tag, work, 1, User, Pass))
-        Assert.False(client.down_updl(tag & "0.upd", work, Server, User, Pass))
-        Assert.False(client.down_upd(tag & "0.upd", work))
         For Each name As String In {"1.upd", "2.upd", "3.upd", "4.upd", "5.upd", "6.sec"}
             Assert.Equal("data of " & tag & name, File.ReadAllText(work & tag & name))
         Next

@@ -221,6 +221,7 @@ L1:
         Return IPAddrdiss
     End Function
     Public Function get_update(ByVal yt As String, ByVal path As String, ByVal prg As Integer) As String
+        up_file = ""
         On Error GoTo L0
 
 

@@ -113,6 +113,8 @@ Public Class FtpClientTests
         ' The installed update itself (the time its name gives) is not older.
         WriteUpdateDate(folder, 3, #5/17/2024 10:30:00 AM#)
         Assert.Equal("XXX" & T & "2024-05-17-10-30.rar", Client.get_update(T, folder, 3))
+        ' A prefix that no file has brings no name from the call before.
+        Assert.Equal("XXX", Client.get_update(T & "none", folder, 3))
 
         ' get_updateL reads the backup server's Updates folder at the UpdatesServer setting.
         FtpHome("backup@backup.example", "Updates")

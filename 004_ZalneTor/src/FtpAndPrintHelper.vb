@@ -26,6 +26,7 @@ Public Class FtpAndPrintHelper
         sm.Write(buffer, 0, buffer.Length)
 
         sm.Close()
+        ftpRequest.GetResponse().Close()
 
         ftpRequest = Nothing
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Dalritia's problem reports, activation and screen recording (D10-D13), run as the suite starts
+''' Dalritia's problem reports, activation and screen recording, run as the suite starts
 ''' them, their windows answered with xdotool: Mono names each form's and control's X window with its
 ''' Text, which xdotool's search can't match in Arabic, so the visible windows are listed and named.
 ''' </summary>

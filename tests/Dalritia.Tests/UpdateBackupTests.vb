@@ -1,5 +1,5 @@
 ''' <summary>
-''' Dalritia's update, cloud backup, sales upload and clean-up (D1, D7, D8, D9), run as the other
+''' Dalritia's update, cloud backup, sales upload and clean-up, run as the other
 ''' jobs are, with the stand-ins laid where the code looks for them: rar.exe under ProgramFiles, net
 ''' on PATH, installutil.exe under its Windows path in the current folder, the SQL Server's catalog in
 ''' the ADODB stand-in's folder beside the program.

@@ -2,7 +2,7 @@ Imports System.Net.NetworkInformation
 Imports System.Windows.Forms
 Imports FtpTools
 
-''' <summary>FtpClient's jobs T1-T9 against the FTP and SMTP stand-ins that tests/run starts.</summary>
+''' <summary>FtpClient's jobs against the FTP and SMTP stand-ins that tests/run starts.</summary>
 Public Class FtpClientTests
     Const User As String = "updates@files.example", Pass As String = "<UPDATE_PASSWORD>", Url As String = "ftp://files.example/"
     Const LanUser As String = "backup@lan-server.example", LanPass As String = "<BACKUP_FTP_PASSWORD>"

@@ -1,5 +1,5 @@
 Public Class MainWindowTests
-    ''' <summary>S1: mono SoldeVan.exe brings up its main window, titled SoldeVan.</summary>
+    ''' <summary>mono SoldeVan.exe brings up its main window, titled SoldeVan.</summary>
     <Fact>
     Public Sub ProgramStartsAndItsWindowComesUp()
         Dim app As Process = Process.Start(New ProcessStartInfo("mono", "SoldeVan.exe") With {

@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 Imports ZalneTor
 
 ''' <summary>
-''' ZalneTor's jobs (Z1-Z12) as a caller runs them: against the FTP stand-in, the SQL Server stand-in
+''' ZalneTor's jobs as a caller runs them: against the FTP stand-in, the SQL Server stand-in
 ''' (ADODB) and the Crystal Reports stand-in, whose print records show what each report printed.
 ''' Mono's print dialog is answered by pressing its buttons from a timer.
 ''' </summary>

@@ -49,7 +49,7 @@ Public Class FtpClientTests
     End Function
 
     <Fact>
-    Public Sub T1_each_upload_puts_the_file_under_the_given_name()
+    Public Sub each_upload_puts_the_file_under_the_given_name()
         Dim local As String = LocalFile(T & "0.txt", "hello")
         Assert.Equal("ok", Client.FtpUploadFile(local, Url & T & "1.txt", User, Pass))
         Assert.True(Client.uploadFileUsingFTP("ftp://files.example", local, "", User, Pass))
@@ -63,7 +63,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T1_uploads_through_a_window_or_with_a_message_report_a_refused_login()
+    Public Sub uploads_through_a_window_or_with_a_message_report_a_refused_login()
         Dim local As String = LocalFile(T & ".txt", "hello")
         Assert.False(Client.new_upload(Url, local, T & ".txt", User, "wrong"))
         Assert.False(Client.fast_upload(Url, local, T & ".txt", User, "wrong"))
@@ -74,7 +74,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T2_files_and_folders_are_seen_and_made_on_the_server()
+    Public Sub files_and_folders_are_seen_and_made_on_the_server()
         ServerFile(LanUser, T & ".dat")
         Assert.True(Client.get_file("ftp://lan-server.example", LanUser, LanPass, "", "", T & ".dat"))
         Assert.False(Client.get_file("ftp://lan-server.example", LanUser, LanPass, "", "", T & ".none"))
@@ -88,7 +88,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T2_a_refused_listing_is_no_file_and_a_message()
+    Public Sub a_refused_listing_is_no_file_and_a_message()
         Assert.False(Client.get_file("ftp://lan-server.example", LanUser, "wrong", "", "", "x"))
         Dim result As Boolean = True
         Assert.Equal(1, BoxesShown(Sub() result = Client.get_dir_list("ftp://lan-server.example", LanUser, "wrong")))
@@ -101,7 +101,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T3_the_newest_dated_update_is_picked_and_compared_with_the_local_date()
+    Public Sub the_newest_dated_update_is_picked_and_compared_with_the_local_date()
         ServerFile(User, T & "2024-05-17-10-30.rar")
         ServerFile(User, T & "2023-11-02-08-15.rar")
         Dim folder As String = NewWorkFolder()
@@ -124,7 +124,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T4_each_download_brings_the_file_into_the_folder()
+    Public Sub each_download_brings_the_file_into_the_folder()
         ServerFile(User, T & ".sec", "sec-data")
         Dim folders As New List(Of String)
         For i = 0 To 5
@@ -142,7 +142,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T4_a_missing_file_or_folder_is_no_download()
+    Public Sub a_missing_file_or_folder_is_no_download()
         Dim folder As String = NewWorkFolder()
         Assert.False(Client.get_sec(T, folder, 1, User, Pass))
         Assert.False(Client.down_sec(T & ".sec", folder & "/", User, Pass))
@@ -155,7 +155,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T4_a_name_that_leaves_the_folder_is_refused()
+    Public Sub a_name_that_leaves_the_folder_is_refused()
         ServerFile(User, T & ".sec")
         Dim parent As String = NewWorkFolder()
         Dim folder As String = Path.Combine(parent, "in")
@@ -166,7 +166,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T5_files_are_renamed_and_deleted_on_the_server()
+    Public Sub files_are_renamed_and_deleted_on_the_server()
         Dim home As String = FtpHome(ActUser)
         ServerFile(ActUser, T & ".a")
         Assert.True(Client.RenameFileOnServer("ftp://files.example/", T & ".a", T & ".b"))
@@ -184,7 +184,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T5_a_missing_file_is_neither_renamed_nor_deleted()
+    Public Sub a_missing_file_is_neither_renamed_nor_deleted()
         Assert.False(Client.RenameFileOnServer("ftp://files.example/", T & ".a", T & ".b"))
         Assert.False(Client.DeleteFileOnServer("ftp://files.example/", T & ".a"))
         Assert.False(Client.del_ftp_file("ftp://files.example", User, Pass, T & ".a"))
@@ -192,7 +192,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T6_the_network_facts_are_this_machines()
+    Public Sub the_network_facts_are_this_machines()
         Dim nics = NetworkInterface.GetAllNetworkInterfaces()
         Dim ethernet = nics.Where(Function(n) n.NetworkInterfaceType = NetworkInterfaceType.Ethernet AndAlso n.GetPhysicalAddress().ToString() <> "")
         Assert.Contains(Client.GetMACAll(), ethernet.SelectMany(Function(n) n.GetIPProperties().UnicastAddresses).Select(Function(a) a.Address.ToString()))
@@ -206,7 +206,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T7_the_adapter_switch_is_recorded_and_a_missing_adapter_is_none()
+    Public Sub the_adapter_switch_is_recorded_and_a_missing_adapter_is_none()
         Dim record As String = Path.Combine(NewWorkFolder(), "adapters.txt")
         Environment.SetEnvironmentVariable("MANAGEMENT_RECORD", record)
         Assert.True(Client.network_ad_enab(0, False))
@@ -216,7 +216,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T8_the_mail_reaches_the_server_with_its_attachment()
+    Public Sub the_mail_reaches_the_server_with_its_attachment()
         Dim spool As String = Environment.GetEnvironmentVariable("SMTP_SPOOL")
         Dim attachment As String = LocalFile(T & ".log", "attached text")
         Assert.True(Client.send_email("Report " & T, "support@example.com", "sender@example.com", "secret", "the body", attachment))
@@ -228,7 +228,7 @@ Public Class FtpClientTests
     End Sub
 
     <Fact>
-    Public Sub T9_the_activation_check_refuses()
+    Public Sub the_activation_check_refuses()
         Dim folder As String = NewWorkFolder() & "/"
         File.WriteAllBytes(folder & "bian3.FIL", BitConverter.GetBytes(0S)) ' an installed program's number
         Assert.False(Client.chk_act(folder))

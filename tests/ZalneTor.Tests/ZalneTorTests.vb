@@ -97,7 +97,7 @@ Public Class ZalneTorTests
     End Function
 
     <Fact>
-    Public Sub Z1_Upload_PutsTheFileOnTheServer()
+    Public Sub Upload_PutsTheFileOnTheServer()
         Dim name = "z1-" & tag & ".txt", local = Path.Combine(work, name)
         File.WriteAllText(local, "z1")
         Assert.Equal("ok", helper.FtpUploadFile(local, "ftp://updates.example/" & name, UpdUser, UpdPass))
@@ -109,7 +109,7 @@ Public Class ZalneTorTests
     End Sub
 
     <Fact>
-    Public Sub Z2_NewestUpdate_IsComparedWithTheInstalledDate()
+    Public Sub NewestUpdate_IsComparedWithTheInstalledDate()
         Dim prefix = "z2" & tag & "_", newest = prefix & "2031-05-06-07-08.rar"
         For Each d In {"2031-05-06-07-08", "2030-01-02-03-04"}
             File.WriteAllText(Path.Combine(FtpHome(UpdUser), prefix & d & ".rar"), "")
@@ -127,7 +127,7 @@ Public Class ZalneTorTests
     End Sub
 
     <Fact>
-    Public Sub Z3_Downloads_WriteTheServerFileIntoTheFolder()
+    Public Sub Downloads_WriteTheServerFileIntoTheFolder()
         Dim name = "z3-" & tag & ".bin"
         File.WriteAllText(Path.Combine(FtpHome(UpdUser), name), "z3")
         Dim folder = Function(n As String) Directory.CreateDirectory(Path.Combine(work, n)).FullName & "/"
@@ -147,7 +147,7 @@ Public Class ZalneTorTests
     End Sub
 
     <Fact>
-    Public Sub Z4_FilePresent_LooksInTheServerFolder()
+    Public Sub FilePresent_LooksInTheServerFolder()
         Dim name = "z4-" & tag & ".txt"
         File.WriteAllText(Path.Combine(FtpHome(UpdUser), name), "")
         Assert.True(helper.get_file("ftp://updates.example/", UpdUser, UpdPass, "", work, name))
@@ -155,7 +155,7 @@ Public Class ZalneTorTests
     End Sub
 
     <Fact>
-    Public Sub Z5_Preview_ShowsTheReportForTheDatabase()
+    Public Sub Preview_ShowsTheReportForTheDatabase()
         Dim rpt = Template("z5", "table stock", "text title Stock")
         Dim shown As String() = Nothing
         Assert.True(Answering(Function(f)
@@ -168,14 +168,14 @@ Public Class ZalneTorTests
     End Sub
 
     <Fact>
-    Public Sub Z6_PrintWindow_AsksForThePrinter()
+    Public Sub PrintWindow_AsksForThePrinter()
         Dim result As Boolean
         Assert.True(Answering(DialogAnswer("OK", 1), Sub() result = helper.prn_ph()))
         Assert.True(result)
     End Sub
 
     <Fact>
-    Public Sub Z7_LabelReports_PrintWithLogonMarginsAndFonts()
+    Public Sub LabelReports_PrintWithLogonMarginsAndFonts()
         Dim fields = {"f11", "f61", "f41", "f91", "f21", "f71", "f51", "f31", "c11", "f81", "f311", "f321"}
         Dim label = Template("label", {"table items", "section Section3 200"}.Concat(fields.Select(Function(f) "field " & f)).ToArray())
         Dim label12 = Template("label12", "table items", "section Section3 200", "text f11 code")
@@ -206,14 +206,14 @@ Public Class ZalneTorTests
     End Sub
 
     <Fact>
-    Public Sub Z7_Cancel_PrintsNothing()
+    Public Sub Cancel_PrintsNothing()
         Dim label = Template("label", "table items", "field f11")
         Assert.Empty(Printed(Sub() helper.print_bar1("stk", label, 100, "pw"), "Cancel"))
         Assert.Empty(Printed(Sub() helper.print_bar3N("stk", label, 100, 50, "Serif", 9, "pw"), "Cancel"))
     End Sub
 
     <Fact>
-    Public Sub Z7_MissingObject_FailsUnlessTheCodeGoesOn()
+    Public Sub MissingObject_FailsUnlessTheCodeGoesOn()
         Dim bare = Template("bare", "table items", "field f11")
         Assert.Throws(Of COMException)(Sub() helper.print_bar3N("stk", Template("none", "table items"), 100, 50, "Serif", 9, "pw"))
         ' print_bar1N resumes past a missing object, print_bar1Nn catches each one.
@@ -263,7 +263,7 @@ Public Class ZalneTorTests
     End Function
 
     <Fact>
-    Public Sub Z8_PictureReport_StoresEachPictureThroughSqlClientAndPrints()
+    Public Sub PictureReport_StoresEachPictureThroughSqlClientAndPrints()
         ' SqlClient reaches the SQL Server stand-in, which serves the catalogs of SQLSERVER_DATA.
         Environment.SetEnvironmentVariable("ADODB_DATA", Environment.GetEnvironmentVariable("SQLSERVER_DATA"))
         Dim con = PrintTable("CLO_STK", "dbserver.example\instance1", New Dictionary(Of String, Object) From {{"f1", "a"}, {"f13", Picture("z8.png")}})
@@ -299,7 +299,7 @@ Public Class ZalneTorTests
     End Function
 
     <Fact>
-    Public Sub Z9_MedicalReport_StoresThePhotoAndPrintsTheRecord()
+    Public Sub MedicalReport_StoresThePhotoAndPrintsTheRecord()
         Dim con = PrintTable("med", "lan-server.example", MedicRow(Picture("z9.png")))
         Dim record = Assert.Single(Printed(Sub() Call New ReportPrinter().prn_medic("med", MedicTemplate(), "lan-server.example", "pw")))
         Dim photo = Rows(con).Single(Function(r) "medic ph".Equals(r("f10")))
@@ -311,7 +311,7 @@ Public Class ZalneTorTests
     Private Const dialogLine As String = "copies 2 collated False pages 0-0"
 
     <Fact>
-    Public Sub Z9_MissingPicture_LeavesNoPhotoRowAndStillPrints()
+    Public Sub MissingPicture_LeavesNoPhotoRowAndStillPrints()
         Dim old As New Dictionary(Of String, Object) From {{"f10", "medic ph"}}
         Dim con = PrintTable("med", "lan-server.example", MedicRow(Path.Combine(work, "absent.png")), old)
         Dim record = Assert.Single(Printed(Sub() Call New ReportPrinter().prn_medic("med", MedicTemplate(), "lan-server.example", "pw")))
@@ -320,7 +320,7 @@ Public Class ZalneTorTests
     End Sub
 
     <Fact>
-    Public Sub Z10_JobOrder_StoresEachRowsPhotoAndPrintsTheLastRow()
+    Public Sub JobOrder_StoresEachRowsPhotoAndPrintsTheLastRow()
         Dim row = Function(n As String, f13 As Object) Enumerable.Range(1, 8).Concat({15}).ToDictionary(Function(i) "f" & i, Function(i) CObj(n & i)).Concat({New KeyValuePair(Of String, Object)("f13", f13)}).ToDictionary(Function(p) p.Key, Function(p) p.Value)
         Dim con = PrintTable("jobs", "lan-server.example", row("a", Picture("z10.png")), row("b", DBNull.Value))
         Dim rpt = Template("photo", "table print", "text text13", "text text14", "text text15", "text text16", "text text17", "text text18", "text text2", "text text25")
@@ -333,7 +333,7 @@ Public Class ZalneTorTests
     End Sub
 
     <Fact>
-    Public Sub Z11_QrCode_WritesABmpThatDecodesToTheText()
+    Public Sub QrCode_WritesABmpThatDecodesToTheText()
         Dim file = Path.Combine(work, "qr.png")
         Call New ReportPrinter().print_qr("ZalneTor " & tag, file)
         Assert.Equal("BM", System.Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(file), 0, 2))
@@ -343,7 +343,7 @@ Public Class ZalneTorTests
     End Sub
 
     <Fact>
-    Public Sub Z12_CachedReport_CreatesCrystalReport1WithItsTemplatesSections()
+    Public Sub CachedReport_CreatesCrystalReport1WithItsTemplatesSections()
         Dim report = Assert.IsType(Of CrystalReport1)(New CachedCrystalReport1().CreateReport())
         Assert.Equal({"Section1", "Section2", "Section3", "Section4", "Section5"},
                      {report.Section1.Name, report.Section2.Name, report.Section3.Name, report.Section4.Name, report.Section5.Name})

@@ -181,23 +181,22 @@ Public Class ZalneTorTests
         Dim label12 = Template("label12", "table items", "section Section3 200", "text f11 code")
         Dim labelZ = Template("labelZ", "table items", "parameter xuser")
         Dim logOn = "table items server= database=stk user=sa password=pw"
-        Dim dialog = "copies 2 collated False pages 0-0"
         Dim font = Function(f As String, style As String) "field " & f & " font=Serif 9 " & style
         Dim cases As New List(Of Tuple(Of Action, String()))
         Dim add = Sub(print As Action, lines As String()) cases.Add(Tuple.Create(print, lines))
-        add(Sub() helper.print_bar1("stk", label, 100, "pw"), {logOn, dialog, "margins top=100 left=0 bottom=0 right=0"})
-        add(Sub() helper.print_bar1W("stk", label, 100, "pw"), {logOn, dialog, "margins top=100 left=0 bottom=0 right=0"})
-        add(Sub() helper.print_bar2W("stk", label, 100, "pw"), {logOn, dialog})
-        add(Sub() helper.print_bar3N("stk", label, 100, 50, "Serif", 9, "pw"), {logOn, dialog, "margins top=100 left=50 bottom=0 right=0", font("f11", "Regular"), "field f61"})
-        add(Sub() helper.print_bar1N("stk", label, 100, 50, "Serif", 9, "pw"), {logOn, dialog, font("f11", "Regular"), font("f61", "Regular")})
-        add(Sub() helper.print_bar1NW("stk", label, "Serif", 9, "pw"), {logOn, dialog, "margins top=0 left=0 bottom=0 right=0", font("f11", "Regular")})
-        add(Sub() helper.print_bar2N("stk", label, 100, 50, "Serif", 9, "pw"), {logOn, dialog, "margins top=100 left=50 bottom=0 right=0", font("f11", "Regular")})
+        add(Sub() helper.print_bar1("stk", label, 100, "pw"), {logOn, dialogLine, "margins top=100 left=0 bottom=0 right=0"})
+        add(Sub() helper.print_bar1W("stk", label, 100, "pw"), {logOn, dialogLine, "margins top=100 left=0 bottom=0 right=0"})
+        add(Sub() helper.print_bar2W("stk", label, 100, "pw"), {logOn, dialogLine})
+        add(Sub() helper.print_bar3N("stk", label, 100, 50, "Serif", 9, "pw"), {logOn, dialogLine, "margins top=100 left=50 bottom=0 right=0", font("f11", "Regular"), "field f61"})
+        add(Sub() helper.print_bar1N("stk", label, 100, 50, "Serif", 9, "pw"), {logOn, dialogLine, font("f11", "Regular"), font("f61", "Regular")})
+        add(Sub() helper.print_bar1NW("stk", label, "Serif", 9, "pw"), {logOn, dialogLine, "margins top=0 left=0 bottom=0 right=0", font("f11", "Regular")})
+        add(Sub() helper.print_bar2N("stk", label, 100, 50, "Serif", 9, "pw"), {logOn, dialogLine, "margins top=100 left=50 bottom=0 right=0", font("f11", "Regular")})
         add(Sub() helper.print_bar1Nn("stk", label, 100, 50, "Serif", 9, "pw", "Serif", 9, 1, "Serif", 9, 0, "Serif", 9, 1),
-            {logOn, dialog, font("f11", "Regular"), font("f61", "Regular"), font("f41", "Bold"), font("f91", "Bold"), font("f21", "Regular"), font("f71", "Regular"),
+            {logOn, dialogLine, font("f11", "Regular"), font("f61", "Regular"), font("f41", "Bold"), font("f91", "Bold"), font("f21", "Regular"), font("f71", "Regular"),
              font("f51", "Bold"), font("f31", "Bold"), font("c11", "Bold"), font("f81", "Bold"), font("f311", "Bold"), font("f321", "Bold")})
-        add(Sub() helper.print_bar2("stk", label, 100, 50), {"table items server= database=stk user=sa password=<SA_PASSWORD>", dialog})
-        add(Sub() helper.print_bar12("stk", label12, 100, 8, "pw"), {logOn, dialog, "section Section3 height=10", "text f11 code"})
-        add(Sub() helper.print_sec("stk", label, 100), {"table items server= database=stk user= password=", dialog, "margins top=0 left=0 bottom=0 right=0"})
+        add(Sub() helper.print_bar2("stk", label, 100, 50), {"table items server= database=stk user=sa password=<SA_PASSWORD>", dialogLine})
+        add(Sub() helper.print_bar12("stk", label12, 100, 8, "pw"), {logOn, dialogLine, "section Section3 height=10", "text f11 code"})
+        add(Sub() helper.print_sec("stk", label, 100), {"table items server= database=stk user= password=", dialogLine, "margins top=0 left=0 bottom=0 right=0"})
         ' print_bar1Z prints one copy with no dialog, the user in the xuser parameter.
         add(Sub() helper.print_bar1Z("stk", labelZ, 100, "pw", 5), {logOn, "copies 1 collated False pages 0-0", "margins top=100 left=0 bottom=0 right=0", "parameter xuser = 5"})
         For Each c In cases

@@ -41,8 +41,8 @@ Public Class ZalneTorTests
 
     Private Shared Function AllControls(c As Control) As List(Of Control)
         Dim all As New List(Of Control) From {c}
-        For Each k As Control In c.Controls
-            all.AddRange(AllControls(k))
+        For Each child As Control In c.Controls
+            all.AddRange(AllControls(child))
         Next
         Return all
     End Function

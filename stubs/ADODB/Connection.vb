@@ -81,9 +81,9 @@ Public Class Connection
         End If
         m = Match(CommandText, "^\s*BACKUP\s+DATABASE\s+(?:" & NamePattern & "|(?<nameMarker>\?))\s+TO\s+DISK\s*=\s*(?:N?'(?<path>(?:[^']|'')*)'|(?<pathMarker>\?))\s*(?:WITH\s+[\w\s,]*)?;?\s*$")
         If m.Success Then
-            Dim db = If(m.Groups("nameMarker").Success, CStr(values(0)), Name(m))
+            Dim catalogName = If(m.Groups("nameMarker").Success, CStr(values(0)), Name(m))
             Dim target = If(m.Groups("pathMarker").Success, CStr(values(If(m.Groups("nameMarker").Success, 1, 0))), m.Groups("path").Value.Replace("''", "'"))
-            File.Copy(CatalogFile(db, False), LocalPath(target), True)
+            File.Copy(CatalogFile(catalogName, False), LocalPath(target), True)
             Return
         End If
         Using c = Command(CommandText)

@@ -5,9 +5,9 @@
 ''' </summary>
 Partial Public Class DalritiaTests
     Private Function Xdotool(args As String) As String
-        Using x = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .StandardOutputEncoding = Text.Encoding.UTF8})
-            Dim answer = x.StandardOutput.ReadToEnd()
-            x.WaitForExit()
+        Using program = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .StandardOutputEncoding = Text.Encoding.UTF8})
+            Dim answer = program.StandardOutput.ReadToEnd()
+            program.WaitForExit()
             Return answer.Trim()
         End Using
     End Function

@@ -36,7 +36,7 @@ Public Class ReportPrinter
 
         ' Clearing first means the image table holds only what this call inserts.
         DatabaseConnection.Execute("delete from image")
-        rec.Open("select * from [print]", DatabaseConnection, -1, -1)
+        rec.Open("select * from [print]", DatabaseConnection, CursorTypeEnum.adOpenUnspecified, LockTypeEnum.adLockUnspecified)
         frm = New Form1
 
         Dim strq As String = "INSERT INTO image VALUES(@f1,@photo)"

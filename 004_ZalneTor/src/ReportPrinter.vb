@@ -20,7 +20,6 @@ Public Class ReportPrinter
         Dim tbli As New CrystalDecisions.Shared.TableLogOnInfo
         Dim tblis As New CrystalDecisions.Shared.TableLogOnInfos
         Dim ci As New CrystalDecisions.Shared.ConnectionInfo
-        Dim xx As CrystalDecisions.Shared.ConnectionInfo
         Dim pd As PrintForm
         Dim frm As Form1
 
@@ -101,12 +100,9 @@ Public Class ReportPrinter
         Next
         repo.Load(repo_file)
 
-        ' xx and ci are the same object, so the values set through xx are what every table
-        ' receives from ci below.
-        xx = ci
-        xx.DatabaseName = Trim(db_name)
-        xx.UserID = "sa"
-        xx.Password = "YOUR_PASSWORD"
+        ci.DatabaseName = Trim(db_name)
+        ci.UserID = "sa"
+        ci.Password = "YOUR_PASSWORD"
         tbs = repo.Database.Tables
         ' Each table carries its own logon, so every table in the template must be updated before
         ' printing.
@@ -152,7 +148,6 @@ Public Class ReportPrinter
         Dim tbli As New CrystalDecisions.Shared.TableLogOnInfo
         Dim tblis As New CrystalDecisions.Shared.TableLogOnInfos
         Dim ci As New CrystalDecisions.Shared.ConnectionInfo
-        Dim xx As CrystalDecisions.Shared.ConnectionInfo
         Dim pd As PrintForm
         Dim frm As Form1
         Dim text31, text41, text61, text81, text21, text72, text92, text112 As CrystalDecisions.CrystalReports.Engine.TextObject
@@ -195,10 +190,9 @@ Public Class ReportPrinter
 
         repo.Load(repo_file)
 
-        xx = ci
-        xx.DatabaseName = db_name
-        xx.UserID = "sa"
-        xx.Password = xpass
+        ci.DatabaseName = db_name
+        ci.UserID = "sa"
+        ci.Password = xpass
 
         tbs = repo.Database.Tables
         For Each tb In tbs
@@ -258,7 +252,6 @@ Public Class ReportPrinter
         Dim tbli As New CrystalDecisions.Shared.TableLogOnInfo
         Dim tblis As New CrystalDecisions.Shared.TableLogOnInfos
         Dim ci As New CrystalDecisions.Shared.ConnectionInfo
-        Dim xx As CrystalDecisions.Shared.ConnectionInfo
         Dim pd As PrintForm
         Dim frm As Form1
         Dim text31, text41, text61, text81, text21, text141, text152, text172 As CrystalDecisions.CrystalReports.Engine.TextObject
@@ -324,10 +317,9 @@ Public Class ReportPrinter
         Dim repo11 As New CrystalDecisions.CrystalReports.Engine.ReportDocument
         repo11.Load(repo_file)
 
-        xx = ci
-        xx.DatabaseName = Trim(db_name)
-        xx.UserID = "sa"
-        xx.Password = "YOUR_PASSWORD"
+        ci.DatabaseName = Trim(db_name)
+        ci.UserID = "sa"
+        ci.Password = "YOUR_PASSWORD"
         tbs = repo11.Database.Tables
         For Each tb In tbs
             tbli = tb.LogOnInfo

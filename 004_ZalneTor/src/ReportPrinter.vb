@@ -275,12 +275,12 @@ Public Class ReportPrinter
         Dim bb As String
         Dim cc As String
         Dim dd As String
-        Dim ff As String
+        Dim job_order_number As String
         Dim hh As String
 
         Do While rec.EOF = False
             Dim ee As String
-            Dim ii As String
+            Dim picture_path As String
 
             ' Assigning a null field to a String raises an exception, so f1 through f7 must hold
             ' values.
@@ -292,15 +292,15 @@ Public Class ReportPrinter
             dd = rec.Fields("f6").Value
             ee = rec.Fields("f7").Value
             ' Appending a space turns a null f8 or f15 into a single space instead of an error.
-            ff = rec.Fields("f8").Value & " "
+            job_order_number = rec.Fields("f8").Value & " "
             hh = rec.Fields("f15").Value & " "
             ' A null f13 becomes a space, which Trim turns to empty, so that row gets no picture.
-            ii = Trim(IIf(IsDBNull(rec.Fields("f13").Value) = True, " ", rec.Fields("f13").Value))
+            picture_path = Trim(IIf(IsDBNull(rec.Fields("f13").Value) = True, " ", rec.Fields("f13").Value))
 
-            If ii <> "" Then
-                If IO.File.Exists(ii) = True Then
+            If picture_path <> "" Then
+                If IO.File.Exists(picture_path) = True Then
 
-                    frm.PictureBox1.BackgroundImage = Image.FromFile(ii)
+                    frm.PictureBox1.BackgroundImage = Image.FromFile(picture_path)
                     fs1 = New System.IO.MemoryStream()
                     frm.PictureBox1.BackgroundImage.Save(fs1, frm.PictureBox1.BackgroundImage.RawFormat)
                     imgg = fs1.ToArray()
@@ -314,30 +314,30 @@ Public Class ReportPrinter
         Loop
 
 
-        Dim repo11 As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-        repo11.Load(repo_file)
+        Dim repo As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+        repo.Load(repo_file)
 
         ci.DatabaseName = Trim(db_name)
         ci.UserID = "sa"
         ci.Password = "YOUR_PASSWORD"
-        tbs = repo11.Database.Tables
+        tbs = repo.Database.Tables
         For Each tb In tbs
             tbli = tb.LogOnInfo
             tbli.ConnectionInfo = ci
             tb.ApplyLogOnInfo(tbli)
         Next tb
 
-        text31 = repo11.ReportDefinition.ReportObjects.Item("text13")
+        text31 = repo.ReportDefinition.ReportObjects.Item("text13")
 
-        text41 = repo11.ReportDefinition.ReportObjects.Item("text14")
+        text41 = repo.ReportDefinition.ReportObjects.Item("text14")
 
-        text61 = repo11.ReportDefinition.ReportObjects.Item("text15")
+        text61 = repo.ReportDefinition.ReportObjects.Item("text15")
 
-        text152 = repo11.ReportDefinition.ReportObjects.Item("text16")
-        text141 = repo11.ReportDefinition.ReportObjects.Item("text17")
-        text172 = repo11.ReportDefinition.ReportObjects.Item("text18")
-        text21 = repo11.ReportDefinition.ReportObjects.Item("text2")
-        text81 = repo11.ReportDefinition.ReportObjects.Item("text25")
+        text152 = repo.ReportDefinition.ReportObjects.Item("text16")
+        text141 = repo.ReportDefinition.ReportObjects.Item("text17")
+        text172 = repo.ReportDefinition.ReportObjects.Item("text18")
+        text21 = repo.ReportDefinition.ReportObjects.Item("text2")
+        text81 = repo.ReportDefinition.ReportObjects.Item("text25")
 
         ' These take the values of the last row in the loop. Mapping: text13 f1, text14 f4, text15
         ' f2, text16 f3, text17 f5, text18 f6, text25 f15.
@@ -350,7 +350,7 @@ Public Class ReportPrinter
         text81.Text = hh
 
         ' The heading wraps f8 in parentheses; f8 already ends with the space added above.
-        text21.Text = "امر شغل رقم ( " & ff & " )"
+        text21.Text = "امر شغل رقم ( " & job_order_number & " )"
         text152.Text = bb
         text141.Text = cc
         text172.Text = dd
@@ -358,9 +358,9 @@ Public Class ReportPrinter
         If pd.PrintDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
 
 
-            repo11.PrintOptions.PrinterName = pd.PrintDialog1.PrinterSettings.PrinterName
+            repo.PrintOptions.PrinterName = pd.PrintDialog1.PrinterSettings.PrinterName
 
-            repo11.PrintToPrinter(pd.PrintDialog1.PrinterSettings.Copies, False, pd.PrintDialog1.PrinterSettings.FromPage, pd.PrintDialog1.PrinterSettings.ToPage)
+            repo.PrintToPrinter(pd.PrintDialog1.PrinterSettings.Copies, False, pd.PrintDialog1.PrinterSettings.FromPage, pd.PrintDialog1.PrinterSettings.ToPage)
 
 
         End If

@@ -378,8 +378,7 @@ Public Class ReportPrinter
         ' file may not exist.
         Try
             bmp = New Bitmap(qr.Encode(xx))
-            Dim pt As Bitmap = bmp
-            pt.Save(xfile, System.Drawing.Imaging.ImageFormat.Bmp)
+            bmp.Save(xfile, System.Drawing.Imaging.ImageFormat.Bmp)
 
         Catch ex As Exception
 

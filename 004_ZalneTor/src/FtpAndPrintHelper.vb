@@ -253,9 +253,7 @@ error_:
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
-        Dim myTables As CrystalDecisions.CrystalReports.Engine.Tables
-        myTables = rptobj.Database.Tables
-        For Each aTable In myTables
+        For Each aTable In rptobj.Database.Tables
             myTableLogOnInfo = aTable.LogOnInfo
             myTableLogOnInfo.ConnectionInfo = myConnectionInfo
             aTable.ApplyLogOnInfo(myTableLogOnInfo)
@@ -286,9 +284,7 @@ error_:
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
-        Dim myTables As CrystalDecisions.CrystalReports.Engine.Tables
-        myTables = rptobj.Database.Tables
-        For Each aTable In myTables
+        For Each aTable In rptobj.Database.Tables
             myTableLogOnInfo = aTable.LogOnInfo
             myTableLogOnInfo.ConnectionInfo = myConnectionInfo
             aTable.ApplyLogOnInfo(myTableLogOnInfo)
@@ -320,9 +316,7 @@ error_:
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
-        Dim myTables As CrystalDecisions.CrystalReports.Engine.Tables
-        myTables = rptobj.Database.Tables
-        For Each aTable In myTables
+        For Each aTable In rptobj.Database.Tables
             myTableLogOnInfo = aTable.LogOnInfo
             myTableLogOnInfo.ConnectionInfo = myConnectionInfo
             aTable.ApplyLogOnInfo(myTableLogOnInfo)
@@ -359,9 +353,7 @@ error_:
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
-        Dim myTables As CrystalDecisions.CrystalReports.Engine.Tables
-        myTables = rptobj.Database.Tables
-        For Each aTable In myTables
+        For Each aTable In rptobj.Database.Tables
             myTableLogOnInfo = aTable.LogOnInfo
             myTableLogOnInfo.ConnectionInfo = myConnectionInfo
             aTable.ApplyLogOnInfo(myTableLogOnInfo)
@@ -392,9 +384,7 @@ error_:
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
-        Dim myTables As CrystalDecisions.CrystalReports.Engine.Tables
-        myTables = rptobj.Database.Tables
-        For Each aTable In myTables
+        For Each aTable In rptobj.Database.Tables
             myTableLogOnInfo = aTable.LogOnInfo
             myTableLogOnInfo.ConnectionInfo = myConnectionInfo
             aTable.ApplyLogOnInfo(myTableLogOnInfo)
@@ -433,9 +423,7 @@ error_:
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
-        Dim myTables As CrystalDecisions.CrystalReports.Engine.Tables
-        myTables = rptobj.Database.Tables
-        For Each aTable In myTables
+        For Each aTable In rptobj.Database.Tables
             myTableLogOnInfo = aTable.LogOnInfo
             myTableLogOnInfo.ConnectionInfo = myConnectionInfo
             aTable.ApplyLogOnInfo(myTableLogOnInfo)
@@ -480,9 +468,7 @@ error_:
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
-        Dim myTables As CrystalDecisions.CrystalReports.Engine.Tables
-        myTables = rptobj.Database.Tables
-        For Each aTable In myTables
+        For Each aTable In rptobj.Database.Tables
             myTableLogOnInfo = aTable.LogOnInfo
             myTableLogOnInfo.ConnectionInfo = myConnectionInfo
             aTable.ApplyLogOnInfo(myTableLogOnInfo)
@@ -516,9 +502,7 @@ error_:
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
-        Dim myTables As CrystalDecisions.CrystalReports.Engine.Tables
-        myTables = rptobj.Database.Tables
-        For Each aTable In myTables
+        For Each aTable In rptobj.Database.Tables
             myTableLogOnInfo = aTable.LogOnInfo
             myTableLogOnInfo.ConnectionInfo = myConnectionInfo
             aTable.ApplyLogOnInfo(myTableLogOnInfo)
@@ -661,9 +645,7 @@ error_:
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
-        Dim myTables As CrystalDecisions.CrystalReports.Engine.Tables
-        myTables = rptobj.Database.Tables
-        For Each aTable In myTables
+        For Each aTable In rptobj.Database.Tables
             myTableLogOnInfo = aTable.LogOnInfo
             myTableLogOnInfo.ConnectionInfo = myConnectionInfo
             aTable.ApplyLogOnInfo(myTableLogOnInfo)
@@ -701,9 +683,7 @@ error_:
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
-        Dim myTables As CrystalDecisions.CrystalReports.Engine.Tables
-        myTables = rptobj.Database.Tables
-        For Each aTable In myTables
+        For Each aTable In rptobj.Database.Tables
             myTableLogOnInfo = aTable.LogOnInfo
             myTableLogOnInfo.ConnectionInfo = myConnectionInfo
             aTable.ApplyLogOnInfo(myTableLogOnInfo)
@@ -735,9 +715,7 @@ error_:
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
-        Dim myTables As CrystalDecisions.CrystalReports.Engine.Tables
-        myTables = rptobj.Database.Tables
-        For Each aTable In myTables
+        For Each aTable In rptobj.Database.Tables
             myTableLogOnInfo = aTable.LogOnInfo
             myTableLogOnInfo.ConnectionInfo = myConnectionInfo
             aTable.ApplyLogOnInfo(myTableLogOnInfo)
@@ -955,9 +933,7 @@ error_:
         End With
 
         Dim aTable As CrystalDecisions.CrystalReports.Engine.Table
-        Dim myTables As CrystalDecisions.CrystalReports.Engine.Tables
-        myTables = rptobj.Database.Tables
-        For Each aTable In myTables
+        For Each aTable In rptobj.Database.Tables
             myTableLogOnInfo = aTable.LogOnInfo
             myTableLogOnInfo.ConnectionInfo = myConnectionInfo
             aTable.ApplyLogOnInfo(myTableLogOnInfo)

@@ -15,7 +15,6 @@ Public Class ReportPrinter
     Function prn_pict(ByVal db_name As String, ByVal repo_file As String) As Boolean
         Dim rec As New ADODB.Recordset
         Dim repo As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-        Dim tbs As CrystalDecisions.CrystalReports.Engine.Tables
         Dim tb As CrystalDecisions.CrystalReports.Engine.Table
         Dim tbli As New CrystalDecisions.Shared.TableLogOnInfo
         Dim tblis As New CrystalDecisions.Shared.TableLogOnInfos
@@ -103,10 +102,9 @@ Public Class ReportPrinter
         ci.DatabaseName = Trim(db_name)
         ci.UserID = "sa"
         ci.Password = "YOUR_PASSWORD"
-        tbs = repo.Database.Tables
         ' Each table carries its own logon, so every table in the template must be updated before
         ' printing.
-        For Each tb In tbs
+        For Each tb In repo.Database.Tables
             tbli = tb.LogOnInfo
             tbli.ConnectionInfo = ci
             tb.ApplyLogOnInfo(tbli)
@@ -143,7 +141,6 @@ Public Class ReportPrinter
         Dim rec1 As New ADODB.Recordset
         Dim path, path1, path2, path3, path4, path5, path6, path7, path8, path9 As String
         Dim repo As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-        Dim tbs As CrystalDecisions.CrystalReports.Engine.Tables
         Dim tb As CrystalDecisions.CrystalReports.Engine.Table
         Dim tbli As New CrystalDecisions.Shared.TableLogOnInfo
         Dim tblis As New CrystalDecisions.Shared.TableLogOnInfos
@@ -194,15 +191,13 @@ Public Class ReportPrinter
         ci.UserID = "sa"
         ci.Password = xpass
 
-        tbs = repo.Database.Tables
-        For Each tb In tbs
+        For Each tb In repo.Database.Tables
             tbli = tb.LogOnInfo
             tbli.ConnectionInfo = ci
             tb.ApplyLogOnInfo(tbli)
         Next tb
         ' Subreport tables are not in the main report's table list and need their own logon.
-        tbs = repo.Subreports.Item("rep2").Database.Tables
-        For Each tb In tbs
+        For Each tb In repo.Subreports.Item("rep2").Database.Tables
             tbli = tb.LogOnInfo
             tbli.ConnectionInfo = ci
             tb.ApplyLogOnInfo(tbli)
@@ -247,7 +242,6 @@ Public Class ReportPrinter
     ''' </summary>
     Function prn_photo(ByVal db_name As String, ByVal repo_file As String, ByVal svr As String) As Boolean
         Dim rec As New ADODB.Recordset
-        Dim tbs As CrystalDecisions.CrystalReports.Engine.Tables
         Dim tb As CrystalDecisions.CrystalReports.Engine.Table
         Dim tbli As New CrystalDecisions.Shared.TableLogOnInfo
         Dim tblis As New CrystalDecisions.Shared.TableLogOnInfos
@@ -320,8 +314,7 @@ Public Class ReportPrinter
         ci.DatabaseName = Trim(db_name)
         ci.UserID = "sa"
         ci.Password = "YOUR_PASSWORD"
-        tbs = repo.Database.Tables
-        For Each tb In tbs
+        For Each tb In repo.Database.Tables
             tbli = tb.LogOnInfo
             tbli.ConnectionInfo = ci
             tb.ApplyLogOnInfo(tbli)

@@ -725,9 +725,9 @@ error_:
         pageMarginsinfo.topMargin = top_m
         rptobj.PrintOptions.ApplyPageMargins(pageMarginsinfo)
 
-        Dim myf As Section
-        myf = rptobj.ReportDefinition.Sections.Item("section3")
-        myf.Height = 10
+        Dim report_section As Section
+        report_section = rptobj.ReportDefinition.Sections.Item("section3")
+        report_section.Height = 10
 
         Dim oField As CrystalDecisions.CrystalReports.Engine.TextObject
         oField = rptobj.ReportDefinition.ReportObjects.Item("f11")

@@ -15,12 +15,10 @@ Public Class ReportPrinter
     Function prn_pict(ByVal db_name As String, ByVal repo_file As String) As Boolean
         Dim rec As New ADODB.Recordset
         Dim repo As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-        Dim tbs As CrystalDecisions.CrystalReports.Engine.Tables
         Dim tb As CrystalDecisions.CrystalReports.Engine.Table
         Dim tbli As New CrystalDecisions.Shared.TableLogOnInfo
         Dim tblis As New CrystalDecisions.Shared.TableLogOnInfos
         Dim ci As New CrystalDecisions.Shared.ConnectionInfo
-        Dim xx As CrystalDecisions.Shared.ConnectionInfo
         Dim pd As PrintForm
         Dim frm As Form1
 
@@ -36,7 +34,7 @@ Public Class ReportPrinter
 
         ' Clearing first means the image table holds only what this call inserts.
         DatabaseConnection.Execute("delete from image")
-        rec.Open("select * from [print]", DatabaseConnection, -1, -1)
+        rec.Open("select * from [print]", DatabaseConnection, CursorTypeEnum.adOpenUnspecified, LockTypeEnum.adLockUnspecified)
         frm = New Form1
 
         Dim strq As String = "INSERT INTO image VALUES(@f1,@photo)"
@@ -101,16 +99,12 @@ Public Class ReportPrinter
         Next
         repo.Load(repo_file)
 
-        ' xx and ci are the same object, so the values set through xx are what every table
-        ' receives from ci below.
-        xx = ci
-        xx.DatabaseName = Trim(db_name)
-        xx.UserID = "sa"
-        xx.Password = "YOUR_PASSWORD"
-        tbs = repo.Database.Tables
+        ci.DatabaseName = Trim(db_name)
+        ci.UserID = "sa"
+        ci.Password = "YOUR_PASSWORD"
         ' Each table carries its own logon, so every table in the template must be updated before
         ' printing.
-        For Each tb In tbs
+        For Each tb In repo.Database.Tables
             tbli = tb.LogOnInfo
             tbli.ConnectionInfo = ci
             tb.ApplyLogOnInfo(tbli)
@@ -147,12 +141,10 @@ Public Class ReportPrinter
         Dim rec1 As New ADODB.Recordset
         Dim path, path1, path2, path3, path4, path5, path6, path7, path8, path9 As String
         Dim repo As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-        Dim tbs As CrystalDecisions.CrystalReports.Engine.Tables
         Dim tb As CrystalDecisions.CrystalReports.Engine.Table
         Dim tbli As New CrystalDecisions.Shared.TableLogOnInfo
         Dim tblis As New CrystalDecisions.Shared.TableLogOnInfos
         Dim ci As New CrystalDecisions.Shared.ConnectionInfo
-        Dim xx As CrystalDecisions.Shared.ConnectionInfo
         Dim pd As PrintForm
         Dim frm As Form1
         Dim text31, text41, text61, text81, text21, text72, text92, text112 As CrystalDecisions.CrystalReports.Engine.TextObject
@@ -195,20 +187,17 @@ Public Class ReportPrinter
 
         repo.Load(repo_file)
 
-        xx = ci
-        xx.DatabaseName = db_name
-        xx.UserID = "sa"
-        xx.Password = xpass
+        ci.DatabaseName = db_name
+        ci.UserID = "sa"
+        ci.Password = xpass
 
-        tbs = repo.Database.Tables
-        For Each tb In tbs
+        For Each tb In repo.Database.Tables
             tbli = tb.LogOnInfo
             tbli.ConnectionInfo = ci
             tb.ApplyLogOnInfo(tbli)
         Next tb
         ' Subreport tables are not in the main report's table list and need their own logon.
-        tbs = repo.Subreports.Item("rep2").Database.Tables
-        For Each tb In tbs
+        For Each tb In repo.Subreports.Item("rep2").Database.Tables
             tbli = tb.LogOnInfo
             tbli.ConnectionInfo = ci
             tb.ApplyLogOnInfo(tbli)
@@ -253,12 +242,10 @@ Public Class ReportPrinter
     ''' </summary>
     Function prn_photo(ByVal db_name As String, ByVal repo_file As String, ByVal svr As String) As Boolean
         Dim rec As New ADODB.Recordset
-        Dim tbs As CrystalDecisions.CrystalReports.Engine.Tables
         Dim tb As CrystalDecisions.CrystalReports.Engine.Table
         Dim tbli As New CrystalDecisions.Shared.TableLogOnInfo
         Dim tblis As New CrystalDecisions.Shared.TableLogOnInfos
         Dim ci As New CrystalDecisions.Shared.ConnectionInfo
-        Dim xx As CrystalDecisions.Shared.ConnectionInfo
         Dim pd As PrintForm
         Dim frm As Form1
         Dim text31, text41, text61, text81, text21, text141, text152, text172 As CrystalDecisions.CrystalReports.Engine.TextObject
@@ -282,12 +269,12 @@ Public Class ReportPrinter
         Dim bb As String
         Dim cc As String
         Dim dd As String
-        Dim ff As String
+        Dim job_order_number As String
         Dim hh As String
 
         Do While rec.EOF = False
             Dim ee As String
-            Dim ii As String
+            Dim picture_path As String
 
             ' Assigning a null field to a String raises an exception, so f1 through f7 must hold
             ' values.
@@ -299,15 +286,15 @@ Public Class ReportPrinter
             dd = rec.Fields("f6").Value
             ee = rec.Fields("f7").Value
             ' Appending a space turns a null f8 or f15 into a single space instead of an error.
-            ff = rec.Fields("f8").Value & " "
+            job_order_number = rec.Fields("f8").Value & " "
             hh = rec.Fields("f15").Value & " "
             ' A null f13 becomes a space, which Trim turns to empty, so that row gets no picture.
-            ii = Trim(IIf(IsDBNull(rec.Fields("f13").Value) = True, " ", rec.Fields("f13").Value))
+            picture_path = Trim(IIf(IsDBNull(rec.Fields("f13").Value) = True, " ", rec.Fields("f13").Value))
 
-            If ii <> "" Then
-                If IO.File.Exists(ii) = True Then
+            If picture_path <> "" Then
+                If IO.File.Exists(picture_path) = True Then
 
-                    frm.PictureBox1.BackgroundImage = Image.FromFile(ii)
+                    frm.PictureBox1.BackgroundImage = Image.FromFile(picture_path)
                     fs1 = New System.IO.MemoryStream()
                     frm.PictureBox1.BackgroundImage.Save(fs1, frm.PictureBox1.BackgroundImage.RawFormat)
                     imgg = fs1.ToArray()
@@ -321,31 +308,29 @@ Public Class ReportPrinter
         Loop
 
 
-        Dim repo11 As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-        repo11.Load(repo_file)
+        Dim repo As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+        repo.Load(repo_file)
 
-        xx = ci
-        xx.DatabaseName = Trim(db_name)
-        xx.UserID = "sa"
-        xx.Password = "YOUR_PASSWORD"
-        tbs = repo11.Database.Tables
-        For Each tb In tbs
+        ci.DatabaseName = Trim(db_name)
+        ci.UserID = "sa"
+        ci.Password = "YOUR_PASSWORD"
+        For Each tb In repo.Database.Tables
             tbli = tb.LogOnInfo
             tbli.ConnectionInfo = ci
             tb.ApplyLogOnInfo(tbli)
         Next tb
 
-        text31 = repo11.ReportDefinition.ReportObjects.Item("text13")
+        text31 = repo.ReportDefinition.ReportObjects.Item("text13")
 
-        text41 = repo11.ReportDefinition.ReportObjects.Item("text14")
+        text41 = repo.ReportDefinition.ReportObjects.Item("text14")
 
-        text61 = repo11.ReportDefinition.ReportObjects.Item("text15")
+        text61 = repo.ReportDefinition.ReportObjects.Item("text15")
 
-        text152 = repo11.ReportDefinition.ReportObjects.Item("text16")
-        text141 = repo11.ReportDefinition.ReportObjects.Item("text17")
-        text172 = repo11.ReportDefinition.ReportObjects.Item("text18")
-        text21 = repo11.ReportDefinition.ReportObjects.Item("text2")
-        text81 = repo11.ReportDefinition.ReportObjects.Item("text25")
+        text152 = repo.ReportDefinition.ReportObjects.Item("text16")
+        text141 = repo.ReportDefinition.ReportObjects.Item("text17")
+        text172 = repo.ReportDefinition.ReportObjects.Item("text18")
+        text21 = repo.ReportDefinition.ReportObjects.Item("text2")
+        text81 = repo.ReportDefinition.ReportObjects.Item("text25")
 
         ' These take the values of the last row in the loop. Mapping: text13 f1, text14 f4, text15
         ' f2, text16 f3, text17 f5, text18 f6, text25 f15.
@@ -358,7 +343,7 @@ Public Class ReportPrinter
         text81.Text = hh
 
         ' The heading wraps f8 in parentheses; f8 already ends with the space added above.
-        text21.Text = "امر شغل رقم ( " & ff & " )"
+        text21.Text = "امر شغل رقم ( " & job_order_number & " )"
         text152.Text = bb
         text141.Text = cc
         text172.Text = dd
@@ -366,9 +351,9 @@ Public Class ReportPrinter
         If pd.PrintDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
 
 
-            repo11.PrintOptions.PrinterName = pd.PrintDialog1.PrinterSettings.PrinterName
+            repo.PrintOptions.PrinterName = pd.PrintDialog1.PrinterSettings.PrinterName
 
-            repo11.PrintToPrinter(pd.PrintDialog1.PrinterSettings.Copies, False, pd.PrintDialog1.PrinterSettings.FromPage, pd.PrintDialog1.PrinterSettings.ToPage)
+            repo.PrintToPrinter(pd.PrintDialog1.PrinterSettings.Copies, False, pd.PrintDialog1.PrinterSettings.FromPage, pd.PrintDialog1.PrinterSettings.ToPage)
 
 
         End If
@@ -386,8 +371,7 @@ Public Class ReportPrinter
         ' file may not exist.
         Try
             bmp = New Bitmap(qr.Encode(xx))
-            Dim pt As Bitmap = bmp
-            pt.Save(xfile, System.Drawing.Imaging.ImageFormat.Bmp)
+            bmp.Save(xfile, System.Drawing.Imaging.ImageFormat.Bmp)
 
         Catch ex As Exception
 

@@ -17,8 +17,7 @@ Public Class UpdateClient
             requestStream.Close()
         End Using
         ftpwebrequest.GetResponse().Close()
-        Dim x As String = "ok"
-        Return x
+        Return "ok"
     End Function
 
 

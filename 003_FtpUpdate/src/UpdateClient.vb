@@ -63,7 +63,7 @@ ERR1:
     Public Function get_file(ByVal xsvr As String, ByVal xuser As String, ByVal xpass As String, ByVal yt As String, ByVal path As String, ByVal xfile As String) As Boolean
         up_file = ""
         Dim arr() As String
-        Dim sx As String
+        Dim listing_line As String
         Dim xc, px, len_f As Integer
         Dim xup_d, xcompt As Date
         Dim objftp As FtpWebRequest
@@ -90,19 +90,19 @@ ERR1:
             arr = Split(strLine, vbCrLf)
             For xc = 0 To UBound(arr)
                 If Len(arr(xc)) > 0 Then
-                    sx = arr(xc)
-                    px = InStr(1, sx, xfile)
+                    listing_line = arr(xc)
+                    px = InStr(1, listing_line, xfile)
                     If px > 0 Then
-                        up_file = Mid(sx, px, len_f)
+                        up_file = Mid(listing_line, px, len_f)
                         If up_file = xfile Then
                             get_file = True
-                            GoTo le_goo
+                            GoTo close_listing
                         End If
                     End If
                 End If
             Next xc
         Loop
-le_goo:
+close_listing:
         reader.Close()
         objResponse.Close()
         Exit Function

@@ -114,7 +114,7 @@ error_g:
         On Error GoTo upError
         Dim arr() As String
         Dim xc, px, len_f As Integer
-        Dim sx, file_n As String
+        Dim listing_line, file_n As String
         Dim x_date, x_dated As Date
         Dim objftp As FtpWebRequest
         objftp = WebRequest.Create("ftp://updates.example")
@@ -129,11 +129,10 @@ error_g:
         objResponse = objftp.GetResponse()
         stream = objResponse.GetResponseStream()
         reader = New System.IO.StreamReader(stream)
-        Dim y_f As String = yt
         Dim year_n, month_n, day_n, min_n As Integer
         Dim hour_n, len_y, sec_n As Integer
         Dim xd_z, xd_t, xd_dd As Date
-        len_y = Len(y_f)
+        len_y = Len(yt)
         x_dated = #1/1/2004#
         Do
             strLine = reader.ReadLine
@@ -141,16 +140,16 @@ error_g:
             arr = Split(strLine, vbCrLf)
             For xc = 0 To UBound(arr)
                 If Len(arr(xc)) > 0 Then
-                    sx = arr(xc)
-                    If InStr(UCase(sx), UCase(y_f)) > 0 Then
-                        px = InStr(1, UCase(sx), UCase(y_f))
-                        file_n = Mid(sx, px, 28 + len_y)
+                    listing_line = arr(xc)
+                    If InStr(UCase(listing_line), UCase(yt)) > 0 Then
+                        px = InStr(1, UCase(listing_line), UCase(yt))
+                        file_n = Mid(listing_line, px, 28 + len_y)
                         year_n = CInt(Mid(Trim(file_n), len_y + 1, 4))
-                        day_n = CInt(Mid(Trim(file_n), len_y + 6, 2))
-                        month_n = CInt(Mid(Trim(file_n), len_y + 9, 2))
+                        month_n = CInt(Mid(Trim(file_n), len_y + 6, 2))
+                        day_n = CInt(Mid(Trim(file_n), len_y + 9, 2))
                         hour_n = CInt(Mid(Trim(file_n), len_y + 12, 2))
                         min_n = CInt(Mid(Trim(file_n), len_y + 15, 2))
-                        xd_z = DateSerial(year_n, day_n, month_n)
+                        xd_z = DateSerial(year_n, month_n, day_n)
                         xd_t = TimeSerial(hour_n, min_n, sec_n)
                         xd_dd = xd_z & " " & xd_t
                         If xd_dd > x_dated Then
@@ -167,15 +166,15 @@ error_g:
             p = Trim(p & "\")
         End If
         p = p
-        Dim u_date As Integer
+        Dim file_number As Integer
         Dim x_dd As New my_date
-        u_date = FreeFile()
+        file_number = FreeFile()
         If Dir(p & "Update" & Trim(Str(prg)) & ".TAM") = "" Then
         Else
-            FileOpen(u_date, p & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(x_dd))
-            FileGet(u_date, x_dd, 1)
+            FileOpen(file_number, p & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(x_dd))
+            FileGet(file_number, x_dd, 1)
             x_date = x_dd.xd
-            FileClose(u_date) 'close del file up_date
+            FileClose(file_number) 'close del file up_date
         End If
         If xu_date > x_date Then
             get_update = up_file
@@ -371,7 +370,7 @@ upError:
         On Error GoTo upError
         Dim arr() As String
         Dim xc, px, len_f As Integer
-        Dim sx, file_n As String
+        Dim listing_line, file_n As String
         Dim x_date, x_dated As Date
         Dim objftp As FtpWebRequest
         objftp = WebRequest.Create("ftp://" & My.Settings.UpdateLServer & "/Updates")
@@ -387,11 +386,10 @@ upError:
         objResponse = objftp.GetResponse()
         stream = objResponse.GetResponseStream()
         reader = New System.IO.StreamReader(stream)
-        Dim y_f As String = yt
         Dim year_n, month_n, day_n, min_n As Integer
         Dim hour_n, len_y, sec_n As Integer
         Dim xd_z, xd_t, xd_dd As Date
-        len_y = Len(y_f)
+        len_y = Len(yt)
         x_dated = #1/1/2004#
         Do
             strLine = reader.ReadLine
@@ -399,16 +397,16 @@ upError:
             arr = Split(strLine, vbCrLf)
             For xc = 0 To UBound(arr)
                 If Len(arr(xc)) > 0 Then
-                    sx = arr(xc)
-                    If InStr(sx, y_f) > 0 Then
-                        px = InStr(1, sx, y_f)
-                        file_n = Mid(sx, px, 28 + len_y)
+                    listing_line = arr(xc)
+                    If InStr(listing_line, yt) > 0 Then
+                        px = InStr(1, listing_line, yt)
+                        file_n = Mid(listing_line, px, 28 + len_y)
                         year_n = CInt(Mid(Trim(file_n), len_y + 1, 4))
-                        day_n = CInt(Mid(Trim(file_n), len_y + 6, 2))
-                        month_n = CInt(Mid(Trim(file_n), len_y + 9, 2))
+                        month_n = CInt(Mid(Trim(file_n), len_y + 6, 2))
+                        day_n = CInt(Mid(Trim(file_n), len_y + 9, 2))
                         hour_n = CInt(Mid(Trim(file_n), len_y + 12, 2))
                         min_n = CInt(Mid(Trim(file_n), len_y + 15, 2))
-                        xd_z = DateSerial(year_n, day_n, month_n)
+                        xd_z = DateSerial(year_n, month_n, day_n)
                         xd_t = TimeSerial(hour_n, min_n, sec_n)
                         xd_dd = xd_z & " " & xd_t
                         If xd_dd > x_dated Then
@@ -426,16 +424,16 @@ upError:
             p = Trim(p & "\")
         End If
         p = p
-        Dim u_date As Integer
+        Dim file_number As Integer
         Dim x_dd As New my_date
-        u_date = FreeFile()
+        file_number = FreeFile()
 
         If Dir(p & "Update" & Trim(Str(prg)) & ".TAM") = "" Then
         Else
-            FileOpen(u_date, p & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(x_dd))
-            FileGet(u_date, x_dd, 1)
+            FileOpen(file_number, p & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(x_dd))
+            FileGet(file_number, x_dd, 1)
             x_date = x_dd.xd
-            FileClose(u_date) 'close del file up_date
+            FileClose(file_number) 'close del file up_date
         End If
         If xu_date > x_date Then
             get_updateL = up_file

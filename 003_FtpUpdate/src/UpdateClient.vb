@@ -236,7 +236,6 @@ upError:
         Return False
     End Function
     Public Function down_sec(ByVal xsec_f As String, ByVal down_p As String, ByVal yuser As String, ByVal ypass As String) As Boolean
-        Dim xsvr As String = xsec_f
 
         Dim fileData As Byte()
         Dim wclient As New WebClient
@@ -248,15 +247,15 @@ upError:
         'reads the file to be updated as byte array  
 
         Try
-            If Not IsPlainFileName(xsvr) Then
+            If Not IsPlainFileName(xsec_f) Then
                 Return False
             End If
 
-            fileData = wclient.DownloadData("ftp://updates.example/" & xsvr)
+            fileData = wclient.DownloadData("ftp://updates.example/" & xsec_f)
 
 
             'create a new file and write the updated contents into the file   
-            Dim s As FileStream = File.Create(down_p & xsvr)
+            Dim s As FileStream = File.Create(down_p & xsec_f)
 
             s.Write(fileData, 0, fileData.Length)
             s.Close()

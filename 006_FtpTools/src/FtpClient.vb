@@ -116,29 +116,29 @@ Public Class FtpClient
     Public Function get_file(ByVal xsvr As String, ByVal xuser As String, ByVal xpass As String, ByVal yt As String, ByVal path As String, ByVal xfile As String) As Boolean
         up_file = ""
 
-        Dim FTPUpdates As FtpWebRequest
+        Dim listing_request As FtpWebRequest
 
 
-        FTPUpdates = CType(WebRequest.Create(xsvr), FtpWebRequest)
+        listing_request = CType(WebRequest.Create(xsvr), FtpWebRequest)
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
-        FTPUpdates.Proxy = myproxy
-        FTPUpdates.Credentials = New NetworkCredential(xuser, xpass)
+        listing_request.Proxy = myproxy
+        listing_request.Credentials = New NetworkCredential(xuser, xpass)
 
-        FTPUpdates.Method = WebRequestMethods.Ftp.ListDirectoryDetails
+        listing_request.Method = WebRequestMethods.Ftp.ListDirectoryDetails
         On Error GoTo L1
-        Dim FTPresponse As FtpWebResponse = CType(FTPUpdates.GetResponse(), FtpWebResponse)
+        Dim FTPresponse As FtpWebResponse = CType(listing_request.GetResponse(), FtpWebResponse)
         Dim FTPStream As Stream = FTPresponse.GetResponseStream()
         Dim FTPread As New StreamReader(FTPStream)
         Dim ftp_file As String
         Dim ARY() As String
         Dim i As Integer
-        Dim down_file As String
-        Dim indx, zz As Integer
-        Dim yxx As String
+        Dim listing_line As String
+        Dim indx, name_length As Integer
+        Dim file_name As String
         Dim ss As String
         ss = yt
-        zz = Len(xfile)
+        name_length = Len(xfile)
         Dim my_min As Date = #12/31/2000#
         get_file = False
         While True
@@ -150,11 +150,11 @@ Public Class FtpClient
             ARY = Split(ftp_file, vbCrLf)
             For i = 0 To UBound(ARY)
                 If Len(ARY(i)) > 0 Then
-                    down_file = ARY(i)
-                    indx = InStr(1, down_file, xfile)
+                    listing_line = ARY(i)
+                    indx = InStr(1, listing_line, xfile)
                     If indx > 0 Then
-                        yxx = Mid(down_file, indx, zz)
-                        If yxx = xfile Then
+                        file_name = Mid(listing_line, indx, name_length)
+                        If file_name = xfile Then
                             get_file = True
 
                             Exit While

@@ -240,7 +240,7 @@ L1:
         Dim ftp_file As String
         Dim ARY() As String
         Dim i As Integer
-        Dim down_file As String
+        Dim listing_line As String
         Dim xkind As String
         Dim indx As Integer
         Dim xyear As Integer
@@ -251,12 +251,10 @@ L1:
         Dim xdate As Date
         Dim xtime As Date
         Dim xdatetime As Date
-        Dim my_min As Date = #12/31/2000#
-        Dim yxx As String
-        Dim ss As String
-        ss = yt
-        Dim zz As Integer
-        zz = Len(ss)
+        Dim latest_date As Date = #12/31/2000#
+        Dim file_name As String
+        Dim prefix_length As Integer
+        prefix_length = Len(yt)
         While True
             ftp_file = FTPread.ReadLine()
 
@@ -266,25 +264,25 @@ L1:
             ARY = Split(ftp_file, vbCrLf)
             For i = 0 To UBound(ARY)
                 If Len(ARY(i)) > 0 Then
-                    down_file = ARY(i)
+                    listing_line = ARY(i)
 
-                    If InStr(UCase(down_file), UCase(ss)) > 0 Then
+                    If InStr(UCase(listing_line), UCase(yt)) > 0 Then
 
-                        indx = InStr(1, UCase(down_file), UCase(ss))
-                        yxx = Mid(down_file, indx, 28 + zz)
-                        xyear = Mid(Trim(yxx), zz + 1, 4)
-                        xhour = Mid(Trim(yxx), zz + 12, 2)
-                        xday = Mid(Trim(yxx), zz + 9, 2)
-                        xmont = Mid(Trim(yxx), zz + 6, 2)
-                        xmin = Mid(Trim(yxx), zz + 15, 2)
+                        indx = InStr(1, UCase(listing_line), UCase(yt))
+                        file_name = Mid(listing_line, indx, 28 + prefix_length)
+                        xyear = Mid(Trim(file_name), prefix_length + 1, 4)
+                        xhour = Mid(Trim(file_name), prefix_length + 12, 2)
+                        xday = Mid(Trim(file_name), prefix_length + 9, 2)
+                        xmont = Mid(Trim(file_name), prefix_length + 6, 2)
+                        xmin = Mid(Trim(file_name), prefix_length + 15, 2)
                         xdate = DateSerial(xyear, xmont, xday)
                         xtime = TimeSerial(xhour, xmin, 0)
                         xdatetime = xdate & " " & xtime
-                        If xdatetime > my_min Then
+                        If xdatetime > latest_date Then
 
-                            my_min = xdatetime
+                            latest_date = xdatetime
 
-                            up_file = yxx
+                            up_file = file_name
 
                         End If
 
@@ -296,7 +294,7 @@ L1:
             Next
 
         End While
-        xu_date = my_min
+        xu_date = latest_date
 
         Dim y_path As String
         y_path = path
@@ -308,16 +306,16 @@ L1:
 
         Dim file_DATE As Date
         Dim m_mydate As my_date
-        Dim MY_VAL As Integer
-        MY_VAL = FreeFile()
+        Dim file_number As Integer
+        file_number = FreeFile()
 
         If Dir(path & "Update" & Trim(Str(prg)) & ".TAM", FileAttribute.Normal) = "" Then
 
         Else
-            FileSystem.FileOpen(MY_VAL, path & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(m_mydate))
-            FileGet(MY_VAL, m_mydate, 1)
+            FileSystem.FileOpen(file_number, path & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(m_mydate))
+            FileGet(file_number, m_mydate, 1)
             file_DATE = m_mydate.xd
-            FileSystem.FileClose(MY_VAL)
+            FileSystem.FileClose(file_number)
         End If
 
         If xu_date > file_DATE Then
@@ -594,7 +592,7 @@ L0:
         Dim ftp_file As String
         Dim ARY() As String
         Dim i As Integer
-        Dim down_file As String
+        Dim listing_line As String
         Dim xkind As String
         Dim indx As Integer
         Dim xyear As Integer
@@ -605,12 +603,10 @@ L0:
         Dim xdate As Date
         Dim xtime As Date
         Dim xdatetime As Date
-        Dim my_min As Date = #12/31/2000#
-        Dim yxx As String
-        Dim ss As String
-        ss = yt
-        Dim zz As Integer
-        zz = Len(ss)
+        Dim latest_date As Date = #12/31/2000#
+        Dim file_name As String
+        Dim prefix_length As Integer
+        prefix_length = Len(yt)
         While True
             ftp_file = FTPread.ReadLine()
 
@@ -620,25 +616,25 @@ L0:
             ARY = Split(ftp_file, vbCrLf)
             For i = 0 To UBound(ARY)
                 If Len(ARY(i)) > 0 Then
-                    down_file = ARY(i)
+                    listing_line = ARY(i)
 
-                    If InStr(down_file, ss) > 0 Then
+                    If InStr(listing_line, yt) > 0 Then
 
-                        indx = InStr(1, down_file, ss)
-                        yxx = Mid(down_file, indx, 28 + zz)
-                        xyear = Mid(Trim(yxx), zz + 1, 4)
-                        xhour = Mid(Trim(yxx), zz + 12, 2)
-                        xday = Mid(Trim(yxx), zz + 9, 2)
-                        xmont = Mid(Trim(yxx), zz + 6, 2)
-                        xmin = Mid(Trim(yxx), zz + 15, 2)
+                        indx = InStr(1, listing_line, yt)
+                        file_name = Mid(listing_line, indx, 28 + prefix_length)
+                        xyear = Mid(Trim(file_name), prefix_length + 1, 4)
+                        xhour = Mid(Trim(file_name), prefix_length + 12, 2)
+                        xday = Mid(Trim(file_name), prefix_length + 9, 2)
+                        xmont = Mid(Trim(file_name), prefix_length + 6, 2)
+                        xmin = Mid(Trim(file_name), prefix_length + 15, 2)
                         xdate = DateSerial(xyear, xmont, xday)
                         xtime = TimeSerial(xhour, xmin, 0)
                         xdatetime = xdate & " " & xtime
-                        If xdatetime > my_min Then
+                        If xdatetime > latest_date Then
 
-                            my_min = xdatetime
+                            latest_date = xdatetime
 
-                            up_file = yxx
+                            up_file = file_name
 
                         End If
 
@@ -650,7 +646,7 @@ L0:
             Next
 
         End While
-        xu_date = my_min
+        xu_date = latest_date
 
         Dim y_path As String
         y_path = path
@@ -662,16 +658,16 @@ L0:
 
         Dim file_DATE As Date
         Dim m_mydate As my_date
-        Dim MY_VAL As Integer
-        MY_VAL = FreeFile()
+        Dim file_number As Integer
+        file_number = FreeFile()
 
         If Dir(path & "Update" & Trim(Str(prg)) & ".TAM", FileAttribute.Normal) = "" Then
 
         Else
-            FileSystem.FileOpen(MY_VAL, path & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(m_mydate))
-            FileGet(MY_VAL, m_mydate, 1)
+            FileSystem.FileOpen(file_number, path & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(m_mydate))
+            FileGet(file_number, m_mydate, 1)
             file_DATE = m_mydate.xd
-            FileSystem.FileClose(MY_VAL)
+            FileSystem.FileClose(file_number)
         End If
 
         If xu_date > file_DATE Then

@@ -401,7 +401,6 @@ L0:
 
     Public Function down_sec(ByVal xsec_f As String, ByVal down_p As String, ByVal yuser As String, ByVal ypass As String) As Boolean
 
-        Dim xsec_file As String = xsec_f
         Dim ftp_conn As System.Net.WebClient = New System.Net.WebClient
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
@@ -410,12 +409,12 @@ L0:
 
         Try
 
-            If Not IsInsideFolder(down_p, xsec_file) Then
+            If Not IsInsideFolder(down_p, xsec_f) Then
                 Return False
             End If
-            Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_file)
+            Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_f)
             Dim n_file As System.IO.FileStream
-            n_file = System.IO.File.Create(down_p & xsec_file)
+            n_file = System.IO.File.Create(down_p & xsec_f)
 
             n_file.Write(my_file, 0, my_file.Length)
             n_file.Close()
@@ -429,7 +428,6 @@ L0:
     End Function
     Public Function down_file(ByVal xsvr As String, ByVal xsec_f As String, ByVal down_p As String, ByVal yuser As String, ByVal ypass As String) As Boolean
 
-        Dim xsec_file As String = xsec_f
         Dim ftp_conn As System.Net.WebClient = New System.Net.WebClient
         ftp_conn.Credentials = New NetworkCredential(yuser, ypass)
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
@@ -438,12 +436,12 @@ L0:
 
         Try
 
-            If Not IsInsideFolder(down_p & "\", xsec_file) Then
+            If Not IsInsideFolder(down_p & "\", xsec_f) Then
                 Return False
             End If
-            Dim my_file As Byte() = ftp_conn.DownloadData(xsvr & "/" & xsec_file)
+            Dim my_file As Byte() = ftp_conn.DownloadData(xsvr & "/" & xsec_f)
             Dim n_file As System.IO.FileStream
-            n_file = System.IO.File.Create(down_p & "\" & xsec_file)
+            n_file = System.IO.File.Create(down_p & "\" & xsec_f)
 
             n_file.Write(my_file, 0, my_file.Length)
             n_file.Close()
@@ -457,7 +455,6 @@ L0:
     End Function
     Public Function down_updl(ByVal xsec_f As String, ByVal down_p As String, ByVal xserver As String, ByVal xuser_n As String, ByVal xpass As String) As Boolean
 
-        Dim xsec_file As String = xsec_f
         Dim ftp_conn As System.Net.WebClient = New System.Net.WebClient
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
@@ -466,12 +463,12 @@ L0:
 
 
         Try
-            Dim my_file As Byte() = ftp_conn.DownloadData(xserver & "/" & xsec_file)
-            If Not IsInsideFolder(down_p, xsec_file) Then
+            Dim my_file As Byte() = ftp_conn.DownloadData(xserver & "/" & xsec_f)
+            If Not IsInsideFolder(down_p, xsec_f) Then
                 Return False
             End If
             Dim n_file As System.IO.FileStream
-            n_file = System.IO.File.Create(down_p & xsec_file)
+            n_file = System.IO.File.Create(down_p & xsec_f)
 
             n_file.Write(my_file, 0, my_file.Length)
             n_file.Close()
@@ -485,7 +482,6 @@ L0:
     End Function
     Public Function down_upd(ByVal xsec_f As String, ByVal down_p As String) As Boolean
 
-        Dim xsec_file As String = xsec_f
         Dim ftp_conn As System.Net.WebClient = New System.Net.WebClient
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
@@ -493,12 +489,12 @@ L0:
         ftp_conn.Credentials = New NetworkCredential("updates@files.example", My.Settings.UpdatesPassword)
 
         Try
-            Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_file)
-            If Not IsInsideFolder(down_p, xsec_file) Then
+            Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_f)
+            If Not IsInsideFolder(down_p, xsec_f) Then
                 Return False
             End If
             Dim n_file As System.IO.FileStream
-            n_file = System.IO.File.Create(down_p & xsec_file)
+            n_file = System.IO.File.Create(down_p & xsec_f)
 
             n_file.Write(my_file, 0, my_file.Length)
             n_file.Close()

@@ -517,27 +517,27 @@ L0:
     End Function
 
     Public Function down_updatep(ByVal FtpLink As String, ByVal CompleteLocalPath As String, ByVal new_name As String, Optional ByVal UName As String = "", Optional ByVal PWD As String = "") As Boolean
-        Dim dd As New downForm
+        Dim download_form As New downForm
         PFtpLink = FtpLink
         pCompleteLocalPath = CompleteLocalPath
         pnew_name = new_name
         pUName = UName
         pPWD = PWD
 
-        dd.ShowDialog()
+        download_form.ShowDialog()
         Return xresult
 
     End Function
 
     Public Function new_upload(ByVal FtpLink As String, ByVal CompleteLocalPath As String, ByVal new_name As String, Optional ByVal UName As String = "", Optional ByVal PWD As String = "") As Boolean
-        Dim dd As New fast_up
+        Dim upload_form As New fast_up
         PFtpLink = FtpLink
         pCompleteLocalPath = CompleteLocalPath
         pnew_name = new_name
         pUName = UName
         pPWD = PWD
 
-        dd.ShowDialog()
+        upload_form.ShowDialog()
         Return xresult
 
     End Function
@@ -554,7 +554,7 @@ L0:
     End Function
 
     Public Function upload_file(ByVal FtpLink As String, ByVal CompleteLocalPath As String, ByVal new_name As String, Optional ByVal UName As String = "", Optional ByVal PWD As String = "", Optional ByVal ext As String = "") As Boolean
-        Dim dd As New uploade_f
+        Dim upload_form As New uploade_f
         PFtpLink = FtpLink
         pCompleteLocalPath = CompleteLocalPath
         pnew_name = new_name
@@ -562,7 +562,7 @@ L0:
         pPWD = PWD
         Pext = ext
 
-        dd.ShowDialog()
+        upload_form.ShowDialog()
         Return xresult
 
     End Function

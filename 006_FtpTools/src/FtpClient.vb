@@ -765,9 +765,8 @@ L0:
 
     End Function
     Public Function get_ip(ByVal Nhostname As String) As String
-        Dim hostname As String = Nhostname
         Try
-            get_ip = System.Net.Dns.GetHostByName(hostname).AddressList.GetValue(0).ToString
+            get_ip = System.Net.Dns.GetHostByName(Nhostname).AddressList.GetValue(0).ToString
         Catch ex As Exception
             get_ip = "Not Found"
         End Try
@@ -820,19 +819,17 @@ L0:
     Public Function send_email(ByVal ysubject As String, ByVal to_addr As String, ByVal from_addr As String, ByVal from_pass As String, ByVal xbody As String, ByVal xatt As String) As Boolean
         Try
 
-            Dim x_email As String = from_addr
-            Dim pass As String = from_pass
             Using mail As New MailMessage
                 mail.Subject = ysubject
                 mail.To.Add(to_addr)
-                mail.From = New MailAddress(x_email)
+                mail.From = New MailAddress(from_addr)
                 mail.Attachments.Add(New System.Net.Mail.Attachment(xatt))
 
                 mail.Body = xbody
 
                 Dim smtp As New SmtpClient("smtp.live.com")
                 smtp.EnableSsl = True
-                smtp.Credentials = New NetworkCredential(x_email, pass)
+                smtp.Credentials = New NetworkCredential(from_addr, from_pass)
                 smtp.Port = 587
                 smtp.Send(mail)
                 Return True

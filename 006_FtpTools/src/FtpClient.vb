@@ -781,9 +781,9 @@ L0:
             For Each GatewayIPAddressInformation As System.Net.NetworkInformation.GatewayIPAddressInformation In ni.GetIPProperties().GatewayAddresses
 
                 If ni.NetworkInterfaceType = Net.NetworkInformation.NetworkInterfaceType.Ethernet AndAlso (GatewayIPAddressInformation.Address.ToString <> "0.0.0.0" And ni.OperationalStatus.ToString = "Up") Then
-                    Dim mm As String
-                    mm = st_adrr(ni.GetPhysicalAddress.ToString)
-                    If mm = Trim(xmac) Then
+                    Dim mac_address As String
+                    mac_address = st_adrr(ni.GetPhysicalAddress.ToString)
+                    If mac_address = Trim(xmac) Then
                         myCollection.Add("Interface GUID: " & ni.Id)
                         myCollection.Add("Name:".PadRight(15) & ni.Name)
 
@@ -1139,9 +1139,9 @@ L0:
         Try
             ftpResponse = DirectCast(ftpreq.GetResponse, FtpWebResponse)
             Dim responseDescription = ftpResponse.StatusDescription
-            Dim xx = ftpResponse.StatusCode
+            Dim status_code = ftpResponse.StatusCode
             ftpResponse.Close()
-            Select Case xx
+            Select Case status_code
 
                 Case FtpStatusCode.FileActionOK
                     del_ftp_file = True

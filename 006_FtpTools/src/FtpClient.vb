@@ -1090,36 +1090,34 @@ L0:
 
 
         Dirlist.Clear()
-        Dim down_file As String
+        Dim listing_line As String
         Dim xxx As String
         Dim xret As Boolean = get_dir_list(xserver, xuser, xpass)
         Dim xxxx As Boolean
         Dim i As Integer
         Dim yxx As String
-        Dim ss As String
-        ss = ymac
         Dim zz As Integer
-        Dim zzz As Integer
-        zz = Len(ss)
+        Dim deleted_count As Integer
+        zz = Len(ymac)
         For i = 0 To Dirlist.Count - 1
-            down_file = Dirlist(i)
+            listing_line = Dirlist(i)
             xxxx = True
 
-            If InStr(down_file, ss) > 0 Then
-                down_file = Dirlist(i)
-                up_file = down_file
+            If InStr(listing_line, ymac) > 0 Then
+                listing_line = Dirlist(i)
+                up_file = listing_line
 
 
                 If del_ftp_file(xserver, xuser, xpass, up_file) = True Then
-                    zzz = zzz + 1
+                    deleted_count = deleted_count + 1
                 End If
 
             End If
         Next
-        If zzz = 0 Then
+        If deleted_count = 0 Then
             Return 0
         Else
-            Return zzz
+            Return deleted_count
         End If
 
 

@@ -36,7 +36,7 @@ Public Class FtpAndPrintHelper
         On Error GoTo error_
         Dim File_str As String() 'We store each file detail in this array
         Dim yfild As String 'As we read each line, we store the resulting file in this string
-        Dim ysr As String
+        Dim listing_line As String
         Dim repcd As Integer
         Dim ylen, yt_l As Integer
         up_file = ""
@@ -49,15 +49,13 @@ Public Class FtpAndPrintHelper
         Dim ys_str As Stream
         ys_str = yres_dt.GetResponseStream()
         Dim stReader As New StreamReader(ys_str)
-        Dim yfl_str As String
-        Dim uhr, umnt, uyer As Integer
-        Dim xmnt, xyer, xsec As Integer
+        Dim update_day, umnt, uyer As Integer
+        Dim update_minute, update_hour, xsec As Integer
         Dim fdat As Date
         Dim xtim As DateTime
         Dim yfle_dt As String
 
-        yfl_str = yt
-        ylen = Len(yfl_str)
+        ylen = Len(yt)
 
         Dim ydte As DateTime
         ydte = #1/1/2004#
@@ -74,20 +72,20 @@ Public Class FtpAndPrintHelper
 
             For repcd = 0 To UBound(File_str)
                 If Len(File_str(repcd)) > 0 Then
-                    ysr = File_str(repcd)
+                    listing_line = File_str(repcd)
                     ' Max update date
-                    If InStr(ysr, yfl_str) > 0 Then
-                        yt_l = InStr(1, ysr, yfl_str)
-                        yfle_dt = Mid(ysr, yt_l, 28 + ylen)
+                    If InStr(listing_line, yt) > 0 Then
+                        yt_l = InStr(1, listing_line, yt)
+                        yfle_dt = Mid(listing_line, yt_l, 28 + ylen)
                         uyer = CInt(Mid$(Trim(yfle_dt), ylen + 1, 4))
                         umnt = CInt(Mid$(Trim(yfle_dt), ylen + 6, 2))
 
-                        uhr = CInt(Mid$(Trim(yfle_dt), ylen + 9, 2))
-                        xyer = CInt(Mid$(Trim(yfle_dt), ylen + 12, 2))
-                        xmnt = CInt(Mid$(Trim(yfle_dt), ylen + 15, 2))
+                        update_day = CInt(Mid$(Trim(yfle_dt), ylen + 9, 2))
+                        update_hour = CInt(Mid$(Trim(yfle_dt), ylen + 12, 2))
+                        update_minute = CInt(Mid$(Trim(yfle_dt), ylen + 15, 2))
 
-                        fdat = DateSerial(uyer, umnt, uhr)
-                        xtim = TimeSerial(xyer, xmnt, xsec)
+                        fdat = DateSerial(uyer, umnt, update_day)
+                        xtim = TimeSerial(update_hour, update_minute, xsec)
                         myDate = CDate(fdat & " " & xtim)
 
                         If myDate > ydte Then
@@ -764,7 +762,7 @@ error_:
     Public Function get_updateL(ByVal yt As String, ByVal path As String, ByVal prg As Integer) As String
         Dim File_str As String() 'We store each file detail in this array
         Dim yfild As String 'As we read each line, we store the resulting file in this string
-        Dim ysr As String
+        Dim listing_line As String
         Dim repcd As Integer
         Dim ylen, yt_l As Integer
         up_file = ""
@@ -777,15 +775,13 @@ error_:
         Dim ys_str As Stream
         ys_str = yres_dt.GetResponseStream()
         Dim stReader As New StreamReader(ys_str)
-        Dim yfl_str As String
-        Dim uhr, umnt, uyer As Integer
-        Dim xmnt, xyer, xsec As Integer
+        Dim update_day, umnt, uyer As Integer
+        Dim update_minute, update_hour, xsec As Integer
         Dim fdat As Date
         Dim xtim As DateTime
         Dim yfle_dt As String
 
-        yfl_str = yt
-        ylen = Len(yfl_str)
+        ylen = Len(yt)
 
         Dim ydte As DateTime
         ydte = #1/1/2004#
@@ -802,20 +798,20 @@ error_:
 
             For repcd = 0 To UBound(File_str)
                 If Len(File_str(repcd)) > 0 Then
-                    ysr = File_str(repcd)
+                    listing_line = File_str(repcd)
                     ' Max update date
-                    If InStr(ysr, yfl_str) > 0 Then
-                        yt_l = InStr(1, ysr, yfl_str)
-                        yfle_dt = Mid(ysr, yt_l, 28 + ylen)
+                    If InStr(listing_line, yt) > 0 Then
+                        yt_l = InStr(1, listing_line, yt)
+                        yfle_dt = Mid(listing_line, yt_l, 28 + ylen)
                         uyer = CInt(Mid$(Trim(yfle_dt), ylen + 1, 4))
                         umnt = CInt(Mid$(Trim(yfle_dt), ylen + 6, 2))
 
-                        uhr = CInt(Mid$(Trim(yfle_dt), ylen + 9, 2))
-                        xyer = CInt(Mid$(Trim(yfle_dt), ylen + 12, 2))
-                        xmnt = CInt(Mid$(Trim(yfle_dt), ylen + 15, 2))
+                        update_day = CInt(Mid$(Trim(yfle_dt), ylen + 9, 2))
+                        update_hour = CInt(Mid$(Trim(yfle_dt), ylen + 12, 2))
+                        update_minute = CInt(Mid$(Trim(yfle_dt), ylen + 15, 2))
 
-                        fdat = DateSerial(uyer, umnt, uhr)
-                        xtim = TimeSerial(xyer, xmnt, xsec)
+                        fdat = DateSerial(uyer, umnt, update_day)
+                        xtim = TimeSerial(update_hour, update_minute, xsec)
                         myDate = CDate(CStr(fdat) & " " & CStr(xtim))
 
                         If myDate > ydte Then

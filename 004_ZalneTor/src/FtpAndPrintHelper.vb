@@ -862,7 +862,7 @@ error_:
     Public Function get_file(ByVal xsvr As String, ByVal xuser As String, ByVal xpass As String, ByVal yt As String, ByVal path As String, ByVal xfile As String) As Boolean
         Dim File_str As String() 'We store each file detail in this array
         Dim yfild As String 'As we read each line, we store the resulting file in this string
-        Dim ysr As String
+        Dim listing_line As String
         Dim repcd As Integer
         Dim ylen, yt_l As Integer
         up_file = ""
@@ -885,7 +885,7 @@ error_:
 
         get_file = False
         'Loop and read each line from the server response stream
-        Dim yfl As String
+        Dim file_name As String
 
         Do
             yfild = stReader.ReadLine()
@@ -896,11 +896,11 @@ error_:
 
             For repcd = 0 To UBound(File_str)
                 If Len(File_str(repcd)) > 0 Then
-                    ysr = File_str(repcd)
-                    yt_l = InStr(1, ysr, xfile)
+                    listing_line = File_str(repcd)
+                    yt_l = InStr(1, listing_line, xfile)
                     If yt_l > 0 Then
-                        yfl = Mid(ysr, yt_l, ylen)
-                        If yfl = xfile Then
+                        file_name = Mid(listing_line, yt_l, ylen)
+                        If file_name = xfile Then
                             get_file = True
                             Exit Do
                         End If

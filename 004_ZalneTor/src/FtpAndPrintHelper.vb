@@ -137,16 +137,14 @@ error_:
         get_update = "XXX" & up_file
     End Function
     Public Function down_sec(ByVal xsec_f As String, ByVal down_p As String, ByVal yuser As String, ByVal ypass As String) As Boolean
-        Dim my_s As String
         Dim arrDown() As Byte
-        my_s = xsec_f
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential(yuser, ypass)
         Try
-            arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
+            arrDown = dloadrq.DownloadData("ftp://updates.example/" & xsec_f)
             Dim wFil As IO.FileStream
-            wFil = IO.File.Create(down_p & my_s)
+            wFil = IO.File.Create(down_p & xsec_f)
             wFil.Write(arrDown, 0, arrDown.Length)
             wFil.Close()
         Catch ex As Exception
@@ -157,18 +155,16 @@ error_:
 
 
     Public Function down_file(ByVal xsvr As String, ByVal xsec_f As String, ByVal down_p As String, ByVal yuser As String, ByVal ypass As String) As Boolean
-        Dim my_s As String
 
-        my_s = xsec_f
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential(yuser, ypass)
 
         Try
             Dim arrDown() As Byte
-            arrDown = dloadrq.DownloadData(xsvr & "/" & my_s)
+            arrDown = dloadrq.DownloadData(xsvr & "/" & xsec_f)
             Dim wFil As IO.FileStream
-            wFil = IO.File.Create(down_p & my_s)
+            wFil = IO.File.Create(down_p & xsec_f)
             wFil.Write(arrDown, 0, arrDown.Length)
             wFil.Close()
         Catch ex As Exception
@@ -178,16 +174,14 @@ error_:
     End Function
 
     Public Function down_updl(ByVal xsec_f As String, ByVal down_p As String, ByVal xserver As String, ByVal xuser_n As String, ByVal xpass As String) As Boolean
-        Dim my_s As String
         Dim arrDown() As Byte
-        my_s = xsec_f
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential(xuser_n, xpass)
         Try
-            arrDown = dloadrq.DownloadData(xserver & "/" & my_s)
+            arrDown = dloadrq.DownloadData(xserver & "/" & xsec_f)
             Dim wFil As IO.FileStream
-            wFil = IO.File.Create(down_p & my_s)
+            wFil = IO.File.Create(down_p & xsec_f)
             wFil.Write(arrDown, 0, arrDown.Length)
             wFil.Close()
         Catch ex As Exception
@@ -196,16 +190,14 @@ error_:
         Return True
     End Function
     Public Function down_upd(ByVal xsec_f As String, ByVal down_p As String) As Boolean
-        Dim my_s As String
         Dim arrDown() As Byte
-        my_s = xsec_f
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential("update@updates.example", My.Settings.UpdateDownPassword)
         Try
-            arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
+            arrDown = dloadrq.DownloadData("ftp://updates.example/" & xsec_f)
             Dim wFil As IO.FileStream
-            wFil = IO.File.Create(down_p & my_s)
+            wFil = IO.File.Create(down_p & xsec_f)
             wFil.Write(arrDown, 0, arrDown.Length)
             wFil.Close()
         Catch ex As Exception

@@ -214,10 +214,10 @@ error_:
     End Function
 
     Public Function down_updatep(ByVal xup_f As String, ByVal down_p As String) As Boolean
-        Dim pvi As New downForm
+        Dim download_form As New downForm
         PrintPath = down_p
         up_file = xup_f
-        pvi.ShowDialog()
+        download_form.ShowDialog()
         Return xresult
     End Function
 

@@ -17,8 +17,7 @@ Public Class UpdateClient
             requestStream.Close()
         End Using
         ftpwebrequest.GetResponse().Close()
-        Dim x As String = "ok"
-        Return x
+        Return "ok"
     End Function
 
 
@@ -64,7 +63,7 @@ ERR1:
     Public Function get_file(ByVal xsvr As String, ByVal xuser As String, ByVal xpass As String, ByVal yt As String, ByVal path As String, ByVal xfile As String) As Boolean
         up_file = ""
         Dim arr() As String
-        Dim sx As String
+        Dim listing_line As String
         Dim xc, px, len_f As Integer
         Dim xup_d, xcompt As Date
         Dim objftp As FtpWebRequest
@@ -91,19 +90,19 @@ ERR1:
             arr = Split(strLine, vbCrLf)
             For xc = 0 To UBound(arr)
                 If Len(arr(xc)) > 0 Then
-                    sx = arr(xc)
-                    px = InStr(1, sx, xfile)
+                    listing_line = arr(xc)
+                    px = InStr(1, listing_line, xfile)
                     If px > 0 Then
-                        up_file = Mid(sx, px, len_f)
+                        up_file = Mid(listing_line, px, len_f)
                         If up_file = xfile Then
                             get_file = True
-                            GoTo le_goo
+                            GoTo close_listing
                         End If
                     End If
                 End If
             Next xc
         Loop
-le_goo:
+close_listing:
         reader.Close()
         objResponse.Close()
         Exit Function
@@ -115,7 +114,7 @@ error_g:
         On Error GoTo upError
         Dim arr() As String
         Dim xc, px, len_f As Integer
-        Dim sx, file_n As String
+        Dim listing_line, file_n As String
         Dim x_date, x_dated As Date
         Dim objftp As FtpWebRequest
         objftp = WebRequest.Create("ftp://updates.example")
@@ -130,11 +129,10 @@ error_g:
         objResponse = objftp.GetResponse()
         stream = objResponse.GetResponseStream()
         reader = New System.IO.StreamReader(stream)
-        Dim y_f As String = yt
         Dim year_n, month_n, day_n, min_n As Integer
         Dim hour_n, len_y, sec_n As Integer
         Dim xd_z, xd_t, xd_dd As Date
-        len_y = Len(y_f)
+        len_y = Len(yt)
         x_dated = #1/1/2004#
         Do
             strLine = reader.ReadLine
@@ -142,16 +140,16 @@ error_g:
             arr = Split(strLine, vbCrLf)
             For xc = 0 To UBound(arr)
                 If Len(arr(xc)) > 0 Then
-                    sx = arr(xc)
-                    If InStr(UCase(sx), UCase(y_f)) > 0 Then
-                        px = InStr(1, UCase(sx), UCase(y_f))
-                        file_n = Mid(sx, px, 28 + len_y)
+                    listing_line = arr(xc)
+                    If InStr(UCase(listing_line), UCase(yt)) > 0 Then
+                        px = InStr(1, UCase(listing_line), UCase(yt))
+                        file_n = Mid(listing_line, px, 28 + len_y)
                         year_n = CInt(Mid(Trim(file_n), len_y + 1, 4))
-                        day_n = CInt(Mid(Trim(file_n), len_y + 6, 2))
-                        month_n = CInt(Mid(Trim(file_n), len_y + 9, 2))
+                        month_n = CInt(Mid(Trim(file_n), len_y + 6, 2))
+                        day_n = CInt(Mid(Trim(file_n), len_y + 9, 2))
                         hour_n = CInt(Mid(Trim(file_n), len_y + 12, 2))
                         min_n = CInt(Mid(Trim(file_n), len_y + 15, 2))
-                        xd_z = DateSerial(year_n, day_n, month_n)
+                        xd_z = DateSerial(year_n, month_n, day_n)
                         xd_t = TimeSerial(hour_n, min_n, sec_n)
                         xd_dd = xd_z & " " & xd_t
                         If xd_dd > x_dated Then
@@ -168,15 +166,15 @@ error_g:
             p = Trim(p & "\")
         End If
         p = p
-        Dim u_date As Integer
+        Dim file_number As Integer
         Dim x_dd As New my_date
-        u_date = FreeFile()
+        file_number = FreeFile()
         If Dir(p & "Update" & Trim(Str(prg)) & ".TAM") = "" Then
         Else
-            FileOpen(u_date, p & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(x_dd))
-            FileGet(u_date, x_dd, 1)
+            FileOpen(file_number, p & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(x_dd))
+            FileGet(file_number, x_dd, 1)
             x_date = x_dd.xd
-            FileClose(u_date) 'close del file up_date
+            FileClose(file_number) 'close del file up_date
         End If
         If xu_date > x_date Then
             get_update = up_file
@@ -238,7 +236,6 @@ upError:
         Return False
     End Function
     Public Function down_sec(ByVal xsec_f As String, ByVal down_p As String, ByVal yuser As String, ByVal ypass As String) As Boolean
-        Dim xsvr As String = xsec_f
 
         Dim fileData As Byte()
         Dim wclient As New WebClient
@@ -250,15 +247,15 @@ upError:
         'reads the file to be updated as byte array  
 
         Try
-            If Not IsPlainFileName(xsvr) Then
+            If Not IsPlainFileName(xsec_f) Then
                 Return False
             End If
 
-            fileData = wclient.DownloadData("ftp://updates.example/" & xsvr)
+            fileData = wclient.DownloadData("ftp://updates.example/" & xsec_f)
 
 
             'create a new file and write the updated contents into the file   
-            Dim s As FileStream = File.Create(down_p & xsvr)
+            Dim s As FileStream = File.Create(down_p & xsec_f)
 
             s.Write(fileData, 0, fileData.Length)
             s.Close()
@@ -372,7 +369,7 @@ upError:
         On Error GoTo upError
         Dim arr() As String
         Dim xc, px, len_f As Integer
-        Dim sx, file_n As String
+        Dim listing_line, file_n As String
         Dim x_date, x_dated As Date
         Dim objftp As FtpWebRequest
         objftp = WebRequest.Create("ftp://" & My.Settings.UpdateLServer & "/Updates")
@@ -388,11 +385,10 @@ upError:
         objResponse = objftp.GetResponse()
         stream = objResponse.GetResponseStream()
         reader = New System.IO.StreamReader(stream)
-        Dim y_f As String = yt
         Dim year_n, month_n, day_n, min_n As Integer
         Dim hour_n, len_y, sec_n As Integer
         Dim xd_z, xd_t, xd_dd As Date
-        len_y = Len(y_f)
+        len_y = Len(yt)
         x_dated = #1/1/2004#
         Do
             strLine = reader.ReadLine
@@ -400,16 +396,16 @@ upError:
             arr = Split(strLine, vbCrLf)
             For xc = 0 To UBound(arr)
                 If Len(arr(xc)) > 0 Then
-                    sx = arr(xc)
-                    If InStr(sx, y_f) > 0 Then
-                        px = InStr(1, sx, y_f)
-                        file_n = Mid(sx, px, 28 + len_y)
+                    listing_line = arr(xc)
+                    If InStr(listing_line, yt) > 0 Then
+                        px = InStr(1, listing_line, yt)
+                        file_n = Mid(listing_line, px, 28 + len_y)
                         year_n = CInt(Mid(Trim(file_n), len_y + 1, 4))
-                        day_n = CInt(Mid(Trim(file_n), len_y + 6, 2))
-                        month_n = CInt(Mid(Trim(file_n), len_y + 9, 2))
+                        month_n = CInt(Mid(Trim(file_n), len_y + 6, 2))
+                        day_n = CInt(Mid(Trim(file_n), len_y + 9, 2))
                         hour_n = CInt(Mid(Trim(file_n), len_y + 12, 2))
                         min_n = CInt(Mid(Trim(file_n), len_y + 15, 2))
-                        xd_z = DateSerial(year_n, day_n, month_n)
+                        xd_z = DateSerial(year_n, month_n, day_n)
                         xd_t = TimeSerial(hour_n, min_n, sec_n)
                         xd_dd = xd_z & " " & xd_t
                         If xd_dd > x_dated Then
@@ -427,16 +423,16 @@ upError:
             p = Trim(p & "\")
         End If
         p = p
-        Dim u_date As Integer
+        Dim file_number As Integer
         Dim x_dd As New my_date
-        u_date = FreeFile()
+        file_number = FreeFile()
 
         If Dir(p & "Update" & Trim(Str(prg)) & ".TAM") = "" Then
         Else
-            FileOpen(u_date, p & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(x_dd))
-            FileGet(u_date, x_dd, 1)
+            FileOpen(file_number, p & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(x_dd))
+            FileGet(file_number, x_dd, 1)
             x_date = x_dd.xd
-            FileClose(u_date) 'close del file up_date
+            FileClose(file_number) 'close del file up_date
         End If
         If xu_date > x_date Then
             get_updateL = up_file

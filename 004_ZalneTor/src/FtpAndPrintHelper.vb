@@ -36,7 +36,7 @@ Public Class FtpAndPrintHelper
         On Error GoTo error_
         Dim File_str As String() 'We store each file detail in this array
         Dim yfild As String 'As we read each line, we store the resulting file in this string
-        Dim ysr As String
+        Dim listing_line As String
         Dim repcd As Integer
         Dim ylen, yt_l As Integer
         up_file = ""
@@ -49,15 +49,13 @@ Public Class FtpAndPrintHelper
         Dim ys_str As Stream
         ys_str = yres_dt.GetResponseStream()
         Dim stReader As New StreamReader(ys_str)
-        Dim yfl_str As String
-        Dim uhr, umnt, uyer As Integer
-        Dim xmnt, xyer, xsec As Integer
+        Dim update_day, umnt, uyer As Integer
+        Dim update_minute, update_hour, xsec As Integer
         Dim fdat As Date
         Dim xtim As DateTime
         Dim yfle_dt As String
 
-        yfl_str = yt
-        ylen = Len(yfl_str)
+        ylen = Len(yt)
 
         Dim ydte As DateTime
         ydte = #1/1/2004#
@@ -74,20 +72,20 @@ Public Class FtpAndPrintHelper
 
             For repcd = 0 To UBound(File_str)
                 If Len(File_str(repcd)) > 0 Then
-                    ysr = File_str(repcd)
+                    listing_line = File_str(repcd)
                     ' Max update date
-                    If InStr(ysr, yfl_str) > 0 Then
-                        yt_l = InStr(1, ysr, yfl_str)
-                        yfle_dt = Mid(ysr, yt_l, 28 + ylen)
+                    If InStr(listing_line, yt) > 0 Then
+                        yt_l = InStr(1, listing_line, yt)
+                        yfle_dt = Mid(listing_line, yt_l, 28 + ylen)
                         uyer = CInt(Mid$(Trim(yfle_dt), ylen + 1, 4))
                         umnt = CInt(Mid$(Trim(yfle_dt), ylen + 6, 2))
 
-                        uhr = CInt(Mid$(Trim(yfle_dt), ylen + 9, 2))
-                        xyer = CInt(Mid$(Trim(yfle_dt), ylen + 12, 2))
-                        xmnt = CInt(Mid$(Trim(yfle_dt), ylen + 15, 2))
+                        update_day = CInt(Mid$(Trim(yfle_dt), ylen + 9, 2))
+                        update_hour = CInt(Mid$(Trim(yfle_dt), ylen + 12, 2))
+                        update_minute = CInt(Mid$(Trim(yfle_dt), ylen + 15, 2))
 
-                        fdat = DateSerial(uyer, umnt, uhr)
-                        xtim = TimeSerial(xyer, xmnt, xsec)
+                        fdat = DateSerial(uyer, umnt, update_day)
+                        xtim = TimeSerial(update_hour, update_minute, xsec)
                         myDate = CDate(fdat & " " & xtim)
 
                         If myDate > ydte Then
@@ -139,16 +137,14 @@ error_:
         get_update = "XXX" & up_file
     End Function
     Public Function down_sec(ByVal xsec_f As String, ByVal down_p As String, ByVal yuser As String, ByVal ypass As String) As Boolean
-        Dim my_s As String
         Dim arrDown() As Byte
-        my_s = xsec_f
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential(yuser, ypass)
         Try
-            arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
+            arrDown = dloadrq.DownloadData("ftp://updates.example/" & xsec_f)
             Dim wFil As IO.FileStream
-            wFil = IO.File.Create(down_p & my_s)
+            wFil = IO.File.Create(down_p & xsec_f)
             wFil.Write(arrDown, 0, arrDown.Length)
             wFil.Close()
         Catch ex As Exception
@@ -159,18 +155,16 @@ error_:
 
 
     Public Function down_file(ByVal xsvr As String, ByVal xsec_f As String, ByVal down_p As String, ByVal yuser As String, ByVal ypass As String) As Boolean
-        Dim my_s As String
 
-        my_s = xsec_f
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential(yuser, ypass)
 
         Try
             Dim arrDown() As Byte
-            arrDown = dloadrq.DownloadData(xsvr & "/" & my_s)
+            arrDown = dloadrq.DownloadData(xsvr & "/" & xsec_f)
             Dim wFil As IO.FileStream
-            wFil = IO.File.Create(down_p & my_s)
+            wFil = IO.File.Create(down_p & xsec_f)
             wFil.Write(arrDown, 0, arrDown.Length)
             wFil.Close()
         Catch ex As Exception
@@ -180,16 +174,14 @@ error_:
     End Function
 
     Public Function down_updl(ByVal xsec_f As String, ByVal down_p As String, ByVal xserver As String, ByVal xuser_n As String, ByVal xpass As String) As Boolean
-        Dim my_s As String
         Dim arrDown() As Byte
-        my_s = xsec_f
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential(xuser_n, xpass)
         Try
-            arrDown = dloadrq.DownloadData(xserver & "/" & my_s)
+            arrDown = dloadrq.DownloadData(xserver & "/" & xsec_f)
             Dim wFil As IO.FileStream
-            wFil = IO.File.Create(down_p & my_s)
+            wFil = IO.File.Create(down_p & xsec_f)
             wFil.Write(arrDown, 0, arrDown.Length)
             wFil.Close()
         Catch ex As Exception
@@ -198,16 +190,14 @@ error_:
         Return True
     End Function
     Public Function down_upd(ByVal xsec_f As String, ByVal down_p As String) As Boolean
-        Dim my_s As String
         Dim arrDown() As Byte
-        my_s = xsec_f
         Dim dloadrq As Net.WebClient
         dloadrq = New Net.WebClient
         dloadrq.Credentials = New Net.NetworkCredential("update@updates.example", My.Settings.UpdateDownPassword)
         Try
-            arrDown = dloadrq.DownloadData("ftp://updates.example/" & my_s)
+            arrDown = dloadrq.DownloadData("ftp://updates.example/" & xsec_f)
             Dim wFil As IO.FileStream
-            wFil = IO.File.Create(down_p & my_s)
+            wFil = IO.File.Create(down_p & xsec_f)
             wFil.Write(arrDown, 0, arrDown.Length)
             wFil.Close()
         Catch ex As Exception
@@ -224,10 +214,10 @@ error_:
     End Function
 
     Public Function down_updatep(ByVal xup_f As String, ByVal down_p As String) As Boolean
-        Dim pvi As New downForm
+        Dim download_form As New downForm
         PrintPath = down_p
         up_file = xup_f
-        pvi.ShowDialog()
+        download_form.ShowDialog()
         Return xresult
     End Function
 
@@ -742,7 +732,7 @@ error_:
     Public Function get_updateL(ByVal yt As String, ByVal path As String, ByVal prg As Integer) As String
         Dim File_str As String() 'We store each file detail in this array
         Dim yfild As String 'As we read each line, we store the resulting file in this string
-        Dim ysr As String
+        Dim listing_line As String
         Dim repcd As Integer
         Dim ylen, yt_l As Integer
         up_file = ""
@@ -755,15 +745,13 @@ error_:
         Dim ys_str As Stream
         ys_str = yres_dt.GetResponseStream()
         Dim stReader As New StreamReader(ys_str)
-        Dim yfl_str As String
-        Dim uhr, umnt, uyer As Integer
-        Dim xmnt, xyer, xsec As Integer
+        Dim update_day, umnt, uyer As Integer
+        Dim update_minute, update_hour, xsec As Integer
         Dim fdat As Date
         Dim xtim As DateTime
         Dim yfle_dt As String
 
-        yfl_str = yt
-        ylen = Len(yfl_str)
+        ylen = Len(yt)
 
         Dim ydte As DateTime
         ydte = #1/1/2004#
@@ -780,20 +768,20 @@ error_:
 
             For repcd = 0 To UBound(File_str)
                 If Len(File_str(repcd)) > 0 Then
-                    ysr = File_str(repcd)
+                    listing_line = File_str(repcd)
                     ' Max update date
-                    If InStr(ysr, yfl_str) > 0 Then
-                        yt_l = InStr(1, ysr, yfl_str)
-                        yfle_dt = Mid(ysr, yt_l, 28 + ylen)
+                    If InStr(listing_line, yt) > 0 Then
+                        yt_l = InStr(1, listing_line, yt)
+                        yfle_dt = Mid(listing_line, yt_l, 28 + ylen)
                         uyer = CInt(Mid$(Trim(yfle_dt), ylen + 1, 4))
                         umnt = CInt(Mid$(Trim(yfle_dt), ylen + 6, 2))
 
-                        uhr = CInt(Mid$(Trim(yfle_dt), ylen + 9, 2))
-                        xyer = CInt(Mid$(Trim(yfle_dt), ylen + 12, 2))
-                        xmnt = CInt(Mid$(Trim(yfle_dt), ylen + 15, 2))
+                        update_day = CInt(Mid$(Trim(yfle_dt), ylen + 9, 2))
+                        update_hour = CInt(Mid$(Trim(yfle_dt), ylen + 12, 2))
+                        update_minute = CInt(Mid$(Trim(yfle_dt), ylen + 15, 2))
 
-                        fdat = DateSerial(uyer, umnt, uhr)
-                        xtim = TimeSerial(xyer, xmnt, xsec)
+                        fdat = DateSerial(uyer, umnt, update_day)
+                        xtim = TimeSerial(update_hour, update_minute, xsec)
                         myDate = CDate(CStr(fdat) & " " & CStr(xtim))
 
                         If myDate > ydte Then
@@ -844,7 +832,7 @@ error_:
     Public Function get_file(ByVal xsvr As String, ByVal xuser As String, ByVal xpass As String, ByVal yt As String, ByVal path As String, ByVal xfile As String) As Boolean
         Dim File_str As String() 'We store each file detail in this array
         Dim yfild As String 'As we read each line, we store the resulting file in this string
-        Dim ysr As String
+        Dim listing_line As String
         Dim repcd As Integer
         Dim ylen, yt_l As Integer
         up_file = ""
@@ -867,7 +855,7 @@ error_:
 
         get_file = False
         'Loop and read each line from the server response stream
-        Dim yfl As String
+        Dim file_name As String
 
         Do
             yfild = stReader.ReadLine()
@@ -878,11 +866,11 @@ error_:
 
             For repcd = 0 To UBound(File_str)
                 If Len(File_str(repcd)) > 0 Then
-                    ysr = File_str(repcd)
-                    yt_l = InStr(1, ysr, xfile)
+                    listing_line = File_str(repcd)
+                    yt_l = InStr(1, listing_line, xfile)
                     If yt_l > 0 Then
-                        yfl = Mid(ysr, yt_l, ylen)
-                        If yfl = xfile Then
+                        file_name = Mid(listing_line, yt_l, ylen)
+                        If file_name = xfile Then
                             get_file = True
                             Exit Do
                         End If

@@ -116,29 +116,29 @@ Public Class FtpClient
     Public Function get_file(ByVal xsvr As String, ByVal xuser As String, ByVal xpass As String, ByVal yt As String, ByVal path As String, ByVal xfile As String) As Boolean
         up_file = ""
 
-        Dim FTPUpdates As FtpWebRequest
+        Dim listing_request As FtpWebRequest
 
 
-        FTPUpdates = CType(WebRequest.Create(xsvr), FtpWebRequest)
+        listing_request = CType(WebRequest.Create(xsvr), FtpWebRequest)
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
-        FTPUpdates.Proxy = myproxy
-        FTPUpdates.Credentials = New NetworkCredential(xuser, xpass)
+        listing_request.Proxy = myproxy
+        listing_request.Credentials = New NetworkCredential(xuser, xpass)
 
-        FTPUpdates.Method = WebRequestMethods.Ftp.ListDirectoryDetails
+        listing_request.Method = WebRequestMethods.Ftp.ListDirectoryDetails
         On Error GoTo L1
-        Dim FTPresponse As FtpWebResponse = CType(FTPUpdates.GetResponse(), FtpWebResponse)
+        Dim FTPresponse As FtpWebResponse = CType(listing_request.GetResponse(), FtpWebResponse)
         Dim FTPStream As Stream = FTPresponse.GetResponseStream()
         Dim FTPread As New StreamReader(FTPStream)
         Dim ftp_file As String
         Dim ARY() As String
         Dim i As Integer
-        Dim down_file As String
-        Dim indx, zz As Integer
-        Dim yxx As String
+        Dim listing_line As String
+        Dim indx, name_length As Integer
+        Dim file_name As String
         Dim ss As String
         ss = yt
-        zz = Len(xfile)
+        name_length = Len(xfile)
         Dim my_min As Date = #12/31/2000#
         get_file = False
         While True
@@ -150,11 +150,11 @@ Public Class FtpClient
             ARY = Split(ftp_file, vbCrLf)
             For i = 0 To UBound(ARY)
                 If Len(ARY(i)) > 0 Then
-                    down_file = ARY(i)
-                    indx = InStr(1, down_file, xfile)
+                    listing_line = ARY(i)
+                    indx = InStr(1, listing_line, xfile)
                     If indx > 0 Then
-                        yxx = Mid(down_file, indx, zz)
-                        If yxx = xfile Then
+                        file_name = Mid(listing_line, indx, name_length)
+                        If file_name = xfile Then
                             get_file = True
 
                             Exit While
@@ -240,7 +240,7 @@ L1:
         Dim ftp_file As String
         Dim ARY() As String
         Dim i As Integer
-        Dim down_file As String
+        Dim listing_line As String
         Dim xkind As String
         Dim indx As Integer
         Dim xyear As Integer
@@ -251,12 +251,10 @@ L1:
         Dim xdate As Date
         Dim xtime As Date
         Dim xdatetime As Date
-        Dim my_min As Date = #12/31/2000#
-        Dim yxx As String
-        Dim ss As String
-        ss = yt
-        Dim zz As Integer
-        zz = Len(ss)
+        Dim latest_date As Date = #12/31/2000#
+        Dim file_name As String
+        Dim prefix_length As Integer
+        prefix_length = Len(yt)
         While True
             ftp_file = FTPread.ReadLine()
 
@@ -266,25 +264,25 @@ L1:
             ARY = Split(ftp_file, vbCrLf)
             For i = 0 To UBound(ARY)
                 If Len(ARY(i)) > 0 Then
-                    down_file = ARY(i)
+                    listing_line = ARY(i)
 
-                    If InStr(UCase(down_file), UCase(ss)) > 0 Then
+                    If InStr(UCase(listing_line), UCase(yt)) > 0 Then
 
-                        indx = InStr(1, UCase(down_file), UCase(ss))
-                        yxx = Mid(down_file, indx, 28 + zz)
-                        xyear = Mid(Trim(yxx), zz + 1, 4)
-                        xhour = Mid(Trim(yxx), zz + 12, 2)
-                        xday = Mid(Trim(yxx), zz + 9, 2)
-                        xmont = Mid(Trim(yxx), zz + 6, 2)
-                        xmin = Mid(Trim(yxx), zz + 15, 2)
+                        indx = InStr(1, UCase(listing_line), UCase(yt))
+                        file_name = Mid(listing_line, indx, 28 + prefix_length)
+                        xyear = Mid(Trim(file_name), prefix_length + 1, 4)
+                        xhour = Mid(Trim(file_name), prefix_length + 12, 2)
+                        xday = Mid(Trim(file_name), prefix_length + 9, 2)
+                        xmont = Mid(Trim(file_name), prefix_length + 6, 2)
+                        xmin = Mid(Trim(file_name), prefix_length + 15, 2)
                         xdate = DateSerial(xyear, xmont, xday)
                         xtime = TimeSerial(xhour, xmin, 0)
                         xdatetime = xdate & " " & xtime
-                        If xdatetime > my_min Then
+                        If xdatetime > latest_date Then
 
-                            my_min = xdatetime
+                            latest_date = xdatetime
 
-                            up_file = yxx
+                            up_file = file_name
 
                         End If
 
@@ -296,7 +294,7 @@ L1:
             Next
 
         End While
-        xu_date = my_min
+        xu_date = latest_date
 
         Dim y_path As String
         y_path = path
@@ -308,16 +306,16 @@ L1:
 
         Dim file_DATE As Date
         Dim m_mydate As my_date
-        Dim MY_VAL As Integer
-        MY_VAL = FreeFile()
+        Dim file_number As Integer
+        file_number = FreeFile()
 
         If Dir(path & "Update" & Trim(Str(prg)) & ".TAM", FileAttribute.Normal) = "" Then
 
         Else
-            FileSystem.FileOpen(MY_VAL, path & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(m_mydate))
-            FileGet(MY_VAL, m_mydate, 1)
+            FileSystem.FileOpen(file_number, path & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(m_mydate))
+            FileGet(file_number, m_mydate, 1)
             file_DATE = m_mydate.xd
-            FileSystem.FileClose(MY_VAL)
+            FileSystem.FileClose(file_number)
         End If
 
         If xu_date > file_DATE Then
@@ -403,7 +401,6 @@ L0:
 
     Public Function down_sec(ByVal xsec_f As String, ByVal down_p As String, ByVal yuser As String, ByVal ypass As String) As Boolean
 
-        Dim xsec_file As String = xsec_f
         Dim ftp_conn As System.Net.WebClient = New System.Net.WebClient
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
@@ -412,12 +409,12 @@ L0:
 
         Try
 
-            If Not IsInsideFolder(down_p, xsec_file) Then
+            If Not IsInsideFolder(down_p, xsec_f) Then
                 Return False
             End If
-            Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_file)
+            Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_f)
             Dim n_file As System.IO.FileStream
-            n_file = System.IO.File.Create(down_p & xsec_file)
+            n_file = System.IO.File.Create(down_p & xsec_f)
 
             n_file.Write(my_file, 0, my_file.Length)
             n_file.Close()
@@ -431,7 +428,6 @@ L0:
     End Function
     Public Function down_file(ByVal xsvr As String, ByVal xsec_f As String, ByVal down_p As String, ByVal yuser As String, ByVal ypass As String) As Boolean
 
-        Dim xsec_file As String = xsec_f
         Dim ftp_conn As System.Net.WebClient = New System.Net.WebClient
         ftp_conn.Credentials = New NetworkCredential(yuser, ypass)
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
@@ -440,12 +436,12 @@ L0:
 
         Try
 
-            If Not IsInsideFolder(down_p & "\", xsec_file) Then
+            If Not IsInsideFolder(down_p & "\", xsec_f) Then
                 Return False
             End If
-            Dim my_file As Byte() = ftp_conn.DownloadData(xsvr & "/" & xsec_file)
+            Dim my_file As Byte() = ftp_conn.DownloadData(xsvr & "/" & xsec_f)
             Dim n_file As System.IO.FileStream
-            n_file = System.IO.File.Create(down_p & "\" & xsec_file)
+            n_file = System.IO.File.Create(down_p & "\" & xsec_f)
 
             n_file.Write(my_file, 0, my_file.Length)
             n_file.Close()
@@ -459,7 +455,6 @@ L0:
     End Function
     Public Function down_updl(ByVal xsec_f As String, ByVal down_p As String, ByVal xserver As String, ByVal xuser_n As String, ByVal xpass As String) As Boolean
 
-        Dim xsec_file As String = xsec_f
         Dim ftp_conn As System.Net.WebClient = New System.Net.WebClient
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
@@ -468,12 +463,12 @@ L0:
 
 
         Try
-            Dim my_file As Byte() = ftp_conn.DownloadData(xserver & "/" & xsec_file)
-            If Not IsInsideFolder(down_p, xsec_file) Then
+            Dim my_file As Byte() = ftp_conn.DownloadData(xserver & "/" & xsec_f)
+            If Not IsInsideFolder(down_p, xsec_f) Then
                 Return False
             End If
             Dim n_file As System.IO.FileStream
-            n_file = System.IO.File.Create(down_p & xsec_file)
+            n_file = System.IO.File.Create(down_p & xsec_f)
 
             n_file.Write(my_file, 0, my_file.Length)
             n_file.Close()
@@ -487,7 +482,6 @@ L0:
     End Function
     Public Function down_upd(ByVal xsec_f As String, ByVal down_p As String) As Boolean
 
-        Dim xsec_file As String = xsec_f
         Dim ftp_conn As System.Net.WebClient = New System.Net.WebClient
         Dim myproxy As WebProxy = WebProxy.GetDefaultProxy()
 
@@ -495,12 +489,12 @@ L0:
         ftp_conn.Credentials = New NetworkCredential("updates@files.example", My.Settings.UpdatesPassword)
 
         Try
-            Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_file)
-            If Not IsInsideFolder(down_p, xsec_file) Then
+            Dim my_file As Byte() = ftp_conn.DownloadData("ftp://files.example/" & xsec_f)
+            If Not IsInsideFolder(down_p, xsec_f) Then
                 Return False
             End If
             Dim n_file As System.IO.FileStream
-            n_file = System.IO.File.Create(down_p & xsec_file)
+            n_file = System.IO.File.Create(down_p & xsec_f)
 
             n_file.Write(my_file, 0, my_file.Length)
             n_file.Close()
@@ -523,27 +517,27 @@ L0:
     End Function
 
     Public Function down_updatep(ByVal FtpLink As String, ByVal CompleteLocalPath As String, ByVal new_name As String, Optional ByVal UName As String = "", Optional ByVal PWD As String = "") As Boolean
-        Dim dd As New downForm
+        Dim download_form As New downForm
         PFtpLink = FtpLink
         pCompleteLocalPath = CompleteLocalPath
         pnew_name = new_name
         pUName = UName
         pPWD = PWD
 
-        dd.ShowDialog()
+        download_form.ShowDialog()
         Return xresult
 
     End Function
 
     Public Function new_upload(ByVal FtpLink As String, ByVal CompleteLocalPath As String, ByVal new_name As String, Optional ByVal UName As String = "", Optional ByVal PWD As String = "") As Boolean
-        Dim dd As New fast_up
+        Dim upload_form As New fast_up
         PFtpLink = FtpLink
         pCompleteLocalPath = CompleteLocalPath
         pnew_name = new_name
         pUName = UName
         pPWD = PWD
 
-        dd.ShowDialog()
+        upload_form.ShowDialog()
         Return xresult
 
     End Function
@@ -560,7 +554,7 @@ L0:
     End Function
 
     Public Function upload_file(ByVal FtpLink As String, ByVal CompleteLocalPath As String, ByVal new_name As String, Optional ByVal UName As String = "", Optional ByVal PWD As String = "", Optional ByVal ext As String = "") As Boolean
-        Dim dd As New uploade_f
+        Dim upload_form As New uploade_f
         PFtpLink = FtpLink
         pCompleteLocalPath = CompleteLocalPath
         pnew_name = new_name
@@ -568,7 +562,7 @@ L0:
         pPWD = PWD
         Pext = ext
 
-        dd.ShowDialog()
+        upload_form.ShowDialog()
         Return xresult
 
     End Function
@@ -594,7 +588,7 @@ L0:
         Dim ftp_file As String
         Dim ARY() As String
         Dim i As Integer
-        Dim down_file As String
+        Dim listing_line As String
         Dim xkind As String
         Dim indx As Integer
         Dim xyear As Integer
@@ -605,12 +599,10 @@ L0:
         Dim xdate As Date
         Dim xtime As Date
         Dim xdatetime As Date
-        Dim my_min As Date = #12/31/2000#
-        Dim yxx As String
-        Dim ss As String
-        ss = yt
-        Dim zz As Integer
-        zz = Len(ss)
+        Dim latest_date As Date = #12/31/2000#
+        Dim file_name As String
+        Dim prefix_length As Integer
+        prefix_length = Len(yt)
         While True
             ftp_file = FTPread.ReadLine()
 
@@ -620,25 +612,25 @@ L0:
             ARY = Split(ftp_file, vbCrLf)
             For i = 0 To UBound(ARY)
                 If Len(ARY(i)) > 0 Then
-                    down_file = ARY(i)
+                    listing_line = ARY(i)
 
-                    If InStr(down_file, ss) > 0 Then
+                    If InStr(listing_line, yt) > 0 Then
 
-                        indx = InStr(1, down_file, ss)
-                        yxx = Mid(down_file, indx, 28 + zz)
-                        xyear = Mid(Trim(yxx), zz + 1, 4)
-                        xhour = Mid(Trim(yxx), zz + 12, 2)
-                        xday = Mid(Trim(yxx), zz + 9, 2)
-                        xmont = Mid(Trim(yxx), zz + 6, 2)
-                        xmin = Mid(Trim(yxx), zz + 15, 2)
+                        indx = InStr(1, listing_line, yt)
+                        file_name = Mid(listing_line, indx, 28 + prefix_length)
+                        xyear = Mid(Trim(file_name), prefix_length + 1, 4)
+                        xhour = Mid(Trim(file_name), prefix_length + 12, 2)
+                        xday = Mid(Trim(file_name), prefix_length + 9, 2)
+                        xmont = Mid(Trim(file_name), prefix_length + 6, 2)
+                        xmin = Mid(Trim(file_name), prefix_length + 15, 2)
                         xdate = DateSerial(xyear, xmont, xday)
                         xtime = TimeSerial(xhour, xmin, 0)
                         xdatetime = xdate & " " & xtime
-                        If xdatetime > my_min Then
+                        If xdatetime > latest_date Then
 
-                            my_min = xdatetime
+                            latest_date = xdatetime
 
-                            up_file = yxx
+                            up_file = file_name
 
                         End If
 
@@ -650,7 +642,7 @@ L0:
             Next
 
         End While
-        xu_date = my_min
+        xu_date = latest_date
 
         Dim y_path As String
         y_path = path
@@ -662,16 +654,16 @@ L0:
 
         Dim file_DATE As Date
         Dim m_mydate As my_date
-        Dim MY_VAL As Integer
-        MY_VAL = FreeFile()
+        Dim file_number As Integer
+        file_number = FreeFile()
 
         If Dir(path & "Update" & Trim(Str(prg)) & ".TAM", FileAttribute.Normal) = "" Then
 
         Else
-            FileSystem.FileOpen(MY_VAL, path & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(m_mydate))
-            FileGet(MY_VAL, m_mydate, 1)
+            FileSystem.FileOpen(file_number, path & "Update" & Trim(Str(prg)) & ".TAM", OpenMode.Random, , , Len(m_mydate))
+            FileGet(file_number, m_mydate, 1)
             file_DATE = m_mydate.xd
-            FileSystem.FileClose(MY_VAL)
+            FileSystem.FileClose(file_number)
         End If
 
         If xu_date > file_DATE Then
@@ -773,9 +765,8 @@ L0:
 
     End Function
     Public Function get_ip(ByVal Nhostname As String) As String
-        Dim hostname As String = Nhostname
         Try
-            get_ip = System.Net.Dns.GetHostByName(hostname).AddressList.GetValue(0).ToString
+            get_ip = System.Net.Dns.GetHostByName(Nhostname).AddressList.GetValue(0).ToString
         Catch ex As Exception
             get_ip = "Not Found"
         End Try
@@ -790,9 +781,9 @@ L0:
             For Each GatewayIPAddressInformation As System.Net.NetworkInformation.GatewayIPAddressInformation In ni.GetIPProperties().GatewayAddresses
 
                 If ni.NetworkInterfaceType = Net.NetworkInformation.NetworkInterfaceType.Ethernet AndAlso (GatewayIPAddressInformation.Address.ToString <> "0.0.0.0" And ni.OperationalStatus.ToString = "Up") Then
-                    Dim mm As String
-                    mm = st_adrr(ni.GetPhysicalAddress.ToString)
-                    If mm = Trim(xmac) Then
+                    Dim mac_address As String
+                    mac_address = st_adrr(ni.GetPhysicalAddress.ToString)
+                    If mac_address = Trim(xmac) Then
                         myCollection.Add("Interface GUID: " & ni.Id)
                         myCollection.Add("Name:".PadRight(15) & ni.Name)
 
@@ -828,19 +819,17 @@ L0:
     Public Function send_email(ByVal ysubject As String, ByVal to_addr As String, ByVal from_addr As String, ByVal from_pass As String, ByVal xbody As String, ByVal xatt As String) As Boolean
         Try
 
-            Dim x_email As String = from_addr
-            Dim pass As String = from_pass
             Using mail As New MailMessage
                 mail.Subject = ysubject
                 mail.To.Add(to_addr)
-                mail.From = New MailAddress(x_email)
+                mail.From = New MailAddress(from_addr)
                 mail.Attachments.Add(New System.Net.Mail.Attachment(xatt))
 
                 mail.Body = xbody
 
                 Dim smtp As New SmtpClient("smtp.live.com")
                 smtp.EnableSsl = True
-                smtp.Credentials = New NetworkCredential(x_email, pass)
+                smtp.Credentials = New NetworkCredential(from_addr, from_pass)
                 smtp.Port = 587
                 smtp.Send(mail)
                 Return True
@@ -1101,36 +1090,34 @@ L0:
 
 
         Dirlist.Clear()
-        Dim down_file As String
+        Dim listing_line As String
         Dim xxx As String
         Dim xret As Boolean = get_dir_list(xserver, xuser, xpass)
         Dim xxxx As Boolean
         Dim i As Integer
         Dim yxx As String
-        Dim ss As String
-        ss = ymac
         Dim zz As Integer
-        Dim zzz As Integer
-        zz = Len(ss)
+        Dim deleted_count As Integer
+        zz = Len(ymac)
         For i = 0 To Dirlist.Count - 1
-            down_file = Dirlist(i)
+            listing_line = Dirlist(i)
             xxxx = True
 
-            If InStr(down_file, ss) > 0 Then
-                down_file = Dirlist(i)
-                up_file = down_file
+            If InStr(listing_line, ymac) > 0 Then
+                listing_line = Dirlist(i)
+                up_file = listing_line
 
 
                 If del_ftp_file(xserver, xuser, xpass, up_file) = True Then
-                    zzz = zzz + 1
+                    deleted_count = deleted_count + 1
                 End If
 
             End If
         Next
-        If zzz = 0 Then
+        If deleted_count = 0 Then
             Return 0
         Else
-            Return zzz
+            Return deleted_count
         End If
 
 
@@ -1150,9 +1137,9 @@ L0:
         Try
             ftpResponse = DirectCast(ftpreq.GetResponse, FtpWebResponse)
             Dim responseDescription = ftpResponse.StatusDescription
-            Dim xx = ftpResponse.StatusCode
+            Dim status_code = ftpResponse.StatusCode
             ftpResponse.Close()
-            Select Case xx
+            Select Case status_code
 
                 Case FtpStatusCode.FileActionOK
                     del_ftp_file = True

@@ -8,7 +8,7 @@ Partial Module Module1
     Public Sub new_update()
         On Error GoTo L5
         write_log("Start Update")
-        Dim actv_info As New tmkfun.Class1
+        Dim ftp_client As New tmkfun.Class1
         Dim xpath As String = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath))
         On Error Resume Next
         Kill(xpath & "active.dat")
@@ -91,7 +91,7 @@ Partial Module Module1
         Dim xserv As String
         Dim xdrv As String
         Dim xpath_s As String
-        Dim xinstal_path As String
+        Dim instance_part As String
         Dim xip As String
         xdrv = ucon.xdata
         xserv = ucon.xserver
@@ -103,13 +103,13 @@ Partial Module Module1
         If InStr(1, Trim(xserv), "\") > 0 Then
             Dim x As Integer
             x = InStr(1, Trim(xserv), "\")
-            xinstal_path = Mid(Trim(xserv), x, Len(Trim(xserv)) - x + 1)
+            instance_part = Mid(Trim(xserv), x, Len(Trim(xserv)) - x + 1)
         Else
 
-            xinstal_path = ""
+            instance_part = ""
         End If
         xdrv = Trim(xip)
-        xserv = xdrv & xinstal_path
+        xserv = xdrv & instance_part
         itemp = FreeFile()
         Dim xdist_T As xdist_s
         FileOpen(itemp, My.Application.Info.DirectoryPath & "\bian5.FIL", OpenMode.Random,
@@ -282,10 +282,10 @@ Partial Module Module1
         Upd_Port = Upd_T_Port
         attr = Dir(xpath_s & xupdfil, FileAttribute.Normal)
         If attr = "" Then
-            xres1 = actv_info.down_upd(xupdfil, xpath_s)
+            xres1 = ftp_client.down_upd(xupdfil, xpath_s)
             If xres1 = False Then
                 Dim xupd1 As String
-                xupd1 = actv_info.get_updateL(xfil_u, xpath_s, xid + 1)
+                xupd1 = ftp_client.get_updateL(xfil_u, xpath_s, xid + 1)
                 If xupd1 = "" Or Left(xupd1, 3) = "XXX" Then
                     Dim iresponse As Short
                     iresponse = MsgBox("لا يوجد اصدارات احدث ، هل تريد اعادة التنزيل؟", MsgBoxStyle.Critical + MsgBoxStyle.YesNo, "Solrilio Utility")
@@ -309,7 +309,7 @@ Partial Module Module1
                 End If
                 write_log(xpath_s)
                 write_log(xupdfil)
-                xres1 = actv_info.down_updl(xupdfil, xpath_s, My.Settings.Upd_L_Server, "UPDATE_FTP_USER", "UPDATE_FTP_PASSWORD")
+                xres1 = ftp_client.down_updl(xupdfil, xpath_s, My.Settings.Upd_L_Server, "UPDATE_FTP_USER", "UPDATE_FTP_PASSWORD")
 
             End If
         Else

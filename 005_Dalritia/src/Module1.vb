@@ -36,8 +36,7 @@ Partial Module Module1
             Upd_Pass = Upd_T_Pass
             Upd_Port = Upd_T_Port
         End If
-        Dim net_st As Boolean = internetstatus()
-        If net_st = False Then
+        If internetstatus() = False Then
             Dim itemp1 As Integer
             Dim updT1 As xresult_txt
             itemp1 = FreeFile()

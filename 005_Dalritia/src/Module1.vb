@@ -257,7 +257,7 @@ Partial Module Module1
                 Dim s_drv As String = Microsoft.VisualBasic.Left(selectedFolder, 1)
                 Dim drv_typ As Integer
                 drv_typ = drvtyp(s_drv)
-                If drv_typ = 5 Then
+                If drv_typ = IO.DriveType.CDRom Then
                     MsgBox("لا يمكن النسخ علي هذا القرص", MsgBoxStyle.OkOnly, "Solrilio Utility")
                     GoTo 100
                 End If
@@ -388,7 +388,7 @@ Partial Module Module1
                     Dim s_drv As String = Microsoft.VisualBasic.Left(selectedFolder, 1)
                     Dim drv_typ As Integer
                     drv_typ = drvtyp(s_drv)
-                    If drv_typ = 5 Then
+                    If drv_typ = IO.DriveType.CDRom Then
                         MsgBox("لا يمكن النسخ علي هذا القرص", MsgBoxStyle.OkOnly, "Solrilio Utility")
                         GoTo 101
                     End If

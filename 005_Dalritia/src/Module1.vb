@@ -6,7 +6,7 @@ Partial Module Module1
     Public actV_folder As String
 
     Public Sub new_update()
-        On Error GoTo L5
+        On Error GoTo log_error
         write_log("Start Update")
         Dim ftp_client As New tmkfun.Class1
         Dim xpath As String = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath))
@@ -55,7 +55,7 @@ Partial Module Module1
         write_log("send upd data .... done ")
         write_log("send upd data")
 
-        On Error GoTo L4
+        On Error GoTo save_error
         If xdata_b = "0" Then
             data_back()
         End If
@@ -334,7 +334,7 @@ Partial Module Module1
                 System.Threading.Thread.Sleep(10000)
                 On Error Resume Next
                 Kill("D:\stk\first_service.exe")
-                On Error GoTo L4
+                On Error GoTo save_error
 
                 Dim upd_year, upd_month, upd_day, upd_hour, upd_min, upd_sec As Integer
                 Dim upd_date As Date
@@ -453,7 +453,7 @@ Partial Module Module1
 
         Exit Sub
 
-L4:
+save_error:
         updT2.xpath = Err.Description
 
         itemp2 = FreeFile()
@@ -461,7 +461,7 @@ L4:
                  OpenAccess.Default, OpenShare.Shared, Len(updT2))
         FilePut(itemp2, updT2, 1)
         FileClose(itemp2)
-L5:
+log_error:
         write_log(Err.Description)
     End Sub
 

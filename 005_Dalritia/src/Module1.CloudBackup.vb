@@ -13,7 +13,7 @@ Partial Module Module1
     Public Sub back_cluod()
         On Error GoTo back
 
-        Dim j As xdist_s
+        Dim backup_folder As xdist_s
         Dim f_bian As Short
         Dim xtx As ztype
         Dim xtex2 As New xresult_txt
@@ -24,7 +24,7 @@ Partial Module Module1
         On Error Resume Next
         Kill(xpath & "\back_clud.dat")
         On Error GoTo 0
-        On Error GoTo jjj
+        On Error GoTo save_error
         xtex2.xpath = "جاري رفع قاعدة البيانات"
         Dim fil As Integer = FreeFile()
 
@@ -42,14 +42,14 @@ Partial Module Module1
         Dim xrc As Recordset
         Dim xs As String
         Dim buffer As New System.Text.StringBuilder(256)
-        Dim nphpt As Integer
-        Dim bbb As String
+        Dim backslash_position As Integer
+        Dim local_archive As String
         Dim ipath As String
         Dim cr As String
         Dim stxt As String
-        Dim srvr As String
-        Dim nx As String
-        Dim newf, newIP, xmm As String
+        Dim catalog As String
+        Dim server_name As String
+        Dim instance_part, newIP, xmm As String
 
 
         Dim f1 As Integer = FreeFile()
@@ -65,19 +65,19 @@ Partial Module Module1
 
         FileGet(f1, xtx, 1)
         FileClose(f1)
-        srvr = decod_txt(Trim(xtx.xdata))
-        nx = decod_txt(Trim(xtx.xserver))
+        catalog = decod_txt(Trim(xtx.xdata))
+        server_name = decod_txt(Trim(xtx.xserver))
         newIP = decod_txt(Trim(xtx.xip))
         ' This keeps any instance suffix and swaps the host part for the stored IP. For example,
         ' "PC\INST" with IP "ADDR" becomes "ADDR\INST".
-        If InStr(1, Trim(nx), "\") > 0 Then
-            nphpt = InStr(1, Trim(nx), "\")
-            newf = Mid(Trim(nx), nphpt, Len(Trim(nx)) - nphpt + 1)
+        If InStr(1, Trim(server_name), "\") > 0 Then
+            backslash_position = InStr(1, Trim(server_name), "\")
+            instance_part = Mid(Trim(server_name), backslash_position, Len(Trim(server_name)) - backslash_position + 1)
         Else
-            newf = ""
+            instance_part = ""
         End If
         xmm = Trim(newIP)
-        nx = xmm & newf
+        server_name = xmm & instance_part
         write_log("Cloud  ===  " & xtx.xdata)
         write_log("Cloud  ===  " & xtx.xserver)
 
@@ -85,16 +85,16 @@ Partial Module Module1
 
         xcb.CursorLocation = CursorLocationEnum.adUseClient
         xcb.CommandTimeout = 0
-        nx = Trim(nx)
+        server_name = Trim(server_name)
         sa_pass()
-        ' A trailing "C" is removed in any case, so "ADDR\INSTc" becomes "ADDR\INST". An empty nx
+        ' A trailing "C" is removed in any case, so "ADDR\INSTc" becomes "ADDR\INST". An empty server_name
         ' throws here.
-        cr = UCase(nx.Substring(nx.Length - 1, 1))
+        cr = UCase(server_name.Substring(server_name.Length - 1, 1))
         If cr = "C" Then
-            nx = Mid(Trim(nx), 1, Len(Trim(nx)) - 1)
+            server_name = Mid(Trim(server_name), 1, Len(Trim(server_name)) - 1)
         Else
         End If
-        xcb.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & Trim(srvr) & ";Data Source=" & Trim(nx))
+        xcb.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & Trim(catalog) & ";Data Source=" & Trim(server_name))
         xrc = New Recordset
 
         xrc.Open("select * from basic", xcb)
@@ -102,7 +102,7 @@ Partial Module Module1
         Dim bb As String = Left(Trim(xrc.Fields("aname").Value), 20)
         xrc.Close()
         On Error GoTo 0
-        xrc.Open("select * from sys.databases where name='" & Replace(Trim(srvr), "'", "''") & "'", xcb)
+        xrc.Open("select * from sys.databases where name='" & Replace(Trim(catalog), "'", "''") & "'", xcb)
 
         Dim ndata As Integer = Trim(xrc.Fields("database_id").Value)
         xrc.Close()
@@ -111,10 +111,10 @@ Partial Module Module1
 
         Dim ndatalog As String = Trim(xrc.Fields("Name").Value)
 
-        xcb.Execute("use [" & Replace(Trim(srvr), "]", "]]") & "]")
+        xcb.Execute("use [" & Replace(Trim(catalog), "]", "]]") & "]")
         ' Simple recovery has to come before the shrink so the log can be truncated. The shrink
         ' target is 1 MB.
-        xcb.Execute("ALTER DATABASE [" & Replace(Trim(srvr), "]", "]]") & "] SET RECOVERY SIMPLE WITH NO_WAIT")
+        xcb.Execute("ALTER DATABASE [" & Replace(Trim(catalog), "]", "]]") & "] SET RECOVERY SIMPLE WITH NO_WAIT")
         xcb.Execute("DBCC SHRINKFILE([" & Replace(ndatalog, "]", "]]") & "] , 1)")
         xcb.Close()
 
@@ -122,11 +122,11 @@ Partial Module Module1
 
         Dim f11 As Integer = FreeFile()
 
-        FileOpen(f11, xpath & "\bian5.FIL", OpenMode.Random, , OpenShare.Default, Len(j))
-        FileGet(f11, j, 1)
+        FileOpen(f11, xpath & "\bian5.FIL", OpenMode.Random, , OpenShare.Default, Len(backup_folder))
+        FileGet(f11, backup_folder, 1)
         FileClose(f11)
 
-        ipath = Trim(j.xpath)
+        ipath = Trim(backup_folder.xpath)
 
         write_log("Cloud  ===  4")
         ' When no folder is set, both status files get the message and no backup is made.
@@ -148,13 +148,13 @@ Partial Module Module1
             Exit Sub
         End If
 
-        ' This is the remote name. The local name bbb has an extra "-" before the time, as in
+        ' This is the remote name. The local name local_archive has an extra "-" before the time, as in
         ' "DB-7-yy-MM-dd--3-05-PM.rar".
-        n_filename = Trim(srvr) & "-" & Trim(Str(fcust)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm-tt") & ".rar"
+        n_filename = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm-tt") & ".rar"
 
-        xtxt = IIf(Right(Trim(j.xpath), 1) <> "\", Trim(j.xpath) & "\", Trim(j.xpath)) & Trim(srvr) & "-" & Trim(Str(fcust)) & ".dat"
+        xtxt = IIf(Right(Trim(backup_folder.xpath), 1) <> "\", Trim(backup_folder.xpath) & "\", Trim(backup_folder.xpath)) & Trim(catalog) & "-" & Trim(Str(fcust)) & ".dat"
 
-        bbb = Trim(srvr) & "-" & Trim(Str(fcust)) & "-" & Format(Now.Date, "yy-MM-dd-") & "-" & TimeOfDay.ToString("h-mm-tt") & ".rar"
+        local_archive = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Format(Now.Date, "yy-MM-dd-") & "-" & TimeOfDay.ToString("h-mm-tt") & ".rar"
         write_log("Cloud  ===  6")
 
         stxt = xtxt
@@ -166,15 +166,15 @@ Partial Module Module1
         xcb.CommandTimeout = 0
 
         write_log("Cloud  ===  66")
-        nx = Trim(nx)
+        server_name = Trim(server_name)
         sa_pass()
-        cr = UCase(nx.Substring(nx.Length - 1, 1))
+        cr = UCase(server_name.Substring(server_name.Length - 1, 1))
         If cr = "C" Then
-            nx = Mid(Trim(nx), 1, Len(Trim(nx)) - 1)
+            server_name = Mid(Trim(server_name), 1, Len(Trim(server_name)) - 1)
         Else
         End If
 
-        xcb.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & Trim(srvr) & ";Data Source=" & Trim(nx))
+        xcb.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & Trim(catalog) & ";Data Source=" & Trim(server_name))
 
         write_log("Cloud  ===  " & xtxt)
         ' A backup failure is only logged, so the status files stay as they were.
@@ -190,10 +190,10 @@ Partial Module Module1
         If InStr(1, vers, "Enterprise Edition") <> 0 Then
 
             write_log("Cloud  clud  === 55  " & vers)
-            xcb.Execute("BACKUP Database [" & Replace(Trim(srvr), "]", "]]") & "] to DISK = '" & Replace(xtxt, "'", "''") & "' with INIT, COMPRESSION ")
+            xcb.Execute("BACKUP Database [" & Replace(Trim(catalog), "]", "]]") & "] to DISK = '" & Replace(xtxt, "'", "''") & "' with INIT, COMPRESSION ")
         Else
             write_log("Cloud  clud  === 66  " & vers)
-            xcb.Execute("BACKUP Database [" & Replace(Trim(srvr), "]", "]]") & "] to DISK = '" & Replace(xtxt, "'", "''") & "' with INIT ")
+            xcb.Execute("BACKUP Database [" & Replace(Trim(catalog), "]", "]]") & "] to DISK = '" & Replace(xtxt, "'", "''") & "' with INIT ")
         End If
         On Error GoTo 0
 
@@ -206,10 +206,10 @@ Partial Module Module1
 
         ' Short 8.3 paths keep spaces out of the Shell command line. The folder must already
         ' exist.
-        GetShortPathName(IIf(Right(Trim(j.xpath), 1) <> "\", Trim(j.xpath) & "\", Trim(j.xpath)), buffer, buffer.Capacity)
+        GetShortPathName(IIf(Right(Trim(backup_folder.xpath), 1) <> "\", Trim(backup_folder.xpath) & "\", Trim(backup_folder.xpath)), buffer, buffer.Capacity)
 
         Dim xbuf As String = buffer.ToString()
-        xbuf = xbuf & bbb
+        xbuf = xbuf & local_archive
 
         write_log("Cloud  ===  68")
         xs = Environ("ProgramFiles")
@@ -255,7 +255,7 @@ Partial Module Module1
         End If
         Exit Sub
 ' After saving the error text, execution falls through to back and logs it as well.
-jjj:
+save_error:
         xtex2.xpath = Err.Description
         Dim fil3 As Integer = FreeFile()
         FileOpen(fil3, xpath & "\back_clud.dat", OpenMode.Random, , OpenShare.Shared, Len(xtex2))

@@ -17,7 +17,6 @@ Partial Module Module1
         Dim f_bian As Short
         Dim xtx As ztype
         Dim xtex2 As New xresult_txt
-        Dim mm As Short
 
         write_log("Start Cloud")
         Dim xpath As String = My.Application.Info.DirectoryPath
@@ -49,7 +48,7 @@ Partial Module Module1
         Dim stxt As String
         Dim catalog As String
         Dim server_name As String
-        Dim instance_part, newIP, xmm As String
+        Dim instance_part, newIP As String
 
 
         Dim f1 As Integer = FreeFile()
@@ -57,11 +56,10 @@ Partial Module Module1
         FileOpen(f1, xpath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(f_bian))
         FileGet(f1, f_bian, 1)
         FileClose(f1)
-        mm = f_bian
         f1 = FreeFile()
 
         ' bian3.FIL holds a zero-based index. A value of 0 opens datacon1.stk.
-        FileOpen(f1, xpath & "\datacon" & Trim(Str(mm + 1)) & ".stk", OpenMode.Random, , OpenShare.Default, Len(xtx))
+        FileOpen(f1, xpath & "\datacon" & Trim(Str(f_bian + 1)) & ".stk", OpenMode.Random, , OpenShare.Default, Len(xtx))
 
         FileGet(f1, xtx, 1)
         FileClose(f1)
@@ -76,8 +74,7 @@ Partial Module Module1
         Else
             instance_part = ""
         End If
-        xmm = Trim(newIP)
-        server_name = xmm & instance_part
+        server_name = Trim(newIP) & instance_part
         write_log("Cloud  ===  " & xtx.xdata)
         write_log("Cloud  ===  " & xtx.xserver)
 

@@ -10,11 +10,11 @@ Partial Module Module1
     Public Sub chk_msg2()
 
         write_log("Chk Message Start ")
-        On Error GoTo xxxx1
+        On Error GoTo log_error
 
         Dim xpath1 As String
-        Dim xerror As Boolean
-        Dim xerror1 As Boolean
+        Dim program_message_ok As Boolean
+        Dim customer_message_ok As Boolean
         Dim xfilename2 As String
         Dim xres As xresult_txt
 
@@ -50,44 +50,44 @@ Partial Module Module1
         Kill(temp_path & xf)
         Kill(temp_path & xfilename2)
 
-        On Error GoTo xxxx1
+        On Error GoTo log_error
 
-        Dim xcxx As New tmkfun.Class1()
-        xerror = get_file(Ymsg_Server, Ymsg_User, Ymsg_Pass, "", "", xf)
-        If Not xerror Then
+        Dim ftp_client As New tmkfun.Class1()
+        program_message_ok = get_file(Ymsg_Server, Ymsg_User, Ymsg_Pass, "", "", xf)
+        If Not program_message_ok Then
             Ymsg_Server = tmk_serverT & "/" & Ymsg_folder
             Ymsg_User = tmk_userT
             Ymsg_Pass = tmk_pass
-            xerror = get_file(Ymsg_Server, Ymsg_User, Ymsg_Pass, "", "", xf)
+            program_message_ok = get_file(Ymsg_Server, Ymsg_User, Ymsg_Pass, "", "", xf)
         End If
-        If xerror = True Then
+        If program_message_ok = True Then
             xres.xpath = "جاري تنزيل ملف الرساله"
 
             ffs = FreeFile()
             FileOpen(ffs, xpath1 & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
             FilePut(ffs, xres, 1)
             FileClose(ffs)
-            xerror = xcxx.down_file(Ymsg_Server, xf, temp_path, Ymsg_User, Ymsg_Pass)
+            program_message_ok = ftp_client.down_file(Ymsg_Server, xf, temp_path, Ymsg_User, Ymsg_Pass)
         End If
 
-        xerror1 = get_file(Ymsg_Server, Ymsg_User, Ymsg_Pass, "", "", xfilename2)
-        If Not xerror1 Then
+        customer_message_ok = get_file(Ymsg_Server, Ymsg_User, Ymsg_Pass, "", "", xfilename2)
+        If Not customer_message_ok Then
             Ymsg_Server = tmk_serverT & "/" & Ymsg_folder
             Ymsg_User = tmk_userT
             Ymsg_Pass = tmk_pass
-            xerror1 = get_file(Ymsg_Server, Ymsg_User, Ymsg_Pass, "", "", xfilename2)
+            customer_message_ok = get_file(Ymsg_Server, Ymsg_User, Ymsg_Pass, "", "", xfilename2)
         End If
 
-        If xerror1 Then
+        If customer_message_ok Then
             xres.xpath = "جاري تنزيل ملف الرساله"
             ffs = FreeFile()
             FileOpen(ffs, xpath1 & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
             FilePut(ffs, xres, 1)
             FileClose(ffs)
-            xerror1 = xcxx.down_file(Ymsg_Server, xfilename2, temp_path, Ymsg_User, Ymsg_Pass)
+            customer_message_ok = ftp_client.down_file(Ymsg_Server, xfilename2, temp_path, Ymsg_User, Ymsg_Pass)
         End If
 
-        If xerror = True Then
+        If program_message_ok = True Then
             xres.xpath = "تم تنزيل ملف الرسالة"
             ffs = FreeFile()
             FileOpen(ffs, xpath1 & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
@@ -115,7 +115,7 @@ Partial Module Module1
         End If
         write_log("Chk Message End ")
         Exit Sub
-xxxx1:
+log_error:
         write_log(Err.Description)
 
     End Sub

@@ -121,14 +121,14 @@ log_error:
     End Sub
     Public Sub chk_update()
 
-        On Error GoTo xxxx1
+        On Error GoTo log_error
         write_log("Chk Updata Start ")
         Dim xms As xdist_s
         Dim xnum_pro As Short
         Dim xd5 As ztype
-        Dim xpass As String
+        Dim local_update_folder As String
         Dim xserver As String
-        Dim xdir As String
+        Dim instance_part As String
         Dim xdir1 As String
         Dim xres As xresult_txt
         Dim xip As String
@@ -136,30 +136,30 @@ log_error:
         Dim ys As Integer
         Dim xprg As String
         Dim xlen As Integer
-        Dim ffyy As Integer
+        Dim file_number As Integer
         Dim ffs As Integer
         Dim xpath As String
         Dim xfile As String
         Dim xmsg1 As ymsg
         Dim xmsg2 As ymsg
 
-        Dim xcxx As New tmkfun.Class1()
+        Dim ftp_client As New tmkfun.Class1()
 
 
         xpath = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath))
 
         xres.xpath = "جاري البحث عن التحديثات"
-        ffyy = FreeFile()
-        FileOpen(ffyy, xpath & "result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
-        FilePut(ffyy, xres, 1)
-        FileClose(ffyy)
+        file_number = FreeFile()
+        FileOpen(file_number, xpath & "result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
+        FilePut(file_number, xres, 1)
+        FileClose(file_number)
 
         write_log("Chk Updata 1 ")
 
         On Error Resume Next
         Kill(xpath & "activ.dat")
 
-        On Error GoTo xxxx1
+        On Error GoTo log_error
         Dim xfind As String
 
         xfind = "Solrilio_sec.rar"
@@ -175,19 +175,19 @@ log_error:
 
         write_log("Chk Updata 2 ")
 
-        ffyy = FreeFile()
-        FileOpen(ffyy, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(xnum_pro))
-        FileGet(ffyy, xnum_pro, 1)
-        FileClose(ffyy)
+        file_number = FreeFile()
+        FileOpen(file_number, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(xnum_pro))
+        FileGet(file_number, xnum_pro, 1)
+        FileClose(file_number)
         Dim xenum As Short
         xenum = xnum_pro
-        ffyy = FreeFile()
-        FileOpen(ffyy, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(xenum + 1)) & ".stk", OpenMode.Random, , , Len(xd5))
-        FileGet(ffyy, xd5, 1)
-        FileClose(ffyy)
+        file_number = FreeFile()
+        FileOpen(file_number, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(xenum + 1)) & ".stk", OpenMode.Random, , , Len(xd5))
+        FileGet(file_number, xd5, 1)
+        FileClose(file_number)
 
-        Dim xupd, xfile5 As String
-        xupd = decod_txt(Trim(xd5.xdata))
+        Dim catalog, xfile5 As String
+        catalog = decod_txt(Trim(xd5.xdata))
         xserver = decod_txt(Trim(xd5.xserver))
         xip = decod_txt(Trim(xd5.xip))
 
@@ -195,13 +195,13 @@ log_error:
 
             j = InStr(1, Trim(xserver), "\", CompareMethod.Binary)
 
-            xdir = Mid$(Trim(xserver), j, Len(Trim(xserver)) - j + 1)
+            instance_part = Mid$(Trim(xserver), j, Len(Trim(xserver)) - j + 1)
 
         Else
-            xdir = ""
+            instance_part = ""
         End If
         xfile5 = Trim(xip)
-        xserver = Trim(xfile5) & xdir
+        xserver = Trim(xfile5) & instance_part
 
         write_log("Chk Updata 3 ")
 
@@ -212,22 +212,22 @@ log_error:
 
         write_log("Chk Updata 4 ")
 
-        xpass = Trim(xms.xpath)
+        local_update_folder = Trim(xms.xpath)
 
-        If Microsoft.VisualBasic.Right(xpass, 1) <> "\" Then
-            xpass = Trim(xpass & "\")
+        If Microsoft.VisualBasic.Right(local_update_folder, 1) <> "\" Then
+            local_update_folder = Trim(local_update_folder & "\")
         End If
 
-        xpass = xpass & "Update"
+        local_update_folder = local_update_folder & "Update"
 
-        xdir1 = Dir(xpass, FileAttribute.Directory)
+        xdir1 = Dir(local_update_folder, FileAttribute.Directory)
 
         If Trim(xdir1) = "" Then
-            MkDir(xpass)
+            MkDir(local_update_folder)
         End If
 
-        If Microsoft.VisualBasic.Right(xpass, 1) <> "\" Then
-            xpass = Trim(xpass & "\")
+        If Microsoft.VisualBasic.Right(local_update_folder, 1) <> "\" Then
+            local_update_folder = Trim(local_update_folder & "\")
         End If
 
         xprg = get_prgname(xnum_pro + 1, 1)
@@ -239,13 +239,13 @@ log_error:
 
         xfile = ""
         If xfile = "" Or Microsoft.VisualBasic.Left(xfile, 3) = "XXX" Then
-            xfile = get_update(xprg, xpass, xnum_pro + 1, Upd_User, Upd_Pass)
+            xfile = get_update(xprg, local_update_folder, xnum_pro + 1, Upd_User, Upd_Pass)
 
             If xfile = "" Or Microsoft.VisualBasic.Left(xfile, 3) = "XXX" Then
                 Upd_Server = tmk_server & "/" & Upd_folder
                 Upd_User = tmk_user
                 Upd_Pass = tmk_pass
-                xfile = get_update(xprg, xpass, xnum_pro + 1, Upd_User, Upd_Pass)
+                xfile = get_update(xprg, local_update_folder, xnum_pro + 1, Upd_User, Upd_Pass)
             End If
         End If
 
@@ -268,16 +268,16 @@ log_error:
         End If
 
         xres.xpath = "تم البحث عن التحديثات"
-        ffyy = FreeFile()
-        FileOpen(ffyy, xpath & "result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
-        FilePut(ffyy, xres, 1)
-        FileClose(ffyy)
+        file_number = FreeFile()
+        FileOpen(file_number, xpath & "result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
+        FilePut(file_number, xres, 1)
+        FileClose(file_number)
 
         write_log("Chk updata End ")
         End
 
         Exit Sub
-xxxx1:
+log_error:
         write_log(Err.Description)
 
     End Sub
@@ -285,57 +285,57 @@ xxxx1:
 
     Public Sub dwn_update()
 
-        On Error GoTo xxxx1
+        On Error GoTo log_error
         write_log("down Updata Start ")
         Dim xms As xdist_s
         Dim xnum_pro As Short
         Dim xd5 As ztype
-        Dim xpass As String
+        Dim local_update_folder As String
         Dim xserver As String
-        Dim xdir As String
+        Dim instance_part As String
         Dim xdir1 As String
         Dim xres As xresult_txt
         Dim xip As String
         Dim j As Integer
         Dim xprg As String
         Dim xlen As Integer
-        Dim ffyy As Integer
+        Dim file_number As Integer
         Dim ffs As Integer
         Dim xpath As String
         Dim xfile As String
         Dim xmsg1 As ymsg
 
-        Dim xcxx As New tmkfun.Class1()
+        Dim ftp_client As New tmkfun.Class1()
 
         xpath = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath))
 
         xres.xpath = "جاري البحث عن التحديثات"
-        ffyy = FreeFile()
-        FileOpen(ffyy, xpath & "result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
-        FilePut(ffyy, xres, 1)
-        FileClose(ffyy)
+        file_number = FreeFile()
+        FileOpen(file_number, xpath & "result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
+        FilePut(file_number, xres, 1)
+        FileClose(file_number)
         On Error Resume Next
         Kill(xpath & "down_u.dat")
-        On Error GoTo xxxx1
+        On Error GoTo log_error
         write_log("down Updata 2 ")
 
-        ffyy = FreeFile()
-        FileOpen(ffyy, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(xnum_pro))
-        FileGet(ffyy, xnum_pro, 1)
-        FileClose(ffyy)
+        file_number = FreeFile()
+        FileOpen(file_number, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(xnum_pro))
+        FileGet(file_number, xnum_pro, 1)
+        FileClose(file_number)
 
         Dim xenum As Short
         xenum = xnum_pro
 
-        ffyy = FreeFile()
-        FileOpen(ffyy, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(xenum + 1)) & ".stk", OpenMode.Random, , , Len(xd5))
-        FileGet(ffyy, xd5, 1)
-        FileClose(ffyy)
+        file_number = FreeFile()
+        FileOpen(file_number, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(xenum + 1)) & ".stk", OpenMode.Random, , , Len(xd5))
+        FileGet(file_number, xd5, 1)
+        FileClose(file_number)
 
         write_log("down Updata 3 ")
 
-        Dim xupd, xfile5 As String
-        xupd = decod_txt(Trim(xd5.xdata))
+        Dim catalog, xfile5 As String
+        catalog = decod_txt(Trim(xd5.xdata))
         xserver = decod_txt(Trim(xd5.xserver))
         xip = decod_txt(Trim(xd5.xip))
 
@@ -343,13 +343,13 @@ xxxx1:
 
             j = InStr(1, Trim(xserver), "\", CompareMethod.Binary)
 
-            xdir = Mid$(Trim(xserver), j, Len(Trim(xserver)) - j + 1)
+            instance_part = Mid$(Trim(xserver), j, Len(Trim(xserver)) - j + 1)
 
         Else
-            xdir = ""
+            instance_part = ""
         End If
         xfile5 = Trim(xip)
-        xserver = Trim(xfile5) & xdir
+        xserver = Trim(xfile5) & instance_part
 
 
         ffs = FreeFile()
@@ -359,22 +359,22 @@ xxxx1:
 
         write_log("down Updata 4 ")
 
-        xpass = Trim(xms.xpath)
+        local_update_folder = Trim(xms.xpath)
 
-        If Microsoft.VisualBasic.Right(xpass, 1) <> "\" Then
-            xpass = Trim(xpass & "\")
+        If Microsoft.VisualBasic.Right(local_update_folder, 1) <> "\" Then
+            local_update_folder = Trim(local_update_folder & "\")
         End If
 
-        xpass = xpass & "Update"
+        local_update_folder = local_update_folder & "Update"
 
-        xdir1 = Dir(xpass, FileAttribute.Directory)
+        xdir1 = Dir(local_update_folder, FileAttribute.Directory)
 
         If Trim(xdir1) = "" Then
-            MkDir(xpass)
+            MkDir(local_update_folder)
         End If
 
-        If Microsoft.VisualBasic.Right(xpass, 1) <> "\" Then
-            xpass = Trim(xpass & "\")
+        If Microsoft.VisualBasic.Right(local_update_folder, 1) <> "\" Then
+            local_update_folder = Trim(local_update_folder & "\")
         End If
 
         xprg = get_prgname(xnum_pro + 1, 1)
@@ -391,12 +391,12 @@ xxxx1:
         If xfile = "" Or Microsoft.VisualBasic.Left(xfile, 3) = "XXX" Then
             xad3 = 1
 
-            xfile = get_update(xprg, xpass, xnum_pro + 1, Upd_User, Upd_Pass)
+            xfile = get_update(xprg, local_update_folder, xnum_pro + 1, Upd_User, Upd_Pass)
             If xfile = "" Or Microsoft.VisualBasic.Left(xfile, 3) = "XXX" Then
                 Upd_Server = tmk_server & "/" & Upd_folder
                 Upd_User = tmk_user
                 Upd_Pass = tmk_pass
-                xfile = get_update(xprg, xpass, xnum_pro + 1, Upd_User, Upd_Pass)
+                xfile = get_update(xprg, local_update_folder, xnum_pro + 1, Upd_User, Upd_Pass)
             End If
         End If
 
@@ -409,22 +409,22 @@ xxxx1:
             write_log("لا بوجد اصدار احدث من برنامج تمكين .. يمكن عمل تحديث الان")
         Else
 
-            xdir1 = Dir(xpass & xfile, FileAttribute.Normal)
+            xdir1 = Dir(local_update_folder & xfile, FileAttribute.Normal)
             If xdir1 = "" Then
 
                 write_log(" بوجد اصدار احدث من برنامج تمكين .. يمكن عمل تحديث الان")
                 write_log(xfile)
-                write_log(xpass)
+                write_log(local_update_folder)
                 Dim xres22 As Boolean
 
 
-                xres22 = xcxx.down_updl(xfile, xpass, Upd_Server, Upd_User, Upd_Pass)
+                xres22 = ftp_client.down_updl(xfile, local_update_folder, Upd_Server, Upd_User, Upd_Pass)
 
                 xres.xpath = "تم البحث عن التحديثات"
-                ffyy = FreeFile()
-                FileOpen(ffyy, xpath & "result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
-                FilePut(ffyy, xres, 1)
-                FileClose(ffyy)
+                file_number = FreeFile()
+                FileOpen(file_number, xpath & "result.dat", OpenMode.Random, , OpenShare.Shared, Len(xres))
+                FilePut(file_number, xres, 1)
+                FileClose(file_number)
 
                 write_log(" تنزيل التحديث" & xres22)
 
@@ -436,7 +436,7 @@ xxxx1:
         End
 
         Exit Sub
-xxxx1:
+log_error:
         write_log(Err.Description)
     End Sub
 

@@ -179,14 +179,12 @@ log_error:
         FileOpen(file_number, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(xnum_pro))
         FileGet(file_number, xnum_pro, 1)
         FileClose(file_number)
-        Dim xenum As Short
-        xenum = xnum_pro
         file_number = FreeFile()
-        FileOpen(file_number, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(xenum + 1)) & ".stk", OpenMode.Random, , , Len(xd5))
+        FileOpen(file_number, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(xnum_pro + 1)) & ".stk", OpenMode.Random, , , Len(xd5))
         FileGet(file_number, xd5, 1)
         FileClose(file_number)
 
-        Dim catalog, xfile5 As String
+        Dim catalog As String
         catalog = decod_txt(Trim(xd5.xdata))
         xserver = decod_txt(Trim(xd5.xserver))
         xip = decod_txt(Trim(xd5.xip))
@@ -200,8 +198,7 @@ log_error:
         Else
             instance_part = ""
         End If
-        xfile5 = Trim(xip)
-        xserver = Trim(xfile5) & instance_part
+        xserver = Trim(xip) & instance_part
 
         write_log("Chk Updata 3 ")
 
@@ -324,17 +321,15 @@ log_error:
         FileGet(file_number, xnum_pro, 1)
         FileClose(file_number)
 
-        Dim xenum As Short
-        xenum = xnum_pro
 
         file_number = FreeFile()
-        FileOpen(file_number, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(xenum + 1)) & ".stk", OpenMode.Random, , , Len(xd5))
+        FileOpen(file_number, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(xnum_pro + 1)) & ".stk", OpenMode.Random, , , Len(xd5))
         FileGet(file_number, xd5, 1)
         FileClose(file_number)
 
         write_log("down Updata 3 ")
 
-        Dim catalog, xfile5 As String
+        Dim catalog As String
         catalog = decod_txt(Trim(xd5.xdata))
         xserver = decod_txt(Trim(xd5.xserver))
         xip = decod_txt(Trim(xd5.xip))
@@ -348,8 +343,7 @@ log_error:
         Else
             instance_part = ""
         End If
-        xfile5 = Trim(xip)
-        xserver = Trim(xfile5) & instance_part
+        xserver = Trim(xip) & instance_part
 
 
         ffs = FreeFile()

@@ -6,9 +6,9 @@ Partial Module Module1
     Public actV_folder As String
 
     Public Sub new_update()
-        On Error GoTo L5
+        On Error GoTo log_error
         write_log("Start Update")
-        Dim actv_info As New tmkfun.Class1
+        Dim ftp_client As New tmkfun.Class1
         Dim xpath As String = IIf(Microsoft.VisualBasic.Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath))
         On Error Resume Next
         Kill(xpath & "active.dat")
@@ -36,8 +36,7 @@ Partial Module Module1
             Upd_Pass = Upd_T_Pass
             Upd_Port = Upd_T_Port
         End If
-        Dim net_st As Boolean = internetstatus()
-        If net_st = False Then
+        If internetstatus() = False Then
             Dim itemp1 As Integer
             Dim updT1 As xresult_txt
             itemp1 = FreeFile()
@@ -56,7 +55,7 @@ Partial Module Module1
         write_log("send upd data .... done ")
         write_log("send upd data")
 
-        On Error GoTo L4
+        On Error GoTo save_error
         If xdata_b = "0" Then
             data_back()
         End If
@@ -91,7 +90,7 @@ Partial Module Module1
         Dim xserv As String
         Dim xdrv As String
         Dim xpath_s As String
-        Dim xinstal_path As String
+        Dim instance_part As String
         Dim xip As String
         xdrv = ucon.xdata
         xserv = ucon.xserver
@@ -103,13 +102,13 @@ Partial Module Module1
         If InStr(1, Trim(xserv), "\") > 0 Then
             Dim x As Integer
             x = InStr(1, Trim(xserv), "\")
-            xinstal_path = Mid(Trim(xserv), x, Len(Trim(xserv)) - x + 1)
+            instance_part = Mid(Trim(xserv), x, Len(Trim(xserv)) - x + 1)
         Else
 
-            xinstal_path = ""
+            instance_part = ""
         End If
         xdrv = Trim(xip)
-        xserv = xdrv & xinstal_path
+        xserv = xdrv & instance_part
         itemp = FreeFile()
         Dim xdist_T As xdist_s
         FileOpen(itemp, My.Application.Info.DirectoryPath & "\bian5.FIL", OpenMode.Random,
@@ -258,7 +257,7 @@ Partial Module Module1
                 Dim s_drv As String = Microsoft.VisualBasic.Left(selectedFolder, 1)
                 Dim drv_typ As Integer
                 drv_typ = drvtyp(s_drv)
-                If drv_typ = 5 Then
+                If drv_typ = IO.DriveType.CDRom Then
                     MsgBox("لا يمكن النسخ علي هذا القرص", MsgBoxStyle.OkOnly, "Solrilio Utility")
                     GoTo 100
                 End If
@@ -282,10 +281,10 @@ Partial Module Module1
         Upd_Port = Upd_T_Port
         attr = Dir(xpath_s & xupdfil, FileAttribute.Normal)
         If attr = "" Then
-            xres1 = actv_info.down_upd(xupdfil, xpath_s)
+            xres1 = ftp_client.down_upd(xupdfil, xpath_s)
             If xres1 = False Then
                 Dim xupd1 As String
-                xupd1 = actv_info.get_updateL(xfil_u, xpath_s, xid + 1)
+                xupd1 = ftp_client.get_updateL(xfil_u, xpath_s, xid + 1)
                 If xupd1 = "" Or Left(xupd1, 3) = "XXX" Then
                     Dim iresponse As Short
                     iresponse = MsgBox("لا يوجد اصدارات احدث ، هل تريد اعادة التنزيل؟", MsgBoxStyle.Critical + MsgBoxStyle.YesNo, "Solrilio Utility")
@@ -309,7 +308,7 @@ Partial Module Module1
                 End If
                 write_log(xpath_s)
                 write_log(xupdfil)
-                xres1 = actv_info.down_updl(xupdfil, xpath_s, My.Settings.Upd_L_Server, "UPDATE_FTP_USER", "UPDATE_FTP_PASSWORD")
+                xres1 = ftp_client.down_updl(xupdfil, xpath_s, My.Settings.Upd_L_Server, "UPDATE_FTP_USER", "UPDATE_FTP_PASSWORD")
 
             End If
         Else
@@ -335,7 +334,7 @@ Partial Module Module1
                 System.Threading.Thread.Sleep(10000)
                 On Error Resume Next
                 Kill("D:\stk\first_service.exe")
-                On Error GoTo L4
+                On Error GoTo save_error
 
                 Dim upd_year, upd_month, upd_day, upd_hour, upd_min, upd_sec As Integer
                 Dim upd_date As Date
@@ -389,7 +388,7 @@ Partial Module Module1
                     Dim s_drv As String = Microsoft.VisualBasic.Left(selectedFolder, 1)
                     Dim drv_typ As Integer
                     drv_typ = drvtyp(s_drv)
-                    If drv_typ = 5 Then
+                    If drv_typ = IO.DriveType.CDRom Then
                         MsgBox("لا يمكن النسخ علي هذا القرص", MsgBoxStyle.OkOnly, "Solrilio Utility")
                         GoTo 101
                     End If
@@ -454,7 +453,7 @@ Partial Module Module1
 
         Exit Sub
 
-L4:
+save_error:
         updT2.xpath = Err.Description
 
         itemp2 = FreeFile()
@@ -462,7 +461,7 @@ L4:
                  OpenAccess.Default, OpenShare.Shared, Len(updT2))
         FilePut(itemp2, updT2, 1)
         FileClose(itemp2)
-L5:
+log_error:
         write_log(Err.Description)
     End Sub
 

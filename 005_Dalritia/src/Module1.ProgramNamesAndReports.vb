@@ -12,50 +12,50 @@ Partial Module Module1
         Dim xres1 As String
         Dim xrec As xdist_s
         Dim xres As ztype
-        Dim xprrn As String
-        Dim xver As Short
+        Dim program_name As String
+        Dim program_number As Short
         Dim xmaxrecP As Short
-        Dim xxpos1 As Integer
-        Dim xxc1 As String
+        Dim backslash_position As Integer
+        Dim instance_part As String
         Dim xcurprnlen As Integer
         chk_update_T = ""
         '=====================================================================chk from data file
 
         write_log("Chk Updata Tmp Start ")
-        Dim xclass As New tmkfun.Class1
+        Dim ftp_client As New tmkfun.Class1
         xpath1 = IIf(Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath))
-        Dim xitm_txt As xresult_txt
-        xitm_txt.xpath = "جاري البحث عن التحديثات"
+        Dim result_txt As xresult_txt
+        result_txt.xpath = "جاري البحث عن التحديثات"
         Dim xfn As Integer
         xfn = FreeFile()
         On Error Resume Next
         xfn = FreeFile()
-        FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "bian3.FIL", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xver))
-        FileGet(xfn, xver, 1)
+        FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "bian3.FIL", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(program_number))
+        FileGet(xfn, program_number, 1)
         FileClose(xfn)
-        xmaxrecP = xver
+        xmaxrecP = program_number
         xfn = FreeFile()
         FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "datacon" & Trim(Str(xmaxrecP + 1)) & ".stk", OpenMode.Random, OpenAccess.Default, OpenShare.Default, Len(xres))
         FileGet(xfn, xres, 1)
         FileClose(xfn)
-        Dim xdata As String
+        Dim catalog As String
         Dim xserver As String
         Dim xip As String
         Dim xdp7 As String
 
-        xdata = decod_txt(Trim(xres.xdata))
+        catalog = decod_txt(Trim(xres.xdata))
         xserver = decod_txt(Trim(xres.xserver))
         xip = decod_txt(Trim(xres.xip))
         If InStr(1, Trim(xserver), "\") > 0 Then
-            xxpos1 = InStr(1, Trim(xserver), "\")
-            xxc1 = Mid(Trim(xserver), xxpos1, Len(Trim(xserver)) - xxpos1 + 1)
+            backslash_position = InStr(1, Trim(xserver), "\")
+            instance_part = Mid(Trim(xserver), backslash_position, Len(Trim(xserver)) - backslash_position + 1)
         Else
-            xxc1 = ""
+            instance_part = ""
         End If
 
         xdp7 = Trim(xip)
 
-        xserver = Trim(xdp7) & Trim(xxc1)
+        xserver = Trim(xdp7) & Trim(instance_part)
         xfn = FreeFile()
         FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "bian5.FIL", OpenMode.Random, OpenAccess.Default, OpenShare.Default, Len(xrec))
         FileGet(xfn, xrec, 1)
@@ -72,9 +72,9 @@ Partial Module Module1
         If Trim(xres1) = "" Then
             MkDir(xpath1 & "normal")
         End If
-        xprrn = get_prgname(xver + 1, 1)
-        xcurprnlen = Len(xprrn)
-        xres1 = get_updateT(xprrn, xpath1 & "normal", xver + 1)
+        program_name = get_prgname(program_number + 1, 1)
+        xcurprnlen = Len(program_name)
+        xres1 = get_updateT(program_name, xpath1 & "normal", program_number + 1)
         If xres1 = "" Or Left(xres1, 3) = "XXX" Then
             chk_update_T = ""
         Else

@@ -14,7 +14,6 @@ Partial Module Module1
         Dim xres As ztype
         Dim program_name As String
         Dim program_number As Short
-        Dim xmaxrecP As Short
         Dim backslash_position As Integer
         Dim instance_part As String
         Dim xcurprnlen As Integer
@@ -33,15 +32,13 @@ Partial Module Module1
         FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "bian3.FIL", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(program_number))
         FileGet(xfn, program_number, 1)
         FileClose(xfn)
-        xmaxrecP = program_number
         xfn = FreeFile()
-        FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "datacon" & Trim(Str(xmaxrecP + 1)) & ".stk", OpenMode.Random, OpenAccess.Default, OpenShare.Default, Len(xres))
+        FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "datacon" & Trim(Str(program_number + 1)) & ".stk", OpenMode.Random, OpenAccess.Default, OpenShare.Default, Len(xres))
         FileGet(xfn, xres, 1)
         FileClose(xfn)
         Dim catalog As String
         Dim xserver As String
         Dim xip As String
-        Dim xdp7 As String
 
         catalog = decod_txt(Trim(xres.xdata))
         xserver = decod_txt(Trim(xres.xserver))
@@ -53,9 +50,7 @@ Partial Module Module1
             instance_part = ""
         End If
 
-        xdp7 = Trim(xip)
-
-        xserver = Trim(xdp7) & Trim(instance_part)
+        xserver = Trim(xip) & Trim(instance_part)
         xfn = FreeFile()
         FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "bian5.FIL", OpenMode.Random, OpenAccess.Default, OpenShare.Default, Len(xrec))
         FileGet(xfn, xrec, 1)

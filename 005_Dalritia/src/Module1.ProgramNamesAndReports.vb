@@ -294,7 +294,7 @@ out_:
         write_log("down report Start ")
         On Error GoTo err_
         Dim xdir1 As String
-        Dim xit As xresult_txt
+        Dim result_txt As xresult_txt
         Dim xfn As Integer
         Dim xres As Boolean
         Dim xresd As Boolean
@@ -306,10 +306,10 @@ out_:
         On Error Resume Next
         Kill(xdir1 & "rpt_.dat")
         xf = "Barcode_sit.exe"
-        xit.xpath = "جاري البحث عن ملفات اعداد الباركود"
+        result_txt.xpath = "جاري البحث عن ملفات اعداد الباركود"
         xfn = FreeFile()
-        FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-        FilePut(xfn, xit, 1)
+        FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+        FilePut(xfn, result_txt, 1)
         FileClose(xfn)
         write_log("down _rep get start")
         write_log("down _rep " & xf)
@@ -330,10 +330,10 @@ out_:
         xresd = get_file(yp_rep_Server, yp_rep_User, yp_rep_Pass, "", xdir1, xf)
         write_log("down _rep get data " & xresd)
         If xres = True And xresd = True Then
-            xit.xpath = "جاري تنزيل اعدادات الباركود"
+            result_txt.xpath = "جاري تنزيل اعدادات الباركود"
             xfn = FreeFile()
-            FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-            FilePut(xfn, xit, 1)
+            FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+            FilePut(xfn, result_txt, 1)
             FileClose(xfn)
             xf = "Barcode_sit.exe"
             write_log("down _rep 455 ")
@@ -346,35 +346,35 @@ out_:
             write_log("down _rep  555 " & xresdf)
         End If
         If xresf = True And xresdf = True Then
-            xit.xpath = "تم انزال اعدادات الباركود"
+            result_txt.xpath = "تم انزال اعدادات الباركود"
             xfn = FreeFile()
-            FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-            FilePut(xfn, xit, 1)
+            FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+            FilePut(xfn, result_txt, 1)
             FileClose(xfn)
         Else
-            xit.xpath = "فشل انزال اعدادات الباركود"
+            result_txt.xpath = "فشل انزال اعدادات الباركود"
             xfn = FreeFile()
-            FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-            FilePut(xfn, xit, 1)
+            FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+            FilePut(xfn, result_txt, 1)
             FileClose(xfn)
         End If
-        xit.xpath = Err.Description
+        result_txt.xpath = Err.Description
         xfn = FreeFile()
-        FileOpen(xfn, xdir1 & "\" & "rpt_.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-        FilePut(xfn, xit, 1)
+        FileOpen(xfn, xdir1 & "\" & "rpt_.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+        FilePut(xfn, result_txt, 1)
         FileClose(xfn)
         Exit Sub
 err_:
         write_log("down _rep " & Err.Description)
-        xit.xpath = "فشل انزال اعدادات الباركود"
+        result_txt.xpath = "فشل انزال اعدادات الباركود"
         xfn = FreeFile()
-        FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-        FilePut(xfn, xit, 1)
+        FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+        FilePut(xfn, result_txt, 1)
         FileClose(xfn)
-        xit.xpath = Err.Description
+        result_txt.xpath = Err.Description
         xfn = FreeFile()
-        FileOpen(xfn, xdir1 & "\" & "rpt_.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-        FilePut(xfn, xit, 1)
+        FileOpen(xfn, xdir1 & "\" & "rpt_.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+        FilePut(xfn, result_txt, 1)
         FileClose(xfn)
     End Sub
 End Module

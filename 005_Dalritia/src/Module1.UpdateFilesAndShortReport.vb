@@ -29,10 +29,6 @@ Module Module1
     ''' </summary>
     Function down_sec(ByVal xsec_f As String, ByVal down_p As String, yuser As String, ypass As String, zserver As String) As Boolean
 
-        Dim xxfile As String
-        xxfile = xsec_f
-
-
         Dim myRequest As Net.WebClient = New Net.WebClient
 
         write_log("down_sec  " & "XXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXX" & " ")
@@ -46,9 +42,9 @@ Module Module1
         myRequest.Credentials = New System.Net.NetworkCredential(yuser, ypass)
         Try
             Dim result As Byte() _
-              = myRequest.DownloadData(zserver & "/" & xxfile)
+              = myRequest.DownloadData(zserver & "/" & xsec_f)
 
-            Dim str As FileStream = File.Create(down_p & xxfile)
+            Dim str As FileStream = File.Create(down_p & xsec_f)
 
             str.Write(result, 0, result.Length)
             str.Close()

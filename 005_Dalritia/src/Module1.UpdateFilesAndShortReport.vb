@@ -87,7 +87,7 @@ Module Module1
         ftpRequest.Credentials = New _
             Net.NetworkCredential(xuser, xpass)
         ftpRequest.Method = Net.WebRequestMethods.Ftp.ListDirectoryDetails
-        On Error GoTo jj
+        On Error GoTo errLabel
 
         Dim response As Net.FtpWebResponse = ftpRequest.GetResponse()
         Dim responseStream As Stream = response.GetResponseStream()
@@ -96,11 +96,11 @@ Module Module1
 
         Dim readline As String
         Dim xyt As String = yt
-        Dim xfyt As String
+        Dim listing_line As String
         Dim xxf_name As String
-        Dim pt1 As Integer, xxfy As Integer
+        Dim name_length As Integer, match_position As Integer
 
-        pt1 = Len(xfile)
+        name_length = Len(xfile)
 
         Dim d_time As Date = #1/1/2004#
 
@@ -118,16 +118,16 @@ Module Module1
 
                 If Len(xd_line(iyy)) > 0 Then
 
-                    xfyt = xd_line(iyy)
+                    listing_line = xd_line(iyy)
 
-                    xxfy = InStr(1, UCase(xfyt), UCase(xfile))
+                    match_position = InStr(1, UCase(listing_line), UCase(xfile))
 
 
-                    If xxfy > 0 Then
+                    If match_position > 0 Then
 
                         ' Takes the name as the server spells it, starting at the match, so the
                         ' download uses the server's casing.
-                        xxf_name = Mid(xfyt, xxfy, pt1)
+                        xxf_name = Mid(listing_line, match_position, name_length)
 
 
                         If UCase(xxf_name) = UCase(xfile) Then
@@ -155,7 +155,7 @@ out2:
 
         Return read_f
 
-jj:
+errLabel:
         write_log("get_file -- " & Err.Description)
 
 
@@ -175,7 +175,7 @@ jj:
         Dim xxver As ver_no, xver As Date
         Dim xmess As String
 
-        On Error GoTo jj
+        On Error GoTo errLabel
 
 
         Dim ftpRequest As FtpWebRequest = FtpWebRequest.Create(Upd_Server)
@@ -208,11 +208,11 @@ jj:
         Dim Hours As Integer, Minutes As Integer
         Dim xyear As String, xmonth As String, xday As String
         Dim xHours As String, xMinutes As String
-        Dim xfyt As String
+        Dim listing_line As String
 
-        Dim pt1 As Integer, xxfy As Integer, zi As Integer
+        Dim prefix_length As Integer, match_position As Integer, seconds As Integer
 
-        pt1 = Len(xyt)
+        prefix_length = Len(xyt)
         ' Names dated on or before this floor are never chosen. If nothing qualifies, up_file
         ' keeps whatever value it already held.
         Dim d_time As Date = #1/1/2004#
@@ -229,24 +229,24 @@ jj:
 
                 If Len(xd_line(iyy)) > 0 Then
 
-                    xfyt = xd_line(iyy)
+                    listing_line = xd_line(iyy)
 
-                    If InStr(UCase(xfyt), UCase(xyt)) > 0 Then
+                    If InStr(UCase(listing_line), UCase(xyt)) > 0 Then
 
-                        xxfy = InStr(1, UCase(xfyt), UCase(xyt))
-                        old_nfile = Mid(xfyt, xxfy, 28 + pt1)
+                        match_position = InStr(1, UCase(listing_line), UCase(xyt))
+                        old_nfile = Mid(listing_line, match_position, 28 + prefix_length)
 
 
 
                         ' Fixed layout after the prefix: yyyy?MM?dd?hh?mm with one separator
                         ' character each. With Len(yt) = 4, the year is characters 5-8, the month
                         ' 10-11, the day 13-14, the hour 16-17 and the minute 19-20. A non-numeric
-                        ' field makes CInt fail and jumps to jj.
-                        xyear = Mid(Trim(old_nfile), pt1 + 1, 4)
-                        xmonth = Mid(Trim(old_nfile), pt1 + 6, 2)
-                        xday = Mid(Trim(old_nfile), pt1 + 9, 2)
-                        xHours = Mid(Trim(old_nfile), pt1 + 12, 2)
-                        xMinutes = Mid(Trim(old_nfile), pt1 + 15, 2)
+                        ' field makes CInt fail and jumps to errLabel.
+                        xyear = Mid(Trim(old_nfile), prefix_length + 1, 4)
+                        xmonth = Mid(Trim(old_nfile), prefix_length + 6, 2)
+                        xday = Mid(Trim(old_nfile), prefix_length + 9, 2)
+                        xHours = Mid(Trim(old_nfile), prefix_length + 12, 2)
+                        xMinutes = Mid(Trim(old_nfile), prefix_length + 15, 2)
 
                         year = CInt(xyear)
                         month = CInt(xmonth)
@@ -256,8 +256,8 @@ jj:
 
 
                         mydate = DateSerial(year, month, day)
-                        ' zi is never assigned, so seconds are always 0.
-                        mytime = TimeSerial(Hours, Minutes, zi)
+                        ' seconds is never assigned, so it is always 0.
+                        mytime = TimeSerial(Hours, Minutes, seconds)
                         ' Date and time are joined as text and converted back to a Date under the
                         ' current culture.
                         mydatetime = mydate & " " & mytime
@@ -292,15 +292,15 @@ jj:
         fileNumber = FreeFile()
 
         'Load version
-        Dim xpr_n As String
-        xpr_n = get_prgname(CInt(Trim(Str(prg))), 1)
+        Dim program_name As String
+        program_name = get_prgname(CInt(Trim(Str(prg))), 1)
 
         ' If the version file is absent, xver stays at Date's default, so any dated name on the
         ' server counts as newer.
-        If Dir("d:\stk\" & Trim(xpr_n) & "-ver.txt") = "" Then
+        If Dir("d:\stk\" & Trim(program_name) & "-ver.txt") = "" Then
         Else
 
-            FileOpen(fileNumber, "d:\stk\" & Trim(xpr_n) & "-ver.txt", OpenMode.Random, , OpenShare.Default, Len(xxver))
+            FileOpen(fileNumber, "d:\stk\" & Trim(program_name) & "-ver.txt", OpenMode.Random, , OpenShare.Default, Len(xxver))
             FileGet(fileNumber, xxver, 1)
 
             xver = CDate(xxver.xver)
@@ -329,7 +329,7 @@ jj:
 
         Return xmess
 
-jj:
+errLabel:
         write_log("get_update --- " & Err.Description)
         Return "XXX" & up_file
 
@@ -346,7 +346,7 @@ jj:
         'Load begin file
         Dim old_nfile As String
 
-        On Error GoTo jj
+        On Error GoTo errLabel
 
 
         Dim ftpRequest As FtpWebRequest = FtpWebRequest.Create(Upd_Server)
@@ -379,11 +379,11 @@ jj:
         Dim Hours As Integer, Minutes As Integer
         Dim xyear As String, xmonth As String, xday As String
         Dim xHours As String, xMinutes As String
-        Dim xfyt As String
+        Dim listing_line As String
 
-        Dim pt1 As Integer, xxfy As Integer, zi As Integer
+        Dim prefix_length As Integer, match_position As Integer, seconds As Integer
 
-        pt1 = Len(xyt)
+        prefix_length = Len(xyt)
         Dim d_time As Date = #1/1/2004#
         Do
 
@@ -398,19 +398,19 @@ jj:
 
                 If Len(xd_line(iyy)) > 0 Then
 
-                    xfyt = xd_line(iyy)
+                    listing_line = xd_line(iyy)
 
-                    If InStr(UCase(xfyt), UCase(xyt)) > 0 Then
+                    If InStr(UCase(listing_line), UCase(xyt)) > 0 Then
 
-                        xxfy = InStr(1, UCase(xfyt), UCase(xyt))
-                        old_nfile = Mid(xfyt, xxfy, 28 + pt1)
+                        match_position = InStr(1, UCase(listing_line), UCase(xyt))
+                        old_nfile = Mid(listing_line, match_position, 28 + prefix_length)
 
 
-                        xyear = Mid(Trim(old_nfile), pt1 + 1, 4)
-                        xmonth = Mid(Trim(old_nfile), pt1 + 6, 2)
-                        xday = Mid(Trim(old_nfile), pt1 + 9, 2)
-                        xHours = Mid(Trim(old_nfile), pt1 + 12, 2)
-                        xMinutes = Mid(Trim(old_nfile), pt1 + 15, 2)
+                        xyear = Mid(Trim(old_nfile), prefix_length + 1, 4)
+                        xmonth = Mid(Trim(old_nfile), prefix_length + 6, 2)
+                        xday = Mid(Trim(old_nfile), prefix_length + 9, 2)
+                        xHours = Mid(Trim(old_nfile), prefix_length + 12, 2)
+                        xMinutes = Mid(Trim(old_nfile), prefix_length + 15, 2)
 
                         year = CInt(xyear)
                         month = CInt(xmonth)
@@ -420,7 +420,7 @@ jj:
 
 
                         mydate = DateSerial(year, month, day)
-                        mytime = TimeSerial(Hours, Minutes, zi)
+                        mytime = TimeSerial(Hours, Minutes, seconds)
                         mydatetime = mydate & " " & mytime
 
                         If mydatetime > d_time Then
@@ -464,7 +464,7 @@ jj:
         response.Close()
         Exit Function
 
-jj:
+errLabel:
         write_log("get_update --- " & Err.Description)
         get_updateT = "XXX" & up_file
 

@@ -203,7 +203,6 @@ errLabel:
         Dim mydate As Date
         Dim mytime As Date
         Dim mydatetime As Date
-        Dim xyt As String = yt
         Dim year As Integer, month As Integer, day As Integer
         Dim Hours As Integer, Minutes As Integer
         Dim xyear As String, xmonth As String, xday As String
@@ -212,7 +211,7 @@ errLabel:
 
         Dim prefix_length As Integer, match_position As Integer, seconds As Integer
 
-        prefix_length = Len(xyt)
+        prefix_length = Len(yt)
         ' Names dated on or before this floor are never chosen. If nothing qualifies, up_file
         ' keeps whatever value it already held.
         Dim d_time As Date = #1/1/2004#
@@ -231,9 +230,9 @@ errLabel:
 
                     listing_line = xd_line(iyy)
 
-                    If InStr(UCase(listing_line), UCase(xyt)) > 0 Then
+                    If InStr(UCase(listing_line), UCase(yt)) > 0 Then
 
-                        match_position = InStr(1, UCase(listing_line), UCase(xyt))
+                        match_position = InStr(1, UCase(listing_line), UCase(yt))
                         old_nfile = Mid(listing_line, match_position, 28 + prefix_length)
 
 
@@ -374,7 +373,6 @@ errLabel:
         Dim mydate As Date
         Dim mytime As Date
         Dim mydatetime As Date
-        Dim xyt As String = yt
         Dim year As Integer, month As Integer, day As Integer
         Dim Hours As Integer, Minutes As Integer
         Dim xyear As String, xmonth As String, xday As String
@@ -383,7 +381,7 @@ errLabel:
 
         Dim prefix_length As Integer, match_position As Integer, seconds As Integer
 
-        prefix_length = Len(xyt)
+        prefix_length = Len(yt)
         Dim d_time As Date = #1/1/2004#
         Do
 
@@ -400,9 +398,9 @@ errLabel:
 
                     listing_line = xd_line(iyy)
 
-                    If InStr(UCase(listing_line), UCase(xyt)) > 0 Then
+                    If InStr(UCase(listing_line), UCase(yt)) > 0 Then
 
-                        match_position = InStr(1, UCase(listing_line), UCase(xyt))
+                        match_position = InStr(1, UCase(listing_line), UCase(yt))
                         old_nfile = Mid(listing_line, match_position, 28 + prefix_length)
 
 

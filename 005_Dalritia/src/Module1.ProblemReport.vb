@@ -20,7 +20,7 @@ Partial Module Module1
         Dim tmp_dir As String
         Dim ffP As Short
         Dim ff As Integer
-        Dim x_str As String
+        Dim edition As String
         Dim err_f As String
         Dim err_d As String
         Dim frm_name As String
@@ -32,14 +32,14 @@ Partial Module Module1
         Dim com As String
         Dim cnn2
         Dim rs2 As ADODB.Recordset
-        Dim bk_f As String
+        Dim short_program_files As String
         Dim prg_name As String
         Dim x_dir As String
         Dim z_dir As String
         Dim shellFile As Integer
         Dim reto As Object
         Dim Batfile As String
-        Dim P_DIR As String
+        Dim title_file As String
 
         Dim X_NAME As String
         Dim rarf As String
@@ -57,8 +57,8 @@ Partial Module Module1
         Dim zar_data As String
         Dim zar_log As String
         Dim file_path As String
-        Dim tmp_withou_ext As String
-        Dim tmp_withou_extj As String
+        Dim archive_name As String
+        Dim archive_extension As String
         Dim prg_no As Short
         Dim type_1A As ztype
         Dim bsize As Long
@@ -72,7 +72,7 @@ Partial Module Module1
 
         Dim server_name As String
         Dim data_base As String
-        Dim i_db As Integer
+        Dim backslash_position As Integer
         Dim name_dat As String
         Dim name_log As String
         Dim PP As String
@@ -98,7 +98,7 @@ Partial Module Module1
         Dim bm As Bitmap
         Dim G As Graphics
         Dim destFilNamedata As String
-        Dim strCursor As String
+        Dim strHostName As String
         Dim dr As Data.OleDb.OleDbDataReader
         Dim P As System.Text.StringBuilder
         Dim rt As Integer
@@ -116,7 +116,7 @@ Partial Module Module1
         Dim srr As System.IO.StreamWriter
         Dim xh As String
         Dim zip_path As String
-        Dim zip_path12 As String
+        Dim program_files As String
 
 
 
@@ -137,9 +137,9 @@ Partial Module Module1
         If System.IO.File.Exists(tmp_txt) = True Then
             System.IO.File.Delete(tmp_txt)
         End If
-        P_DIR = tmp_dir & "\err_title.txt"
-        If System.IO.File.Exists(P_DIR) = True Then
-            System.IO.File.Delete(P_DIR)
+        title_file = tmp_dir & "\err_title.txt"
+        If System.IO.File.Exists(title_file) = True Then
+            System.IO.File.Delete(title_file)
         End If
 
         On Error Resume Next
@@ -181,18 +181,18 @@ Partial Module Module1
         ' Only the instance part is kept, including its backslash. It is joined to the stored
         ' address, e.g. server "PC1\INST" with address "srv" becomes "srv\INST".
         If InStr(1, Trim(server_name), "\") > 0 Then
-            i_db = InStr(1, Trim(server_name), "\")
-            just_name = Mid(Trim(server_name), i_db, Len(Trim(server_name)) - i_db + 1)
+            backslash_position = InStr(1, Trim(server_name), "\")
+            just_name = Mid(Trim(server_name), backslash_position, Len(Trim(server_name)) - backslash_position + 1)
         Else
             just_name = ""
         End If
         SR_IP = Trim(just_ip)
         server_name = SR_IP & just_name
 
-        strCursor = System.Net.Dns.GetHostName
+        strHostName = System.Net.Dns.GetHostName
         ' The name being compared includes any instance suffix, so xd_up is 1 only for a default
         ' instance whose name matches this host, ignoring case.
-        If Trim(UCase(strCursor)) <> Trim(UCase(server_name)) Then
+        If Trim(UCase(strHostName)) <> Trim(UCase(server_name)) Then
             err_desc.xd_up = 0
         Else
             err_desc.xd_up = 1
@@ -218,7 +218,7 @@ Partial Module Module1
 
         ' The title file is always written, even when the title is empty, so it always reaches the
         ' archive.
-        Dim xwrite8 As IO.StreamWriter = New IO.StreamWriter(P_DIR, True)
+        Dim xwrite8 As IO.StreamWriter = New IO.StreamWriter(title_file, True)
         ' Write the string to the file.
         xwrite8.WriteLine(xerr_add)
 
@@ -294,13 +294,13 @@ Partial Module Module1
             write_log("----   3333 " & Tmp_fff)
 
 
-            x_str = rs2.Fields("Edition").Value
+            edition = rs2.Fields("Edition").Value
 
             rs2.Close()
 
             ' COMPRESSION is used only when the Edition text contains "Enterprise Edition"; any
             ' other edition gets a plain backup.
-            If InStr(1, x_str, "Enterprise Edition") Then
+            If InStr(1, edition, "Enterprise Edition") Then
                 write_log(data_base & " -- 1114")
                 write_log(tosend_dat & " -- 1114")
                 ' SQL Server resolves the DISK path on the server machine, so tosend_dat must be
@@ -340,33 +340,33 @@ Partial Module Module1
 
         write_log(tmp_dir)
         write_log(zip_path)
-        zip_path12 = Environ("ProgramFiles")
+        program_files = Environ("ProgramFiles")
         Dim file_er As String
         ' Dir returns "" when rar.exe is missing, and the fixed folder is used instead.
-        file_er = Dir(zip_path12 & "\winrar\rar.exe")
+        file_er = Dir(program_files & "\winrar\rar.exe")
         If file_er = "" Then
-            zip_path12 = "C:\Program Files"
+            program_files = "C:\Program Files"
         End If
 
 
-        write_log(zip_path12)
+        write_log(program_files)
         ' Ensures a trailing backslash so that "winrar\rar.exe" can be appended.
-        zip_path12 = IIf(Right(zip_path12, 1) = "\", zip_path12, zip_path12 & "\")
+        program_files = IIf(Right(program_files, 1) = "\", program_files, program_files & "\")
 
 
         P = New System.Text.StringBuilder(256)
-        GetShortPathName(zip_path12, P, P.Capacity)
-        bk_f = P.ToString
+        GetShortPathName(program_files, P, P.Capacity)
+        short_program_files = P.ToString
         write_log("5")
         If xAtt_data = 1 Then
             P = New System.Text.StringBuilder(256)
             GetShortPathName(tosend_dat, P, P.Capacity)
             ftp_file = P.ToString
             write_log("8---" & ftp_file)
-            write_log(bk_f & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file)
+            write_log(short_program_files & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file)
             ' "a" adds to the existing err.rar, so each later call adds one more item. -ep stores
             ' entries without folders, and Wait True blocks until rar.exe exits.
-            ff = Shell(bk_f & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)
+            ff = Shell(short_program_files & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)
             write_log("8---")
             Dim finfo1 As FileInfo
 
@@ -394,8 +394,8 @@ Partial Module Module1
             GetShortPathName(destFilName, P, P.Capacity)
             ftp_file = P.ToString
             write_log(ftp_file)
-            write_log(bk_f & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file)
-            ff = Shell(bk_f & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)
+            write_log(short_program_files & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file)
+            ff = Shell(short_program_files & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)
             ' Each attached item adds a fixed 10 second wait.
             Thread.Sleep(10000)
         End If
@@ -408,8 +408,8 @@ Partial Module Module1
 
 
         write_log(tmp_log1)
-        write_log(bk_f & "winrar\rar.exe a -ep " & zip_path & " " & tmp_log1)
-        ff = Shell(bk_f & "winrar\rar.exe a -ep " & zip_path & " " & tmp_log1, vbHide, True)
+        write_log(short_program_files & "winrar\rar.exe a -ep " & zip_path & " " & tmp_log1)
+        ff = Shell(short_program_files & "winrar\rar.exe a -ep " & zip_path & " " & tmp_log1, vbHide, True)
         Thread.Sleep(10000)
 
         write_log("6")
@@ -417,7 +417,7 @@ Partial Module Module1
         If xExt_file <> "" Then
             GetShortPathName(xExt_file, P, P.Capacity)
             ftp_file = P.ToString
-            ff = Shell(bk_f & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)
+            ff = Shell(short_program_files & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)
             Thread.Sleep(10000)
         End If
         P = New System.Text.StringBuilder(256)
@@ -425,7 +425,7 @@ Partial Module Module1
             xdir11 = My.Application.Info.DirectoryPath & "\AVI\tmk_avi.avi"
             GetShortPathName(xdir11, P, P.Capacity)
             ftp_file = P.ToString
-            ff = Shell(bk_f & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)
+            ff = Shell(short_program_files & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)
             Thread.Sleep(10000)
         End If
 
@@ -434,14 +434,14 @@ Partial Module Module1
             P = New System.Text.StringBuilder(256)
             GetShortPathName(tmp_txt, P, P.Capacity)
             ftp_file = P.ToString
-            ff = Shell(bk_f & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)
+            ff = Shell(short_program_files & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)
             Thread.Sleep(10000)
         End If
         write_log("8")
         P = New System.Text.StringBuilder(256)
-        GetShortPathName(P_DIR, P, P.Capacity)
+        GetShortPathName(title_file, P, P.Capacity)
         ftp_file = P.ToString
-        ff = Shell(bk_f & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)
+        ff = Shell(short_program_files & "winrar\rar.exe a -ep " & zip_path & " " & ftp_file, vbHide, True)
         Thread.Sleep(10000)
 
 
@@ -454,17 +454,17 @@ Partial Module Module1
         My.Computer.FileSystem.RenameFile(zip_path, rarf)
         file_path = My.Application.Info.DirectoryPath
         x_str_t = X_NAME
-        tmp_withou_ext = Mid(x_str_t, InStrRev(x_str_t, "\") + 1)
-        pos1 = InStr(tmp_withou_ext, ".")
+        archive_name = Mid(x_str_t, InStrRev(x_str_t, "\") + 1)
+        pos1 = InStr(archive_name, ".")
         ' Takes the text from the first "." to the end, e.g. "a-b=c_d.rar" gives ".rar".
-        tmp_withou_extj = Right(tmp_withou_ext, Len(tmp_withou_ext) - pos1 + 1)
+        archive_extension = Right(archive_name, Len(archive_name) - pos1 + 1)
         write_log("10")
 
 
         On Error GoTo 0
-        Dim objproc As Tmkfun.Class1
+        Dim ftp_client As Tmkfun.Class1
 
-        objproc = New Tmkfun.Class1
+        ftp_client = New Tmkfun.Class1
         result_txt.xpath = "جاري رقع المشكله"
         ff = FreeFile()
         FileOpen(ff, file_path & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
@@ -488,10 +488,10 @@ Partial Module Module1
 
         uploade_f.xstr_l = "جاري رفع المشكله"
         uploade_f.ShowDialog()
-        Dim reto1 As String
+        Dim rename_result As String
         ' Success is reported as the string "True".
-        reto1 = RenameFileOnServer(Emp_tsk_Server, rarf, zar_err, Emp_tsk_User, Emp_tsk_Pass)
-        If reto1 = "True" Then
+        rename_result = RenameFileOnServer(Emp_tsk_Server, rarf, zar_err, Emp_tsk_User, Emp_tsk_Pass)
+        If rename_result = "True" Then
             MsgBox("تم  رفع المشكله")
         End If
 

@@ -482,10 +482,10 @@ errLabel:
         Dim newdat As ztype
 
         Dim pappt As String
-        Dim scr_err As String
-        Dim new_file As String
+        Dim rename_result As String
+        Dim instance_part As String
         Dim nfile As String
-        Dim xs_file As String, Att_f As String, xpath As String
+        Dim xs_file As String, server_name As String, just_ip As String
         Dim ff_file As String
 
         Dim result_txt As xresult_txt
@@ -501,7 +501,7 @@ errLabel:
         Dim sbuffer As New Text.StringBuilder(256)
         Dim ds As New Diagnostics.Process
 
-        On Error GoTo jj
+        On Error GoTo errLabel
 
         strPath = My.Application.Info.DirectoryPath & "\err_cap"
 
@@ -524,7 +524,7 @@ errLabel:
         Kill(strPath & "\" & "*.dat")
         Kill(strPath & "\" & "*.rar")
 
-        On Error GoTo jj
+        On Error GoTo errLabel
 
         ''''Capture screen
 
@@ -546,49 +546,49 @@ errLabel:
         bmp.Save(Replace(ff_file, "\", "/"), ImageFormat.Png)
         g.Dispose() : bmp.Dispose()
 
-        Dim port1 As Integer
-        port1 = FreeFile()
+        Dim ff As Integer
+        ff = FreeFile()
 
         ' The first Short record of bian3.FIL holds the program number. The settings file read
         ' next is datacon(prg_no + 1).stk.
-        FileOpen(port1, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(datafile))
-        FileGet(port1, datafile, 1)
-        FileClose(port1)
+        FileOpen(ff, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(datafile))
+        FileGet(ff, datafile, 1)
+        FileClose(ff)
 
         'get last prg_no
         Dim prg_no As Short
         prg_no = datafile
 
-        port1 = FreeFile()
+        ff = FreeFile()
 
-        FileOpen(port1, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(prg_no + 1)) & ".stk", OpenMode.Random, , OpenShare.Default, Len(newdat))
-        FileGet(port1, newdat, 1)
-        FileClose(port1)
+        FileOpen(ff, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(prg_no + 1)) & ".stk", OpenMode.Random, , OpenShare.Default, Len(newdat))
+        FileGet(ff, newdat, 1)
+        FileClose(ff)
 
         'ftp
         xs_file = decod_txt(Trim(newdat.xdata))
-        Att_f = decod_txt(Trim(newdat.xserver))
-        xpath = decod_txt(Trim(newdat.xip))
+        server_name = decod_txt(Trim(newdat.xserver))
+        just_ip = decod_txt(Trim(newdat.xip))
 
-        If InStr(1, Trim(Att_f), "\") > 0 Then
+        If InStr(1, Trim(server_name), "\") > 0 Then
 
-            Dim ck As Integer
-            ck = InStr(1, Trim(Att_f), "\")
-            new_file = Mid(Trim(Att_f), ck, Len(Trim(Att_f)) - ck + 1)
+            Dim backslash_position As Integer
+            backslash_position = InStr(1, Trim(server_name), "\")
+            instance_part = Mid(Trim(server_name), backslash_position, Len(Trim(server_name)) - backslash_position + 1)
 
         Else
-            new_file = ""
+            instance_part = ""
         End If
 
         Dim xp As String
-        xp = Trim(xpath)
-        Att_f = xp & new_file
+        xp = Trim(just_ip)
+        server_name = xp & instance_part
 
         strHostName = System.Net.Dns.GetHostName
 
         ' err_desc.xd_up is 1 only when this machine's host name equals the decoded path plus the
         ' part of the server field from its first backslash.
-        If Trim(UCase(strHostName)) <> Trim(UCase(Att_f)) Then
+        If Trim(UCase(strHostName)) <> Trim(UCase(server_name)) Then
             err_desc.xd_up = 0
         Else
             err_desc.xd_up = 1
@@ -609,26 +609,26 @@ errLabel:
             If xs_file <> "" Then Shell(Environ("ProgramFiles") & "\winrar\rar.exe a -ep " & strPath & "\err.rar " & xs_file, vbHide, True)
         Next
 
-        port1 = FreeFile()
+        ff = FreeFile()
 
-        FileOpen(port1, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(datafile))
-        FileGet(port1, datafile, 1)
-        FileClose(port1)
+        FileOpen(ff, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(datafile))
+        FileGet(ff, datafile, 1)
+        FileClose(ff)
 
-        Dim xprg_name As String, Vsum As String
+        Dim xprg_name As String, rarf As String
 
 
         xprg_name = get_prgname(prg_no + 1, 1)
 
         'إيجاد اسم الملف المناسب
-        Vsum = "xxx-Tmk-" & xprg_name & "-" & Trim(Str(fcust)) & "-" & Trim(Str(fprg)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm tt") & "-" & Trim(cpuTemp) & "=" & xerr_add & "_" & xsugg & ".rar"
+        rarf = "xxx-Tmk-" & xprg_name & "-" & Trim(Str(fcust)) & "-" & Trim(Str(fprg)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm tt") & "-" & Trim(cpuTemp) & "=" & xerr_add & "_" & xsugg & ".rar"
 
         ' Example: program ABC, customer 12, program 3 at 3:05 PM gives Tmk-ABC-12-3-yy-MM-dd-3-05
         ' PM-=xerr_add_xsugg.rar. cpuTemp is never assigned, so its segment is empty. The local
         ' and uploaded copy carries an extra "xxx-" prefix, which the server rename removes.
-        nfile = Mid(Vsum, 5)
+        nfile = Mid(rarf, 5)
 
-        ff_file = strPath & "\" & Vsum
+        ff_file = strPath & "\" & rarf
 
         sbuffer = New Text.StringBuilder(256)
 
@@ -644,35 +644,35 @@ errLabel:
         shortPath = shortPath & "\err.rar"
 
         ' err.rar must already exist in err_cap, or the rename throws to the caller.
-        My.Computer.FileSystem.RenameFile(shortPath, Vsum)
+        My.Computer.FileSystem.RenameFile(shortPath, rarf)
         '''''''''''''
         Dim xc As String
-        Dim xx As Integer
-        Dim xexn As String
+        Dim pos1 As Integer
+        Dim archive_extension As String
 
         pappt = My.Application.Info.DirectoryPath
 
-        Dim str1 As String
+        Dim archive_name As String
         xc = ff_file
 
-        str1 = Mid(xc, InStrRev(xc, "\") + 1)
-        xx = InStr(str1, ".")
+        archive_name = Mid(xc, InStrRev(xc, "\") + 1)
+        pos1 = InStr(archive_name, ".")
 
-        xexn = Right(str1, Len(str1) - xx + 1)
+        archive_extension = Right(archive_name, Len(archive_name) - pos1 + 1)
         write_log("10")
         On Error GoTo 0
 
-        Dim MyTmkFun As New tmkfun.Class1
+        Dim ftp_client As New tmkfun.Class1
 
         result_txt.xpath = "جاري رقع المشكله"
 
-        port1 = FreeFile()
+        ff = FreeFile()
 
         ' result.dat holds the in-progress text while uploading and is reset to blanks at the end.
-        FileOpen(port1, pappt & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
+        FileOpen(ff, pappt & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
 
-        FilePut(port1, result_txt, 1)
-        FileClose(port1)
+        FilePut(ff, result_txt, 1)
+        FileClose(ff)
 
         Emp_tsk_Server = tmk_serverT & "/" & "EMP_tasks"
         Emp_tsk_User = tmk_userT
@@ -683,16 +683,16 @@ errLabel:
         pPWD = Emp_tsk_Pass
         ' uploade_f reads these module fields as its upload source, target name and credentials.
         pCompleteLocalPath = xc
-        pnew_name = Vsum
+        pnew_name = rarf
 
         write_log("11")
         uploade_f.xstr_l = "جاري رفع المشكله"
         uploade_f.ShowDialog()
 
-        scr_err = RenameFileOnServer(Emp_tsk_Server, Vsum, nfile, Emp_tsk_User, Emp_tsk_Pass)
+        rename_result = RenameFileOnServer(Emp_tsk_Server, rarf, nfile, Emp_tsk_User, Emp_tsk_Pass)
 
 
-        If scr_err = "True" Then
+        If rename_result = "True" Then
 
             MsgBox("تم  رفع المشكله")
 
@@ -704,45 +704,45 @@ errLabel:
 
             result_txt.xpath = "تم  رفع المشكله"
 
-            port1 = FreeFile()
+            ff = FreeFile()
 
-            FileOpen(port1, pappt & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
+            FileOpen(ff, pappt & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
 
-            FilePut(port1, result_txt, 1)
-            FileClose(port1)
+            FilePut(ff, result_txt, 1)
+            FileClose(ff)
             write_log("تم  رفع المشكله")
         Else
             result_txt.xpath = "فشل رفع المشكله .. نرجو اعادة المحاولة"
 
 
-            port1 = FreeFile()
+            ff = FreeFile()
 
-            FileOpen(port1, pappt & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
+            FileOpen(ff, pappt & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
 
-            FilePut(port1, result_txt, 1)
-            FileClose(port1)
+            FilePut(ff, result_txt, 1)
+            FileClose(ff)
             write_log("فشل رفع المشكله .. نرجو اعادة المحاولة")
         End If
 
         result_txt.xpath = "  "
 
-        port1 = FreeFile()
+        ff = FreeFile()
 
-        FileOpen(port1, pappt & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
+        FileOpen(ff, pappt & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
 
-        FilePut(port1, result_txt, 1)
-        FileClose(port1)
+        FilePut(ff, result_txt, 1)
+        FileClose(ff)
 
         write_log("End send Us")
         Exit Sub
 ' The error text is logged and written to send_us.dat, in place of the report's outcome.
-jj:
+errLabel:
         result_txt.xpath = Err.Description
         write_log("send err --- " & result_txt.xpath)
-        port1 = FreeFile()
-        FileOpen(port1, My.Application.Info.DirectoryPath & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
-        FilePut(port1, result_txt, 1)
-        FileClose(port1)
+        ff = FreeFile()
+        FileOpen(ff, My.Application.Info.DirectoryPath & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
+        FilePut(ff, result_txt, 1)
+        FileClose(ff)
 
     End Sub
 

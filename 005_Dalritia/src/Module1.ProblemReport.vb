@@ -18,7 +18,6 @@ Partial Module Module1
     ''' </summary>
     Public Sub send_err()
         Dim tmp_dir As String
-        Dim ffP As Short
         Dim ff As Integer
         Dim edition As String
         Dim err_f As String
@@ -44,7 +43,6 @@ Partial Module Module1
         Dim X_NAME As String
         Dim rarf As String
         Dim x_ext As String
-        Dim x_str_t As String
         Dim pos1 As Integer
         Dim poss As Integer
 
@@ -81,7 +79,6 @@ Partial Module Module1
         Dim db_id As Integer
         Dim BK_PATH As String
 
-        Dim SR_IP As String
         Dim just_ip As String
 
         xerr_add = ""
@@ -168,10 +165,9 @@ Partial Module Module1
         FileOpen(ff, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(prg_no))
         FileGet(ff, prg_no, 1)
         FileClose(ff)
-        ffP = prg_no
 
         ff = FreeFile()
-        FileOpen(ff, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(ffP + 1)) & ".stk", OpenMode.Random, , , Len(type_1A))
+        FileOpen(ff, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(prg_no + 1)) & ".stk", OpenMode.Random, , , Len(type_1A))
         FileGet(ff, type_1A, 1)
         FileClose(ff)
 
@@ -186,8 +182,7 @@ Partial Module Module1
         Else
             just_name = ""
         End If
-        SR_IP = Trim(just_ip)
-        server_name = SR_IP & just_name
+        server_name = Trim(just_ip) & just_name
 
         strHostName = System.Net.Dns.GetHostName
         ' The name being compared includes any instance suffix, so xd_up is 1 only for a default
@@ -264,7 +259,7 @@ Partial Module Module1
         cnn.Execute("DBCC SHRINKFILE(N'" & Replace(name_log, "'", "''") & "' , 1)")
         rs2.Close()
 
-        prg_name = get_prgname(ffP + 1, 1)
+        prg_name = get_prgname(prg_no + 1, 1)
         prg_name = prg_name.Replace(".", "")
         prg_name = prg_name.Replace("_", "")
         xerr_add = xerr_add.Replace(".", "")
@@ -453,8 +448,7 @@ Partial Module Module1
         ' RenameFile keeps the folder, so the renamed archive ends up at X_NAME.
         My.Computer.FileSystem.RenameFile(zip_path, rarf)
         file_path = My.Application.Info.DirectoryPath
-        x_str_t = X_NAME
-        archive_name = Mid(x_str_t, InStrRev(x_str_t, "\") + 1)
+        archive_name = Mid(X_NAME, InStrRev(X_NAME, "\") + 1)
         pos1 = InStr(archive_name, ".")
         ' Takes the text from the first "." to the end, e.g. "a-b=c_d.rar" gives ".rar".
         archive_extension = Right(archive_name, Len(archive_name) - pos1 + 1)
@@ -480,7 +474,7 @@ Partial Module Module1
         PFtpLink = Emp_tsk_Server
         pUName = Emp_tsk_User
         pPWD = Emp_tsk_Pass
-        pCompleteLocalPath = x_str_t
+        pCompleteLocalPath = X_NAME
         pnew_name = rarf
 
         write_log("11")

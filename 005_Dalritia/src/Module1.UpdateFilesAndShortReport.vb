@@ -580,9 +580,7 @@ errLabel:
             instance_part = ""
         End If
 
-        Dim xp As String
-        xp = Trim(just_ip)
-        server_name = xp & instance_part
+        server_name = Trim(just_ip) & instance_part
 
         strHostName = System.Net.Dns.GetHostName
 
@@ -646,16 +644,14 @@ errLabel:
         ' err.rar must already exist in err_cap, or the rename throws to the caller.
         My.Computer.FileSystem.RenameFile(shortPath, rarf)
         '''''''''''''
-        Dim xc As String
         Dim pos1 As Integer
         Dim archive_extension As String
 
         pappt = My.Application.Info.DirectoryPath
 
         Dim archive_name As String
-        xc = ff_file
 
-        archive_name = Mid(xc, InStrRev(xc, "\") + 1)
+        archive_name = Mid(ff_file, InStrRev(ff_file, "\") + 1)
         pos1 = InStr(archive_name, ".")
 
         archive_extension = Right(archive_name, Len(archive_name) - pos1 + 1)
@@ -682,7 +678,7 @@ errLabel:
         pUName = Emp_tsk_User
         pPWD = Emp_tsk_Pass
         ' uploade_f reads these module fields as its upload source, target name and credentials.
-        pCompleteLocalPath = xc
+        pCompleteLocalPath = ff_file
         pnew_name = rarf
 
         write_log("11")

@@ -221,9 +221,9 @@ Partial Module Module1
         xwrite8.Close()
 
         cnn = New ADODB.Connection
-        ' 3 is a client-side cursor. A timeout of 0 removes the limit, since BACKUP and SHRINKFILE
+        ' A client-side cursor. A timeout of 0 removes the limit, since BACKUP and SHRINKFILE
         ' can run long.
-        cnn.CursorLocation = 3
+        cnn.CursorLocation = ADODB.CursorLocationEnum.adUseClient
         cnn.CommandTimeout = 0
         rs2 = New ADODB.Recordset
         write_log(data_base)

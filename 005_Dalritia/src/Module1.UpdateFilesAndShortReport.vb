@@ -584,7 +584,7 @@ errLabel:
 
         strHostName = System.Net.Dns.GetHostName
 
-        ' err_desc.xd_up is 1 only when this machine's host name equals the decoded path plus the
+        ' err_desc.xd_up is 1 only when this machine's host name equals the decoded address plus the
         ' part of the server field from its first backslash.
         If Trim(UCase(strHostName)) <> Trim(UCase(server_name)) Then
             err_desc.xd_up = 0

@@ -12,50 +12,45 @@ Partial Module Module1
         Dim xres1 As String
         Dim xrec As xdist_s
         Dim xres As ztype
-        Dim xprrn As String
-        Dim xver As Short
-        Dim xmaxrecP As Short
-        Dim xxpos1 As Integer
-        Dim xxc1 As String
+        Dim program_name As String
+        Dim program_number As Short
+        Dim backslash_position As Integer
+        Dim instance_part As String
         Dim xcurprnlen As Integer
         chk_update_T = ""
         '=====================================================================chk from data file
 
         write_log("Chk Updata Tmp Start ")
-        Dim xclass As New tmkfun.Class1
+        Dim ftp_client As New tmkfun.Class1
         xpath1 = IIf(Right(My.Application.Info.DirectoryPath, 1) <> "\", Trim(My.Application.Info.DirectoryPath) & "\", Trim(My.Application.Info.DirectoryPath))
-        Dim xitm_txt As xresult_txt
-        xitm_txt.xpath = "جاري البحث عن التحديثات"
+        Dim result_txt As xresult_txt
+        result_txt.xpath = "جاري البحث عن التحديثات"
         Dim xfn As Integer
         xfn = FreeFile()
         On Error Resume Next
         xfn = FreeFile()
-        FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "bian3.FIL", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xver))
-        FileGet(xfn, xver, 1)
+        FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "bian3.FIL", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(program_number))
+        FileGet(xfn, program_number, 1)
         FileClose(xfn)
-        xmaxrecP = xver
         xfn = FreeFile()
-        FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "datacon" & Trim(Str(xmaxrecP + 1)) & ".stk", OpenMode.Random, OpenAccess.Default, OpenShare.Default, Len(xres))
+        FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "datacon" & Trim(Str(program_number + 1)) & ".stk", OpenMode.Random, OpenAccess.Default, OpenShare.Default, Len(xres))
         FileGet(xfn, xres, 1)
         FileClose(xfn)
-        Dim xdata As String
+        Dim catalog As String
         Dim xserver As String
         Dim xip As String
-        Dim xdp7 As String
 
-        xdata = decod_txt(Trim(xres.xdata))
+        catalog = decod_txt(Trim(xres.xdata))
         xserver = decod_txt(Trim(xres.xserver))
         xip = decod_txt(Trim(xres.xip))
         If InStr(1, Trim(xserver), "\") > 0 Then
-            xxpos1 = InStr(1, Trim(xserver), "\")
-            xxc1 = Mid(Trim(xserver), xxpos1, Len(Trim(xserver)) - xxpos1 + 1)
+            backslash_position = InStr(1, Trim(xserver), "\")
+            instance_part = Mid(Trim(xserver), backslash_position, Len(Trim(xserver)) - backslash_position + 1)
         Else
-            xxc1 = ""
+            instance_part = ""
         End If
 
-        xdp7 = Trim(xip)
-
-        xserver = Trim(xdp7) & Trim(xxc1)
+        xserver = Trim(xip) & Trim(instance_part)
         xfn = FreeFile()
         FileOpen(xfn, My.Application.Info.DirectoryPath & "\" & "bian5.FIL", OpenMode.Random, OpenAccess.Default, OpenShare.Default, Len(xrec))
         FileGet(xfn, xrec, 1)
@@ -72,9 +67,9 @@ Partial Module Module1
         If Trim(xres1) = "" Then
             MkDir(xpath1 & "normal")
         End If
-        xprrn = get_prgname(xver + 1, 1)
-        xcurprnlen = Len(xprrn)
-        xres1 = get_updateT(xprrn, xpath1 & "normal", xver + 1)
+        program_name = get_prgname(program_number + 1, 1)
+        xcurprnlen = Len(program_name)
+        xres1 = get_updateT(program_name, xpath1 & "normal", program_number + 1)
         If xres1 = "" Or Left(xres1, 3) = "XXX" Then
             chk_update_T = ""
         Else
@@ -299,7 +294,7 @@ out_:
         write_log("down report Start ")
         On Error GoTo err_
         Dim xdir1 As String
-        Dim xit As xresult_txt
+        Dim result_txt As xresult_txt
         Dim xfn As Integer
         Dim xres As Boolean
         Dim xresd As Boolean
@@ -311,10 +306,10 @@ out_:
         On Error Resume Next
         Kill(xdir1 & "rpt_.dat")
         xf = "Barcode_sit.exe"
-        xit.xpath = "جاري البحث عن ملفات اعداد الباركود"
+        result_txt.xpath = "جاري البحث عن ملفات اعداد الباركود"
         xfn = FreeFile()
-        FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-        FilePut(xfn, xit, 1)
+        FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+        FilePut(xfn, result_txt, 1)
         FileClose(xfn)
         write_log("down _rep get start")
         write_log("down _rep " & xf)
@@ -335,10 +330,10 @@ out_:
         xresd = get_file(yp_rep_Server, yp_rep_User, yp_rep_Pass, "", xdir1, xf)
         write_log("down _rep get data " & xresd)
         If xres = True And xresd = True Then
-            xit.xpath = "جاري تنزيل اعدادات الباركود"
+            result_txt.xpath = "جاري تنزيل اعدادات الباركود"
             xfn = FreeFile()
-            FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-            FilePut(xfn, xit, 1)
+            FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+            FilePut(xfn, result_txt, 1)
             FileClose(xfn)
             xf = "Barcode_sit.exe"
             write_log("down _rep 455 ")
@@ -351,35 +346,35 @@ out_:
             write_log("down _rep  555 " & xresdf)
         End If
         If xresf = True And xresdf = True Then
-            xit.xpath = "تم انزال اعدادات الباركود"
+            result_txt.xpath = "تم انزال اعدادات الباركود"
             xfn = FreeFile()
-            FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-            FilePut(xfn, xit, 1)
+            FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+            FilePut(xfn, result_txt, 1)
             FileClose(xfn)
         Else
-            xit.xpath = "فشل انزال اعدادات الباركود"
+            result_txt.xpath = "فشل انزال اعدادات الباركود"
             xfn = FreeFile()
-            FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-            FilePut(xfn, xit, 1)
+            FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+            FilePut(xfn, result_txt, 1)
             FileClose(xfn)
         End If
-        xit.xpath = Err.Description
+        result_txt.xpath = Err.Description
         xfn = FreeFile()
-        FileOpen(xfn, xdir1 & "\" & "rpt_.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-        FilePut(xfn, xit, 1)
+        FileOpen(xfn, xdir1 & "\" & "rpt_.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+        FilePut(xfn, result_txt, 1)
         FileClose(xfn)
         Exit Sub
 err_:
         write_log("down _rep " & Err.Description)
-        xit.xpath = "فشل انزال اعدادات الباركود"
+        result_txt.xpath = "فشل انزال اعدادات الباركود"
         xfn = FreeFile()
-        FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-        FilePut(xfn, xit, 1)
+        FileOpen(xfn, xdir1 & "\" & "result.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+        FilePut(xfn, result_txt, 1)
         FileClose(xfn)
-        xit.xpath = Err.Description
+        result_txt.xpath = Err.Description
         xfn = FreeFile()
-        FileOpen(xfn, xdir1 & "\" & "rpt_.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(xit))
-        FilePut(xfn, xit, 1)
+        FileOpen(xfn, xdir1 & "\" & "rpt_.dat", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(result_txt))
+        FilePut(xfn, result_txt, 1)
         FileClose(xfn)
     End Sub
 End Module

@@ -29,10 +29,6 @@ Module Module1
     ''' </summary>
     Function down_sec(ByVal xsec_f As String, ByVal down_p As String, yuser As String, ypass As String, zserver As String) As Boolean
 
-        Dim xxfile As String
-        xxfile = xsec_f
-
-
         Dim myRequest As Net.WebClient = New Net.WebClient
 
         write_log("down_sec  " & "XXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXX" & " ")
@@ -46,9 +42,9 @@ Module Module1
         myRequest.Credentials = New System.Net.NetworkCredential(yuser, ypass)
         Try
             Dim result As Byte() _
-              = myRequest.DownloadData(zserver & "/" & xxfile)
+              = myRequest.DownloadData(zserver & "/" & xsec_f)
 
-            Dim str As FileStream = File.Create(down_p & xxfile)
+            Dim str As FileStream = File.Create(down_p & xsec_f)
 
             str.Write(result, 0, result.Length)
             str.Close()
@@ -91,7 +87,7 @@ Module Module1
         ftpRequest.Credentials = New _
             Net.NetworkCredential(xuser, xpass)
         ftpRequest.Method = Net.WebRequestMethods.Ftp.ListDirectoryDetails
-        On Error GoTo jj
+        On Error GoTo errLabel
 
         Dim response As Net.FtpWebResponse = ftpRequest.GetResponse()
         Dim responseStream As Stream = response.GetResponseStream()
@@ -100,11 +96,11 @@ Module Module1
 
         Dim readline As String
         Dim xyt As String = yt
-        Dim xfyt As String
+        Dim listing_line As String
         Dim xxf_name As String
-        Dim pt1 As Integer, xxfy As Integer
+        Dim name_length As Integer, match_position As Integer
 
-        pt1 = Len(xfile)
+        name_length = Len(xfile)
 
         Dim d_time As Date = #1/1/2004#
 
@@ -122,16 +118,16 @@ Module Module1
 
                 If Len(xd_line(iyy)) > 0 Then
 
-                    xfyt = xd_line(iyy)
+                    listing_line = xd_line(iyy)
 
-                    xxfy = InStr(1, UCase(xfyt), UCase(xfile))
+                    match_position = InStr(1, UCase(listing_line), UCase(xfile))
 
 
-                    If xxfy > 0 Then
+                    If match_position > 0 Then
 
                         ' Takes the name as the server spells it, starting at the match, so the
                         ' download uses the server's casing.
-                        xxf_name = Mid(xfyt, xxfy, pt1)
+                        xxf_name = Mid(listing_line, match_position, name_length)
 
 
                         If UCase(xxf_name) = UCase(xfile) Then
@@ -159,7 +155,7 @@ out2:
 
         Return read_f
 
-jj:
+errLabel:
         write_log("get_file -- " & Err.Description)
 
 
@@ -179,7 +175,7 @@ jj:
         Dim xxver As ver_no, xver As Date
         Dim xmess As String
 
-        On Error GoTo jj
+        On Error GoTo errLabel
 
 
         Dim ftpRequest As FtpWebRequest = FtpWebRequest.Create(Upd_Server)
@@ -207,16 +203,15 @@ jj:
         Dim mydate As Date
         Dim mytime As Date
         Dim mydatetime As Date
-        Dim xyt As String = yt
         Dim year As Integer, month As Integer, day As Integer
         Dim Hours As Integer, Minutes As Integer
         Dim xyear As String, xmonth As String, xday As String
         Dim xHours As String, xMinutes As String
-        Dim xfyt As String
+        Dim listing_line As String
 
-        Dim pt1 As Integer, xxfy As Integer, zi As Integer
+        Dim prefix_length As Integer, match_position As Integer, seconds As Integer
 
-        pt1 = Len(xyt)
+        prefix_length = Len(yt)
         ' Names dated on or before this floor are never chosen. If nothing qualifies, up_file
         ' keeps whatever value it already held.
         Dim d_time As Date = #1/1/2004#
@@ -233,24 +228,24 @@ jj:
 
                 If Len(xd_line(iyy)) > 0 Then
 
-                    xfyt = xd_line(iyy)
+                    listing_line = xd_line(iyy)
 
-                    If InStr(UCase(xfyt), UCase(xyt)) > 0 Then
+                    If InStr(UCase(listing_line), UCase(yt)) > 0 Then
 
-                        xxfy = InStr(1, UCase(xfyt), UCase(xyt))
-                        old_nfile = Mid(xfyt, xxfy, 28 + pt1)
+                        match_position = InStr(1, UCase(listing_line), UCase(yt))
+                        old_nfile = Mid(listing_line, match_position, 28 + prefix_length)
 
 
 
                         ' Fixed layout after the prefix: yyyy?MM?dd?hh?mm with one separator
                         ' character each. With Len(yt) = 4, the year is characters 5-8, the month
                         ' 10-11, the day 13-14, the hour 16-17 and the minute 19-20. A non-numeric
-                        ' field makes CInt fail and jumps to jj.
-                        xyear = Mid(Trim(old_nfile), pt1 + 1, 4)
-                        xmonth = Mid(Trim(old_nfile), pt1 + 6, 2)
-                        xday = Mid(Trim(old_nfile), pt1 + 9, 2)
-                        xHours = Mid(Trim(old_nfile), pt1 + 12, 2)
-                        xMinutes = Mid(Trim(old_nfile), pt1 + 15, 2)
+                        ' field makes CInt fail and jumps to errLabel.
+                        xyear = Mid(Trim(old_nfile), prefix_length + 1, 4)
+                        xmonth = Mid(Trim(old_nfile), prefix_length + 6, 2)
+                        xday = Mid(Trim(old_nfile), prefix_length + 9, 2)
+                        xHours = Mid(Trim(old_nfile), prefix_length + 12, 2)
+                        xMinutes = Mid(Trim(old_nfile), prefix_length + 15, 2)
 
                         year = CInt(xyear)
                         month = CInt(xmonth)
@@ -260,8 +255,8 @@ jj:
 
 
                         mydate = DateSerial(year, month, day)
-                        ' zi is never assigned, so seconds are always 0.
-                        mytime = TimeSerial(Hours, Minutes, zi)
+                        ' seconds is never assigned, so it is always 0.
+                        mytime = TimeSerial(Hours, Minutes, seconds)
                         ' Date and time are joined as text and converted back to a Date under the
                         ' current culture.
                         mydatetime = mydate & " " & mytime
@@ -296,15 +291,15 @@ jj:
         fileNumber = FreeFile()
 
         'Load version
-        Dim xpr_n As String
-        xpr_n = get_prgname(CInt(Trim(Str(prg))), 1)
+        Dim program_name As String
+        program_name = get_prgname(CInt(Trim(Str(prg))), 1)
 
         ' If the version file is absent, xver stays at Date's default, so any dated name on the
         ' server counts as newer.
-        If Dir("d:\stk\" & Trim(xpr_n) & "-ver.txt") = "" Then
+        If Dir("d:\stk\" & Trim(program_name) & "-ver.txt") = "" Then
         Else
 
-            FileOpen(fileNumber, "d:\stk\" & Trim(xpr_n) & "-ver.txt", OpenMode.Random, , OpenShare.Default, Len(xxver))
+            FileOpen(fileNumber, "d:\stk\" & Trim(program_name) & "-ver.txt", OpenMode.Random, , OpenShare.Default, Len(xxver))
             FileGet(fileNumber, xxver, 1)
 
             xver = CDate(xxver.xver)
@@ -333,7 +328,7 @@ jj:
 
         Return xmess
 
-jj:
+errLabel:
         write_log("get_update --- " & Err.Description)
         Return "XXX" & up_file
 
@@ -350,7 +345,7 @@ jj:
         'Load begin file
         Dim old_nfile As String
 
-        On Error GoTo jj
+        On Error GoTo errLabel
 
 
         Dim ftpRequest As FtpWebRequest = FtpWebRequest.Create(Upd_Server)
@@ -378,16 +373,15 @@ jj:
         Dim mydate As Date
         Dim mytime As Date
         Dim mydatetime As Date
-        Dim xyt As String = yt
         Dim year As Integer, month As Integer, day As Integer
         Dim Hours As Integer, Minutes As Integer
         Dim xyear As String, xmonth As String, xday As String
         Dim xHours As String, xMinutes As String
-        Dim xfyt As String
+        Dim listing_line As String
 
-        Dim pt1 As Integer, xxfy As Integer, zi As Integer
+        Dim prefix_length As Integer, match_position As Integer, seconds As Integer
 
-        pt1 = Len(xyt)
+        prefix_length = Len(yt)
         Dim d_time As Date = #1/1/2004#
         Do
 
@@ -402,19 +396,19 @@ jj:
 
                 If Len(xd_line(iyy)) > 0 Then
 
-                    xfyt = xd_line(iyy)
+                    listing_line = xd_line(iyy)
 
-                    If InStr(UCase(xfyt), UCase(xyt)) > 0 Then
+                    If InStr(UCase(listing_line), UCase(yt)) > 0 Then
 
-                        xxfy = InStr(1, UCase(xfyt), UCase(xyt))
-                        old_nfile = Mid(xfyt, xxfy, 28 + pt1)
+                        match_position = InStr(1, UCase(listing_line), UCase(yt))
+                        old_nfile = Mid(listing_line, match_position, 28 + prefix_length)
 
 
-                        xyear = Mid(Trim(old_nfile), pt1 + 1, 4)
-                        xmonth = Mid(Trim(old_nfile), pt1 + 6, 2)
-                        xday = Mid(Trim(old_nfile), pt1 + 9, 2)
-                        xHours = Mid(Trim(old_nfile), pt1 + 12, 2)
-                        xMinutes = Mid(Trim(old_nfile), pt1 + 15, 2)
+                        xyear = Mid(Trim(old_nfile), prefix_length + 1, 4)
+                        xmonth = Mid(Trim(old_nfile), prefix_length + 6, 2)
+                        xday = Mid(Trim(old_nfile), prefix_length + 9, 2)
+                        xHours = Mid(Trim(old_nfile), prefix_length + 12, 2)
+                        xMinutes = Mid(Trim(old_nfile), prefix_length + 15, 2)
 
                         year = CInt(xyear)
                         month = CInt(xmonth)
@@ -424,7 +418,7 @@ jj:
 
 
                         mydate = DateSerial(year, month, day)
-                        mytime = TimeSerial(Hours, Minutes, zi)
+                        mytime = TimeSerial(Hours, Minutes, seconds)
                         mydatetime = mydate & " " & mytime
 
                         If mydatetime > d_time Then
@@ -468,7 +462,7 @@ jj:
         response.Close()
         Exit Function
 
-jj:
+errLabel:
         write_log("get_update --- " & Err.Description)
         get_updateT = "XXX" & up_file
 
@@ -488,10 +482,10 @@ jj:
         Dim newdat As ztype
 
         Dim pappt As String
-        Dim scr_err As String
-        Dim new_file As String
+        Dim rename_result As String
+        Dim instance_part As String
         Dim nfile As String
-        Dim xs_file As String, Att_f As String, xpath As String
+        Dim xs_file As String, server_name As String, just_ip As String
         Dim ff_file As String
 
         Dim result_txt As xresult_txt
@@ -507,7 +501,7 @@ jj:
         Dim sbuffer As New Text.StringBuilder(256)
         Dim ds As New Diagnostics.Process
 
-        On Error GoTo jj
+        On Error GoTo errLabel
 
         strPath = My.Application.Info.DirectoryPath & "\err_cap"
 
@@ -530,7 +524,7 @@ jj:
         Kill(strPath & "\" & "*.dat")
         Kill(strPath & "\" & "*.rar")
 
-        On Error GoTo jj
+        On Error GoTo errLabel
 
         ''''Capture screen
 
@@ -552,49 +546,47 @@ jj:
         bmp.Save(Replace(ff_file, "\", "/"), ImageFormat.Png)
         g.Dispose() : bmp.Dispose()
 
-        Dim port1 As Integer
-        port1 = FreeFile()
+        Dim ff As Integer
+        ff = FreeFile()
 
         ' The first Short record of bian3.FIL holds the program number. The settings file read
         ' next is datacon(prg_no + 1).stk.
-        FileOpen(port1, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(datafile))
-        FileGet(port1, datafile, 1)
-        FileClose(port1)
+        FileOpen(ff, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, OpenAccess.Default, OpenShare.Shared, Len(datafile))
+        FileGet(ff, datafile, 1)
+        FileClose(ff)
 
         'get last prg_no
         Dim prg_no As Short
         prg_no = datafile
 
-        port1 = FreeFile()
+        ff = FreeFile()
 
-        FileOpen(port1, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(prg_no + 1)) & ".stk", OpenMode.Random, , OpenShare.Default, Len(newdat))
-        FileGet(port1, newdat, 1)
-        FileClose(port1)
+        FileOpen(ff, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(prg_no + 1)) & ".stk", OpenMode.Random, , OpenShare.Default, Len(newdat))
+        FileGet(ff, newdat, 1)
+        FileClose(ff)
 
         'ftp
         xs_file = decod_txt(Trim(newdat.xdata))
-        Att_f = decod_txt(Trim(newdat.xserver))
-        xpath = decod_txt(Trim(newdat.xip))
+        server_name = decod_txt(Trim(newdat.xserver))
+        just_ip = decod_txt(Trim(newdat.xip))
 
-        If InStr(1, Trim(Att_f), "\") > 0 Then
+        If InStr(1, Trim(server_name), "\") > 0 Then
 
-            Dim ck As Integer
-            ck = InStr(1, Trim(Att_f), "\")
-            new_file = Mid(Trim(Att_f), ck, Len(Trim(Att_f)) - ck + 1)
+            Dim backslash_position As Integer
+            backslash_position = InStr(1, Trim(server_name), "\")
+            instance_part = Mid(Trim(server_name), backslash_position, Len(Trim(server_name)) - backslash_position + 1)
 
         Else
-            new_file = ""
+            instance_part = ""
         End If
 
-        Dim xp As String
-        xp = Trim(xpath)
-        Att_f = xp & new_file
+        server_name = Trim(just_ip) & instance_part
 
         strHostName = System.Net.Dns.GetHostName
 
-        ' err_desc.xd_up is 1 only when this machine's host name equals the decoded path plus the
+        ' err_desc.xd_up is 1 only when this machine's host name equals the decoded address plus the
         ' part of the server field from its first backslash.
-        If Trim(UCase(strHostName)) <> Trim(UCase(Att_f)) Then
+        If Trim(UCase(strHostName)) <> Trim(UCase(server_name)) Then
             err_desc.xd_up = 0
         Else
             err_desc.xd_up = 1
@@ -615,26 +607,26 @@ jj:
             If xs_file <> "" Then Shell(Environ("ProgramFiles") & "\winrar\rar.exe a -ep " & strPath & "\err.rar " & xs_file, vbHide, True)
         Next
 
-        port1 = FreeFile()
+        ff = FreeFile()
 
-        FileOpen(port1, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(datafile))
-        FileGet(port1, datafile, 1)
-        FileClose(port1)
+        FileOpen(ff, My.Application.Info.DirectoryPath & "\bian3.FIL", OpenMode.Random, , OpenShare.Shared, Len(datafile))
+        FileGet(ff, datafile, 1)
+        FileClose(ff)
 
-        Dim xprg_name As String, Vsum As String
+        Dim xprg_name As String, rarf As String
 
 
         xprg_name = get_prgname(prg_no + 1, 1)
 
         'إيجاد اسم الملف المناسب
-        Vsum = "xxx-Tmk-" & xprg_name & "-" & Trim(Str(fcust)) & "-" & Trim(Str(fprg)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm tt") & "-" & Trim(cpuTemp) & "=" & xerr_add & "_" & xsugg & ".rar"
+        rarf = "xxx-Tmk-" & xprg_name & "-" & Trim(Str(fcust)) & "-" & Trim(Str(fprg)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm tt") & "-" & Trim(cpuTemp) & "=" & xerr_add & "_" & xsugg & ".rar"
 
         ' Example: program ABC, customer 12, program 3 at 3:05 PM gives Tmk-ABC-12-3-yy-MM-dd-3-05
         ' PM-=xerr_add_xsugg.rar. cpuTemp is never assigned, so its segment is empty. The local
         ' and uploaded copy carries an extra "xxx-" prefix, which the server rename removes.
-        nfile = Mid(Vsum, 5)
+        nfile = Mid(rarf, 5)
 
-        ff_file = strPath & "\" & Vsum
+        ff_file = strPath & "\" & rarf
 
         sbuffer = New Text.StringBuilder(256)
 
@@ -650,35 +642,33 @@ jj:
         shortPath = shortPath & "\err.rar"
 
         ' err.rar must already exist in err_cap, or the rename throws to the caller.
-        My.Computer.FileSystem.RenameFile(shortPath, Vsum)
+        My.Computer.FileSystem.RenameFile(shortPath, rarf)
         '''''''''''''
-        Dim xc As String
-        Dim xx As Integer
-        Dim xexn As String
+        Dim pos1 As Integer
+        Dim archive_extension As String
 
         pappt = My.Application.Info.DirectoryPath
 
-        Dim str1 As String
-        xc = ff_file
+        Dim archive_name As String
 
-        str1 = Mid(xc, InStrRev(xc, "\") + 1)
-        xx = InStr(str1, ".")
+        archive_name = Mid(ff_file, InStrRev(ff_file, "\") + 1)
+        pos1 = InStr(archive_name, ".")
 
-        xexn = Right(str1, Len(str1) - xx + 1)
+        archive_extension = Right(archive_name, Len(archive_name) - pos1 + 1)
         write_log("10")
         On Error GoTo 0
 
-        Dim MyTmkFun As New tmkfun.Class1
+        Dim ftp_client As New tmkfun.Class1
 
         result_txt.xpath = "جاري رقع المشكله"
 
-        port1 = FreeFile()
+        ff = FreeFile()
 
         ' result.dat holds the in-progress text while uploading and is reset to blanks at the end.
-        FileOpen(port1, pappt & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
+        FileOpen(ff, pappt & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
 
-        FilePut(port1, result_txt, 1)
-        FileClose(port1)
+        FilePut(ff, result_txt, 1)
+        FileClose(ff)
 
         Emp_tsk_Server = tmk_serverT & "/" & "EMP_tasks"
         Emp_tsk_User = tmk_userT
@@ -688,17 +678,17 @@ jj:
         pUName = Emp_tsk_User
         pPWD = Emp_tsk_Pass
         ' uploade_f reads these module fields as its upload source, target name and credentials.
-        pCompleteLocalPath = xc
-        pnew_name = Vsum
+        pCompleteLocalPath = ff_file
+        pnew_name = rarf
 
         write_log("11")
         uploade_f.xstr_l = "جاري رفع المشكله"
         uploade_f.ShowDialog()
 
-        scr_err = RenameFileOnServer(Emp_tsk_Server, Vsum, nfile, Emp_tsk_User, Emp_tsk_Pass)
+        rename_result = RenameFileOnServer(Emp_tsk_Server, rarf, nfile, Emp_tsk_User, Emp_tsk_Pass)
 
 
-        If scr_err = "True" Then
+        If rename_result = "True" Then
 
             MsgBox("تم  رفع المشكله")
 
@@ -710,45 +700,45 @@ jj:
 
             result_txt.xpath = "تم  رفع المشكله"
 
-            port1 = FreeFile()
+            ff = FreeFile()
 
-            FileOpen(port1, pappt & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
+            FileOpen(ff, pappt & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
 
-            FilePut(port1, result_txt, 1)
-            FileClose(port1)
+            FilePut(ff, result_txt, 1)
+            FileClose(ff)
             write_log("تم  رفع المشكله")
         Else
             result_txt.xpath = "فشل رفع المشكله .. نرجو اعادة المحاولة"
 
 
-            port1 = FreeFile()
+            ff = FreeFile()
 
-            FileOpen(port1, pappt & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
+            FileOpen(ff, pappt & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
 
-            FilePut(port1, result_txt, 1)
-            FileClose(port1)
+            FilePut(ff, result_txt, 1)
+            FileClose(ff)
             write_log("فشل رفع المشكله .. نرجو اعادة المحاولة")
         End If
 
         result_txt.xpath = "  "
 
-        port1 = FreeFile()
+        ff = FreeFile()
 
-        FileOpen(port1, pappt & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
+        FileOpen(ff, pappt & "\result.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
 
-        FilePut(port1, result_txt, 1)
-        FileClose(port1)
+        FilePut(ff, result_txt, 1)
+        FileClose(ff)
 
         write_log("End send Us")
         Exit Sub
 ' The error text is logged and written to send_us.dat, in place of the report's outcome.
-jj:
+errLabel:
         result_txt.xpath = Err.Description
         write_log("send err --- " & result_txt.xpath)
-        port1 = FreeFile()
-        FileOpen(port1, My.Application.Info.DirectoryPath & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
-        FilePut(port1, result_txt, 1)
-        FileClose(port1)
+        ff = FreeFile()
+        FileOpen(ff, My.Application.Info.DirectoryPath & "\send_us.dat", OpenMode.Random, , OpenShare.Shared, Len(result_txt))
+        FilePut(ff, result_txt, 1)
+        FileClose(ff)
 
     End Sub
 

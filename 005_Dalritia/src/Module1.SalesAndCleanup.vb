@@ -139,22 +139,22 @@ Partial Module Module1
 
             ' =============================Copy SALE RECORD FILE
 
-            Dim server_cust As String
-            server_cust = decod_txt(Trim(ztip1.xdata))
-            Dim datacust_conn As String
-            datacust_conn = decod_txt(Trim(ztip1.xserver))
+            Dim catalog As String
+            catalog = decod_txt(Trim(ztip1.xdata))
+            Dim server_name As String
+            server_name = decod_txt(Trim(ztip1.xserver))
             '=======================
-            Dim rar_text As String = decod_txt(Trim(ztip1.xip))
-            Dim path_server As String
+            Dim server_address As String = decod_txt(Trim(ztip1.xip))
+            Dim instance_part As String
             Dim point_ch As Integer
-            If InStr(1, Trim(datacust_conn), "\") > 0 Then
-                point_ch = (InStr(1, Trim(datacust_conn), "\"))
-                path_server = Mid(Trim(datacust_conn), point_ch, Len(Trim(datacust_conn)) - point_ch + 1)
+            If InStr(1, Trim(server_name), "\") > 0 Then
+                point_ch = (InStr(1, Trim(server_name), "\"))
+                instance_part = Mid(Trim(server_name), point_ch, Len(Trim(server_name)) - point_ch + 1)
             Else
-                path_server = ""
+                instance_part = ""
             End If
-            Dim server_proc As String = Trim(rar_text)
-            datacust_conn = server_proc & path_server
+            Dim server_proc As String = Trim(server_address)
+            server_name = server_proc & instance_part
 
 
             Dim con1 As New ADODB.Connection
@@ -164,21 +164,21 @@ Partial Module Module1
             con1.CommandTimeout = 0
             write_log(" table 1")
 
-            datacust_conn = Trim(datacust_conn)
+            server_name = Trim(server_name)
 
             ' sa_pass() must run before xpass_net is placed in the connection string.
             sa_pass()
 
             ' A trailing C or c on the server name is dropped. An empty name throws here and ends
             ' in the Catch.
-            If UCase(datacust_conn.Substring(datacust_conn.Length - 1, 1)) = "C" Then
-                datacust_conn = Mid(Trim(datacust_conn), 1, Len(Trim(datacust_conn)) - 1)
+            If UCase(server_name.Substring(server_name.Length - 1, 1)) = "C" Then
+                server_name = Mid(Trim(server_name), 1, Len(Trim(server_name)) - 1)
             Else
             End If
 
             write_log(" table 2")
 
-            con1.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & Trim(server_cust) & ";Data Source=" & Trim(datacust_conn))
+            con1.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & Trim(catalog) & ";Data Source=" & Trim(server_name))
 
             write_log("table rec 1")
             Dim Cn As New ADODB.Connection
@@ -236,14 +236,14 @@ Partial Module Module1
             Dim save_fil_2 As String
             ' The name is catalog-site-IP, for example SalesDB-12-203-0-113-7.mdb, so each site
             ' and address gets its own file.
-            save_fil_2 = Trim(server_cust) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".mdb"
-            new_file = IIf(Right(Trim(dist1.xpath), 1) <> "\", Trim(dist1.xpath) & "\", Trim(dist1.xpath)) & "TMP\" & Trim(server_cust) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".mdb"
+            save_fil_2 = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".mdb"
+            new_file = IIf(Right(Trim(dist1.xpath), 1) <> "\", Trim(dist1.xpath) & "\", Trim(dist1.xpath)) & "TMP\" & Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".mdb"
             write_log("2")
             ' The copy must exist before GetShortPathName is called on new_file, because a short
             ' name is only returned for an existing file.
             FileCopy(MFILE3, new_file)
-            save_file_name = Trim(server_cust) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".rar"
-            save_fil_2 = Trim(server_cust) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".rar"
+            save_file_name = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".rar"
+            save_fil_2 = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".rar"
 
             write_log("7")
             write_log(save_fil_2)
@@ -251,7 +251,7 @@ Partial Module Module1
             ' rar section
             MFILE1 = new_file
 
-            datacust_conn = Trim(datacust_conn)
+            server_name = Trim(server_name)
             write_log("3")
             Dim p As StringBuilder
             Dim proc As Process

@@ -153,8 +153,7 @@ Partial Module Module1
             Else
                 instance_part = ""
             End If
-            Dim server_proc As String = Trim(server_address)
-            server_name = server_proc & instance_part
+            server_name = Trim(server_address) & instance_part
 
 
             Dim con1 As New ADODB.Connection

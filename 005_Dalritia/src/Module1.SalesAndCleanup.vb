@@ -44,14 +44,14 @@ Partial Module Module1
         Try
             '============================================================
 
-            Dim key_mac As String
-            key_mac = get_pub_ip()
-            key_mac = Replace(key_mac, ".", "-")
-            key_mac = Replace(key_mac, vbCr, "")
-            key_mac = Replace(key_mac, vbLf, "")
+            Dim public_address As String
+            public_address = get_pub_ip()
+            public_address = Replace(public_address, ".", "-")
+            public_address = Replace(public_address, vbCr, "")
+            public_address = Replace(public_address, vbLf, "")
 
             Dim xyy As Integer
-            For xyy = 1 To Len(Trim(key_mac))
+            For xyy = 1 To Len(Trim(public_address))
             Next xyy
 
             Dim pth1 As String = My.Application.Info.DirectoryPath
@@ -197,15 +197,15 @@ Partial Module Module1
             Dim MrecT As New ADODB.Recordset
             sl_Rs_.Open("select * from sale_rec", con1, ADODB.CursorTypeEnum.adOpenUnspecified, ADODB.LockTypeEnum.adLockUnspecified)
             tstock2comp.Open("select * from sales_tbl", Cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
-            Dim kx As Integer
+            Dim field_index As Integer
             ' Each source column is written by name, so every column of sale_rec needs a column of
             ' the same name in sales_tbl. Otherwise the first row throws, and the copy stops in
             ' the Catch.
             While Not sl_Rs_.EOF
                 tstock2comp.AddNew()
-                For kx = 0 To sl_Rs_.Fields.Count - 1
+                For field_index = 0 To sl_Rs_.Fields.Count - 1
                     Dim xfld As ADODB.Field
-                    xfld = sl_Rs_.Fields(kx)
+                    xfld = sl_Rs_.Fields(field_index)
                     tstock2comp.Fields(xfld.Name).Value = xfld.Value
                 Next
                 tstock2comp.Update()
@@ -235,14 +235,14 @@ Partial Module Module1
             Dim save_fil_2 As String
             ' The name is catalog-site-IP, for example SalesDB-12-203-0-113-7.mdb, so each site
             ' and address gets its own file.
-            save_fil_2 = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".mdb"
-            new_file = IIf(Right(Trim(dist1.xpath), 1) <> "\", Trim(dist1.xpath) & "\", Trim(dist1.xpath)) & "TMP\" & Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".mdb"
+            save_fil_2 = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(public_address) & ".mdb"
+            new_file = IIf(Right(Trim(dist1.xpath), 1) <> "\", Trim(dist1.xpath) & "\", Trim(dist1.xpath)) & "TMP\" & Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(public_address) & ".mdb"
             write_log("2")
             ' The copy must exist before GetShortPathName is called on new_file, because a short
             ' name is only returned for an existing file.
             FileCopy(MFILE3, new_file)
-            save_file_name = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".rar"
-            save_fil_2 = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".rar"
+            save_file_name = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(public_address) & ".rar"
+            save_fil_2 = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(public_address) & ".rar"
 
             write_log("7")
             write_log(save_fil_2)
@@ -262,7 +262,7 @@ Partial Module Module1
             Dim in_path1 As String
             Dim ShP_1 As String
 
-            Dim Cdrive As String
+            Dim program_files As String
 
 
             p = New StringBuilder(256)
@@ -273,12 +273,12 @@ Partial Module Module1
             ShP_1 = p.ToString
             ShP_1 = ShP_1 & save_fil_2
 
-            Cdrive = Environ("ProgramFiles")
-            Cdrive = IIf(Right(Cdrive, 1) = "\", Cdrive, Cdrive & "\")
+            program_files = Environ("ProgramFiles")
+            program_files = IIf(Right(program_files, 1) = "\", program_files, program_files & "\")
 
             p = New StringBuilder(256)
-            GetShortPathName(Cdrive, p, p.Capacity)
-            Dim C_drive_path As String = p.ToString
+            GetShortPathName(program_files, p, p.Capacity)
+            Dim short_program_files As String = p.ToString
 
             Dim in_path2 As String
             GetShortPathName(new_file, p, p.Capacity)
@@ -287,15 +287,15 @@ Partial Module Module1
             Dim rt As Integer
             ' Wait=True blocks until rar finishes, so the upload never sends a partial archive.
             ' "a" adds to the archive, and -ep stores the file without its folder path.
-            rt = Shell(C_drive_path & "winrar\rar.exe a -ep """ & ShP_1 & """ """ & in_path2 & """", AppWinStyle.Hide, True)
+            rt = Shell(short_program_files & "winrar\rar.exe a -ep """ & ShP_1 & """ """ & in_path2 & """", AppWinStyle.Hide, True)
             write_log("4")
 
             '======================================================================================
-            Dim fr As New tmkfun.Class1
+            Dim ftp_client As New tmkfun.Class1
             write_log("10")
             Dim xcheck As String
             ' The archive is uploaded from the short local path under the readable save_file_name.
-            xcheck = fr.fast_upload(cloud_Server, ShP_1, Trim(save_file_name), cloud_User, cloud_Pass)
+            xcheck = ftp_client.fast_upload(cloud_Server, ShP_1, Trim(save_file_name), cloud_User, cloud_Pass)
 
             write_log("11")
             write_log(xcheck)

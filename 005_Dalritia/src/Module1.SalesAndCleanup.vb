@@ -38,7 +38,6 @@ Partial Module Module1
 
         Dim filenum As Integer
         Dim comp_rec As Short
-        Dim comp_no As Short
         Dim MFILE1 As String
 
         Try
@@ -56,11 +55,10 @@ Partial Module Module1
 
             Dim pth1 As String = My.Application.Info.DirectoryPath
             Dim MFILE3 As String = My.Application.Info.DirectoryPath & "\sal_.mdb"
-            Dim MY_fILE As Boolean = File.Exists(MFILE3)
 
             ' The Access file is created only when it is missing, and a failure here is ignored.
             ' The Dir check before Cn.Open ends the routine if the file still does not exist.
-            If MY_fILE Then
+            If File.Exists(MFILE3) Then
             Else
                 Dim cat As ADOX.Catalog
                 Try
@@ -130,10 +128,9 @@ Partial Module Module1
             FileGet(filenum, comp_rec, 1)
             FileClose(filenum)
             write_log("2")
-            comp_no = comp_rec
 
             filenum = FreeFile()
-            FileOpen(filenum, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(comp_no + 1)) & ".stk", OpenMode.Random, , , Len(ztip1))
+            FileOpen(filenum, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(comp_rec + 1)) & ".stk", OpenMode.Random, , , Len(ztip1))
             FileGet(filenum, ztip1, 1)
             FileClose(filenum)
 
@@ -183,9 +180,7 @@ Partial Module Module1
             Dim Cn As New ADODB.Connection
 
             Dim Rs As New ADODB.Recordset
-            Dim MFILE As String
-            MFILE = Dir(MFILE3)
-            If MFILE = "" Then
+            If Dir(MFILE3) = "" Then
                 Exit Sub
             End If
             '------------------------------------------------

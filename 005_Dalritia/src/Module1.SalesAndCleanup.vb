@@ -315,19 +315,19 @@ Err1:
     Sub clean_hd()
         Dim dist1 As xdist_s
 
-        Dim n_date As Date
+        Dim cutoff_date As Date
         ' Only dates are compared. A file last written 31 days ago is deleted, while one written
         ' exactly 30 days ago is kept.
-        n_date = DateAdd(DateInterval.Day, -30, Now.Date)
+        cutoff_date = DateAdd(DateInterval.Day, -30, Now.Date)
         Dim filenum As Integer
         filenum = FreeFile()
         FileOpen(filenum, My.Application.Info.DirectoryPath & "\bian5.FIL", OpenMode.Random, , , Len(dist1))
         FileGet(filenum, dist1, 1)
         FileClose(filenum)
-        Dim dest_file As String
-        dest_file = Trim(dist1.xpath)
+        Dim backup_folder As String
+        backup_folder = Trim(dist1.xpath)
         Dim src As Object
-        src = dest_file
+        src = backup_folder
         Dim FsO As IO.DirectoryInfo
         FsO = New DirectoryInfo(src)
         Dim FsOFiles() As IO.FileInfo
@@ -338,35 +338,35 @@ Err1:
         ' In the main backup folder every file type is subject to the age check, except names
         ' containing the ما-قبل marker, which are always kept.
         For Each FsOFile In FsOFiles
-            Dim xdd As Date = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
+            Dim last_write_date As Date = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
 
             If InStr(FsOFile.Name, "ما-قبل") = 0 Then
-                If xdd < n_date Then
+                If last_write_date < cutoff_date Then
                     System.IO.File.Delete(src & "\" & FsOFile.Name)
                 End If
             End If
         Next
         ' A missing update or Daily Backup folder has nothing to prune.
-        src = dest_file & "\" & "Update"
+        src = backup_folder & "\" & "Update"
         FsO = New DirectoryInfo(src)
         ' Only .rar files are pruned in update.
         FsOFiles = If(FsO.Exists, FsO.GetFiles("*.rar"), {})
 
         For Each FsOFile In FsOFiles
-            Dim xdd As Date = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
-            If xdd < n_date Then
+            Dim last_write_date As Date = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
+            If last_write_date < cutoff_date Then
                 System.IO.File.Delete(src & "\" & FsOFile.Name)
             End If
         Next
-        src = dest_file & "\" & "Daily Backup"
+        src = backup_folder & "\" & "Daily Backup"
         FsO = New DirectoryInfo(src)
         ' Only .dat files are pruned in Daily Backup.
         FsOFiles = If(FsO.Exists, FsO.GetFiles("*.dat"), {})
 
         For Each FsOFile In FsOFiles
-            Dim xdd As Date
-            xdd = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
-            If xdd < n_date Then
+            Dim last_write_date As Date
+            last_write_date = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
+            If last_write_date < cutoff_date Then
                 System.IO.File.Delete(src & "\" & FsOFile.Name)
             End If
         Next

@@ -93,8 +93,8 @@ Partial Module Module1
         Dim xname As String = xtype & "-" & Trim(Str(fcust)) & "-" & Trim(Str(fprg)) & "-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm-tt") & ".txt"
         Dim xfile As String = Path.Combine(My.Application.Info.DirectoryPath, xname)
         File.WriteAllText(xfile, Dns.GetHostName & " " & Now)
-        Dim xcls As New tmkfun.Class1
-        xcls.fast_upload(tmk_server & "/EMP_tasks/", xfile, xname, tmk_user, tmk_pass)
+        Dim ftp_client As New tmkfun.Class1
+        ftp_client.fast_upload(tmk_server & "/EMP_tasks/", xfile, xname, tmk_user, tmk_pass)
         File.Delete(xfile)
     End Sub
 

@@ -116,21 +116,21 @@ Partial Module Module1
         FileOpen(ff, My.Application.Info.DirectoryPath & "\bian5.FIL", OpenMode.Random, , , Len(xms))
         FileGet(ff, xms, 1)
         FileClose(ff)
-        Dim xdata As String = Trim(decod_txt(Trim(xd5.xdata)))
-        Dim xserver As String = Trim(decod_txt(Trim(xd5.xserver)))
+        Dim catalog As String = Trim(decod_txt(Trim(xd5.xdata)))
+        Dim server_name As String = Trim(decod_txt(Trim(xd5.xserver)))
         ' The server is the stored address with the name's instance part, less a trailing "C", as
         ' the other routines make it.
-        xserver = Trim(decod_txt(Trim(xd5.xip))) & If(InStr(xserver, "\") > 0, Mid(xserver, InStr(xserver, "\")), "")
-        If UCase(Microsoft.VisualBasic.Right(xserver, 1)) = "C" Then xserver = Mid(xserver, 1, Len(xserver) - 1)
-        Dim xbak As String = IIf(Microsoft.VisualBasic.Right(Trim(xms.xpath), 1) <> "\", Trim(xms.xpath) & "\", Trim(xms.xpath)) & xdata & "-ما-قبل-التحديث-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm-tt") & ".dat"
+        server_name = Trim(decod_txt(Trim(xd5.xip))) & If(InStr(server_name, "\") > 0, Mid(server_name, InStr(server_name, "\")), "")
+        If UCase(Microsoft.VisualBasic.Right(server_name, 1)) = "C" Then server_name = Mid(server_name, 1, Len(server_name) - 1)
+        Dim xbak As String = IIf(Microsoft.VisualBasic.Right(Trim(xms.xpath), 1) <> "\", Trim(xms.xpath) & "\", Trim(xms.xpath)) & catalog & "-ما-قبل-التحديث-" & Format(Now.Date, "yy-MM-dd-") & TimeOfDay.ToString("h-mm-tt") & ".dat"
         sa_pass()
         Dim xcn As New ADODB.Connection
         xcn.CommandTimeout = 0
-        xcn.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & xdata & ";Data Source=" & xserver)
+        xcn.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & catalog & ";Data Source=" & server_name)
         Dim xcmd As New ADODB.Command
         xcmd.ActiveConnection = xcn
         xcmd.CommandText = "BACKUP Database ? to DISK = ?"
-        xcmd.Execute(, New Object() {xdata, xbak})
+        xcmd.Execute(, New Object() {catalog, xbak})
         xcn.Close()
         write_log("data back --- " & xbak)
     End Sub

@@ -235,9 +235,9 @@ Partial Module Module1
 
     ''' <summary>Extracts the archive xarchive into the folder xdest with WinRAR's rar.exe, looked for as the other routines do.</summary>
     Sub UnRar(ByVal xdest As String, ByVal xarchive As String)
-        Dim xs As String = Environ("ProgramFiles")
-        If Dir(xs & "\winrar\rar.exe", FileAttribute.Normal) = "" Then xs = "C:\Program Files"
-        Shell(xs & "\winrar\rar.exe x -y """ & xarchive & """ """ & xdest & """", AppWinStyle.Hide, True)
+        Dim program_files As String = Environ("ProgramFiles")
+        If Dir(program_files & "\winrar\rar.exe", FileAttribute.Normal) = "" Then program_files = "C:\Program Files"
+        Shell(program_files & "\winrar\rar.exe x -y """ & xarchive & """ """ & xdest & """", AppWinStyle.Hide, True)
     End Sub
 
     ''' <summary>This machine's public address, as the service that the pub_ip_service setting names tells it.</summary>

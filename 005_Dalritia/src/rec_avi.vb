@@ -5,11 +5,11 @@ Public Class rec_avi
     ''' still starts a recording.
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim dd As String
-        dd = My.Application.Info.DirectoryPath & "\AVI"
+        Dim avi_folder As String
+        avi_folder = My.Application.Info.DirectoryPath & "\AVI"
 
         On Error Resume Next
-        Kill(dd & "\*.*")
+        Kill(avi_folder & "\*.*")
         On Error GoTo 0
         Button1.Enabled = False
         Button2.Enabled = True

@@ -26,28 +26,28 @@ Public Class rec_avi
     Public Sub stop_avi()
         Dim ret As Integer
         Dim str As String
-        Dim str1 As String
+        Dim program_folder As String
         Dim str_path As String
         Dim sb As New System.Text.StringBuilder(256)
 
-        Dim xxx As String
+        Dim short_program_folder As String
 
         ' The timer is disabled first so that no get_frame call runs while the encoder reads the
         ' frames.
         Timer1.Enabled = False
-        str1 = My.Application.Info.DirectoryPath
+        program_folder = My.Application.Info.DirectoryPath
 
         str_path = "e:\" & "ffmpeg.exe"
         str = " -video_size 1024x768 - framerate 1 -i " & My.Application.Info.DirectoryPath & "\AVI\frm0%d.png xxx.avi"
         ' The short 8.3 form of the folder keeps spaces from splitting the unquoted command line.
-        GetShortPathName(str1, sb, sb.Capacity)
-        xxx = sb.ToString()
-        str = xxx & "\ffmpeg.exe  -video_size 1024x768 -framerate 3  -i " & xxx & "\AVI\frm0%d.png  " & xxx & "\AVI\tmk_avi.avi"
+        GetShortPathName(program_folder, sb, sb.Capacity)
+        short_program_folder = sb.ToString()
+        str = short_program_folder & "\ffmpeg.exe  -video_size 1024x768 -framerate 3  -i " & short_program_folder & "\AVI\frm0%d.png  " & short_program_folder & "\AVI\tmk_avi.avi"
         ' This waits with no time limit for the encoder to exit, so the frames are deleted only
         ' after it finishes. At 3 frames per second, 30 frames give 10 seconds of video.
         ret = Shell(str, AppWinStyle.Hide, True, -1)
         On Error Resume Next
-        Kill(xxx & "\AVI\*.png")
+        Kill(short_program_folder & "\AVI\*.png")
         On Error GoTo 0
     End Sub
 

@@ -38,29 +38,27 @@ Partial Module Module1
 
         Dim filenum As Integer
         Dim comp_rec As Short
-        Dim comp_no As Short
         Dim MFILE1 As String
 
         Try
             '============================================================
 
-            Dim key_mac As String
-            key_mac = get_pub_ip()
-            key_mac = Replace(key_mac, ".", "-")
-            key_mac = Replace(key_mac, vbCr, "")
-            key_mac = Replace(key_mac, vbLf, "")
+            Dim public_address As String
+            public_address = get_pub_ip()
+            public_address = Replace(public_address, ".", "-")
+            public_address = Replace(public_address, vbCr, "")
+            public_address = Replace(public_address, vbLf, "")
 
             Dim xyy As Integer
-            For xyy = 1 To Len(Trim(key_mac))
+            For xyy = 1 To Len(Trim(public_address))
             Next xyy
 
             Dim pth1 As String = My.Application.Info.DirectoryPath
             Dim MFILE3 As String = My.Application.Info.DirectoryPath & "\sal_.mdb"
-            Dim MY_fILE As Boolean = File.Exists(MFILE3)
 
             ' The Access file is created only when it is missing, and a failure here is ignored.
             ' The Dir check before Cn.Open ends the routine if the file still does not exist.
-            If MY_fILE Then
+            If File.Exists(MFILE3) Then
             Else
                 Dim cat As ADOX.Catalog
                 Try
@@ -130,31 +128,29 @@ Partial Module Module1
             FileGet(filenum, comp_rec, 1)
             FileClose(filenum)
             write_log("2")
-            comp_no = comp_rec
 
             filenum = FreeFile()
-            FileOpen(filenum, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(comp_no + 1)) & ".stk", OpenMode.Random, , , Len(ztip1))
+            FileOpen(filenum, My.Application.Info.DirectoryPath & "\datacon" & Trim(Str(comp_rec + 1)) & ".stk", OpenMode.Random, , , Len(ztip1))
             FileGet(filenum, ztip1, 1)
             FileClose(filenum)
 
             ' =============================Copy SALE RECORD FILE
 
-            Dim server_cust As String
-            server_cust = decod_txt(Trim(ztip1.xdata))
-            Dim datacust_conn As String
-            datacust_conn = decod_txt(Trim(ztip1.xserver))
+            Dim catalog As String
+            catalog = decod_txt(Trim(ztip1.xdata))
+            Dim server_name As String
+            server_name = decod_txt(Trim(ztip1.xserver))
             '=======================
-            Dim rar_text As String = decod_txt(Trim(ztip1.xip))
-            Dim path_server As String
+            Dim server_address As String = decod_txt(Trim(ztip1.xip))
+            Dim instance_part As String
             Dim point_ch As Integer
-            If InStr(1, Trim(datacust_conn), "\") > 0 Then
-                point_ch = (InStr(1, Trim(datacust_conn), "\"))
-                path_server = Mid(Trim(datacust_conn), point_ch, Len(Trim(datacust_conn)) - point_ch + 1)
+            If InStr(1, Trim(server_name), "\") > 0 Then
+                point_ch = (InStr(1, Trim(server_name), "\"))
+                instance_part = Mid(Trim(server_name), point_ch, Len(Trim(server_name)) - point_ch + 1)
             Else
-                path_server = ""
+                instance_part = ""
             End If
-            Dim server_proc As String = Trim(rar_text)
-            datacust_conn = server_proc & path_server
+            server_name = Trim(server_address) & instance_part
 
 
             Dim con1 As New ADODB.Connection
@@ -164,29 +160,27 @@ Partial Module Module1
             con1.CommandTimeout = 0
             write_log(" table 1")
 
-            datacust_conn = Trim(datacust_conn)
+            server_name = Trim(server_name)
 
             ' sa_pass() must run before xpass_net is placed in the connection string.
             sa_pass()
 
             ' A trailing C or c on the server name is dropped. An empty name throws here and ends
             ' in the Catch.
-            If UCase(datacust_conn.Substring(datacust_conn.Length - 1, 1)) = "C" Then
-                datacust_conn = Mid(Trim(datacust_conn), 1, Len(Trim(datacust_conn)) - 1)
+            If UCase(server_name.Substring(server_name.Length - 1, 1)) = "C" Then
+                server_name = Mid(Trim(server_name), 1, Len(Trim(server_name)) - 1)
             Else
             End If
 
             write_log(" table 2")
 
-            con1.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & Trim(server_cust) & ";Data Source=" & Trim(datacust_conn))
+            con1.Open("Provider=SQLOLEDB.1;Password=" & xpass_net & ";Persist Security Info=True;User ID=sa;Initial Catalog= " & Trim(catalog) & ";Data Source=" & Trim(server_name))
 
             write_log("table rec 1")
             Dim Cn As New ADODB.Connection
 
             Dim Rs As New ADODB.Recordset
-            Dim MFILE As String
-            MFILE = Dir(MFILE3)
-            If MFILE = "" Then
+            If Dir(MFILE3) = "" Then
                 Exit Sub
             End If
             '------------------------------------------------
@@ -198,15 +192,15 @@ Partial Module Module1
             Dim MrecT As New ADODB.Recordset
             sl_Rs_.Open("select * from sale_rec", con1, ADODB.CursorTypeEnum.adOpenUnspecified, ADODB.LockTypeEnum.adLockUnspecified)
             tstock2comp.Open("select * from sales_tbl", Cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
-            Dim kx As Integer
+            Dim field_index As Integer
             ' Each source column is written by name, so every column of sale_rec needs a column of
             ' the same name in sales_tbl. Otherwise the first row throws, and the copy stops in
             ' the Catch.
             While Not sl_Rs_.EOF
                 tstock2comp.AddNew()
-                For kx = 0 To sl_Rs_.Fields.Count - 1
+                For field_index = 0 To sl_Rs_.Fields.Count - 1
                     Dim xfld As ADODB.Field
-                    xfld = sl_Rs_.Fields(kx)
+                    xfld = sl_Rs_.Fields(field_index)
                     tstock2comp.Fields(xfld.Name).Value = xfld.Value
                 Next
                 tstock2comp.Update()
@@ -236,14 +230,14 @@ Partial Module Module1
             Dim save_fil_2 As String
             ' The name is catalog-site-IP, for example SalesDB-12-203-0-113-7.mdb, so each site
             ' and address gets its own file.
-            save_fil_2 = Trim(server_cust) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".mdb"
-            new_file = IIf(Right(Trim(dist1.xpath), 1) <> "\", Trim(dist1.xpath) & "\", Trim(dist1.xpath)) & "TMP\" & Trim(server_cust) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".mdb"
+            save_fil_2 = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(public_address) & ".mdb"
+            new_file = IIf(Right(Trim(dist1.xpath), 1) <> "\", Trim(dist1.xpath) & "\", Trim(dist1.xpath)) & "TMP\" & Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(public_address) & ".mdb"
             write_log("2")
             ' The copy must exist before GetShortPathName is called on new_file, because a short
             ' name is only returned for an existing file.
             FileCopy(MFILE3, new_file)
-            save_file_name = Trim(server_cust) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".rar"
-            save_fil_2 = Trim(server_cust) & "-" & Trim(Str(fcust)) & "-" & Trim(key_mac) & ".rar"
+            save_file_name = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(public_address) & ".rar"
+            save_fil_2 = Trim(catalog) & "-" & Trim(Str(fcust)) & "-" & Trim(public_address) & ".rar"
 
             write_log("7")
             write_log(save_fil_2)
@@ -251,7 +245,7 @@ Partial Module Module1
             ' rar section
             MFILE1 = new_file
 
-            datacust_conn = Trim(datacust_conn)
+            server_name = Trim(server_name)
             write_log("3")
             Dim p As StringBuilder
             Dim proc As Process
@@ -263,7 +257,7 @@ Partial Module Module1
             Dim in_path1 As String
             Dim ShP_1 As String
 
-            Dim Cdrive As String
+            Dim program_files As String
 
 
             p = New StringBuilder(256)
@@ -274,12 +268,12 @@ Partial Module Module1
             ShP_1 = p.ToString
             ShP_1 = ShP_1 & save_fil_2
 
-            Cdrive = Environ("ProgramFiles")
-            Cdrive = IIf(Right(Cdrive, 1) = "\", Cdrive, Cdrive & "\")
+            program_files = Environ("ProgramFiles")
+            program_files = IIf(Right(program_files, 1) = "\", program_files, program_files & "\")
 
             p = New StringBuilder(256)
-            GetShortPathName(Cdrive, p, p.Capacity)
-            Dim C_drive_path As String = p.ToString
+            GetShortPathName(program_files, p, p.Capacity)
+            Dim short_program_files As String = p.ToString
 
             Dim in_path2 As String
             GetShortPathName(new_file, p, p.Capacity)
@@ -288,15 +282,15 @@ Partial Module Module1
             Dim rt As Integer
             ' Wait=True blocks until rar finishes, so the upload never sends a partial archive.
             ' "a" adds to the archive, and -ep stores the file without its folder path.
-            rt = Shell(C_drive_path & "winrar\rar.exe a -ep """ & ShP_1 & """ """ & in_path2 & """", AppWinStyle.Hide, True)
+            rt = Shell(short_program_files & "winrar\rar.exe a -ep """ & ShP_1 & """ """ & in_path2 & """", AppWinStyle.Hide, True)
             write_log("4")
 
             '======================================================================================
-            Dim fr As New tmkfun.Class1
+            Dim ftp_client As New tmkfun.Class1
             write_log("10")
             Dim xcheck As String
             ' The archive is uploaded from the short local path under the readable save_file_name.
-            xcheck = fr.fast_upload(cloud_Server, ShP_1, Trim(save_file_name), cloud_User, cloud_Pass)
+            xcheck = ftp_client.fast_upload(cloud_Server, ShP_1, Trim(save_file_name), cloud_User, cloud_Pass)
 
             write_log("11")
             write_log(xcheck)
@@ -321,19 +315,19 @@ Err1:
     Sub clean_hd()
         Dim dist1 As xdist_s
 
-        Dim n_date As Date
+        Dim cutoff_date As Date
         ' Only dates are compared. A file last written 31 days ago is deleted, while one written
         ' exactly 30 days ago is kept.
-        n_date = DateAdd(DateInterval.Day, -30, Now.Date)
+        cutoff_date = DateAdd(DateInterval.Day, -30, Now.Date)
         Dim filenum As Integer
         filenum = FreeFile()
         FileOpen(filenum, My.Application.Info.DirectoryPath & "\bian5.FIL", OpenMode.Random, , , Len(dist1))
         FileGet(filenum, dist1, 1)
         FileClose(filenum)
-        Dim dest_file As String
-        dest_file = Trim(dist1.xpath)
+        Dim backup_folder As String
+        backup_folder = Trim(dist1.xpath)
         Dim src As Object
-        src = dest_file
+        src = backup_folder
         Dim FsO As IO.DirectoryInfo
         FsO = New DirectoryInfo(src)
         Dim FsOFiles() As IO.FileInfo
@@ -344,35 +338,35 @@ Err1:
         ' In the main backup folder every file type is subject to the age check, except names
         ' containing the ما-قبل marker, which are always kept.
         For Each FsOFile In FsOFiles
-            Dim xdd As Date = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
+            Dim last_write_date As Date = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
 
             If InStr(FsOFile.Name, "ما-قبل") = 0 Then
-                If xdd < n_date Then
+                If last_write_date < cutoff_date Then
                     System.IO.File.Delete(src & "\" & FsOFile.Name)
                 End If
             End If
         Next
         ' A missing update or Daily Backup folder has nothing to prune.
-        src = dest_file & "\" & "Update"
+        src = backup_folder & "\" & "Update"
         FsO = New DirectoryInfo(src)
         ' Only .rar files are pruned in update.
         FsOFiles = If(FsO.Exists, FsO.GetFiles("*.rar"), {})
 
         For Each FsOFile In FsOFiles
-            Dim xdd As Date = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
-            If xdd < n_date Then
+            Dim last_write_date As Date = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
+            If last_write_date < cutoff_date Then
                 System.IO.File.Delete(src & "\" & FsOFile.Name)
             End If
         Next
-        src = dest_file & "\" & "Daily Backup"
+        src = backup_folder & "\" & "Daily Backup"
         FsO = New DirectoryInfo(src)
         ' Only .dat files are pruned in Daily Backup.
         FsOFiles = If(FsO.Exists, FsO.GetFiles("*.dat"), {})
 
         For Each FsOFile In FsOFiles
-            Dim xdd As Date
-            xdd = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
-            If xdd < n_date Then
+            Dim last_write_date As Date
+            last_write_date = System.IO.File.GetLastWriteTime(src & "\" & FsOFile.Name).Date
+            If last_write_date < cutoff_date Then
                 System.IO.File.Delete(src & "\" & FsOFile.Name)
             End If
         Next

@@ -248,7 +248,7 @@ Public Class ReportPrinter
         Dim ci As New CrystalDecisions.Shared.ConnectionInfo
         Dim pd As PrintForm
         Dim frm As Form1
-        Dim text31, text41, text61, text81, text21, text141, text152, text172 As CrystalDecisions.CrystalReports.Engine.TextObject
+        Dim text131, text141, text151, text251, text21, text171, text161, text181 As CrystalDecisions.CrystalReports.Engine.TextObject
         Dim imgg() As Byte
         Dim fs1 As System.IO.MemoryStream
 
@@ -320,33 +320,33 @@ Public Class ReportPrinter
             tb.ApplyLogOnInfo(tbli)
         Next tb
 
-        text31 = repo.ReportDefinition.ReportObjects.Item("text13")
+        text131 = repo.ReportDefinition.ReportObjects.Item("text13")
 
-        text41 = repo.ReportDefinition.ReportObjects.Item("text14")
+        text141 = repo.ReportDefinition.ReportObjects.Item("text14")
 
-        text61 = repo.ReportDefinition.ReportObjects.Item("text15")
+        text151 = repo.ReportDefinition.ReportObjects.Item("text15")
 
-        text152 = repo.ReportDefinition.ReportObjects.Item("text16")
-        text141 = repo.ReportDefinition.ReportObjects.Item("text17")
-        text172 = repo.ReportDefinition.ReportObjects.Item("text18")
+        text161 = repo.ReportDefinition.ReportObjects.Item("text16")
+        text171 = repo.ReportDefinition.ReportObjects.Item("text17")
+        text181 = repo.ReportDefinition.ReportObjects.Item("text18")
         text21 = repo.ReportDefinition.ReportObjects.Item("text2")
-        text81 = repo.ReportDefinition.ReportObjects.Item("text25")
+        text251 = repo.ReportDefinition.ReportObjects.Item("text25")
 
         ' These take the values of the last row in the loop. Mapping: text13 f1, text14 f4, text15
         ' f2, text16 f3, text17 f5, text18 f6, text25 f15.
-        text31.Text = pn
+        text131.Text = pn
 
-        text41.Text = cnt2
+        text141.Text = cnt2
 
-        text61.Text = aa
+        text151.Text = aa
 
-        text81.Text = hh
+        text251.Text = hh
 
         ' The heading wraps f8 in parentheses; f8 already ends with the space added above.
         text21.Text = "امر شغل رقم ( " & job_order_number & " )"
-        text152.Text = bb
-        text141.Text = cc
-        text172.Text = dd
+        text161.Text = bb
+        text171.Text = cc
+        text181.Text = dd
         pd = New PrintForm
         If pd.PrintDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
 

@@ -39,7 +39,7 @@ Partial Module Module1
         Dim n_filename As String
         Dim Process1 As New Process
         Dim xrc As Recordset
-        Dim xs As String
+        Dim program_files As String
         Dim buffer As New System.Text.StringBuilder(256)
         Dim backslash_position As Integer
         Dim local_archive As String
@@ -209,18 +209,18 @@ Partial Module Module1
         xbuf = xbuf & local_archive
 
         write_log("Cloud  ===  68")
-        xs = Environ("ProgramFiles")
-        Dim xdir As String = Dir(xs & "\winrar\rar.exe", FileAttribute.Normal)
+        program_files = Environ("ProgramFiles")
+        Dim xdir As String = Dir(program_files & "\winrar\rar.exe", FileAttribute.Normal)
         ' If rar.exe is not under ProgramFiles, the fixed C:\Program Files path is used.
         If xdir = "" Then
-            xs = "C:\Program Files"
+            program_files = "C:\Program Files"
         End If
 
-        xs = IIf(Right(xs, 1) = "\", xs, xs & "\")
-        write_log("Cloud  ===  " & xs)
+        program_files = IIf(Right(program_files, 1) = "\", program_files, program_files & "\")
+        write_log("Cloud  ===  " & program_files)
         buffer = New System.Text.StringBuilder(256)
 
-        GetShortPathName(xs, buffer, buffer.Capacity)
+        GetShortPathName(program_files, buffer, buffer.Capacity)
         ipath = buffer.ToString()
         GetShortPathName(stxt, buffer, buffer.Capacity)
         xtxt = buffer.ToString()

@@ -132,7 +132,7 @@ log_error:
         Dim xdir1 As String
         Dim xres As xresult_txt
         Dim xip As String
-        Dim j As Integer
+        Dim backslash_position As Integer
         Dim ys As Integer
         Dim xprg As String
         Dim xlen As Integer
@@ -191,9 +191,9 @@ log_error:
 
         If (InStr(1, Trim(xserver), "\", CompareMethod.Binary)) > 0 Then
 
-            j = InStr(1, Trim(xserver), "\", CompareMethod.Binary)
+            backslash_position = InStr(1, Trim(xserver), "\", CompareMethod.Binary)
 
-            instance_part = Mid$(Trim(xserver), j, Len(Trim(xserver)) - j + 1)
+            instance_part = Mid$(Trim(xserver), backslash_position, Len(Trim(xserver)) - backslash_position + 1)
 
         Else
             instance_part = ""
@@ -293,7 +293,7 @@ log_error:
         Dim xdir1 As String
         Dim xres As xresult_txt
         Dim xip As String
-        Dim j As Integer
+        Dim backslash_position As Integer
         Dim xprg As String
         Dim xlen As Integer
         Dim file_number As Integer
@@ -336,9 +336,9 @@ log_error:
 
         If (InStr(1, Trim(xserver), "\", CompareMethod.Binary)) > 0 Then
 
-            j = InStr(1, Trim(xserver), "\", CompareMethod.Binary)
+            backslash_position = InStr(1, Trim(xserver), "\", CompareMethod.Binary)
 
-            instance_part = Mid$(Trim(xserver), j, Len(Trim(xserver)) - j + 1)
+            instance_part = Mid$(Trim(xserver), backslash_position, Len(Trim(xserver)) - backslash_position + 1)
 
         Else
             instance_part = ""

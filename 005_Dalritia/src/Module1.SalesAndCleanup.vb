@@ -143,10 +143,10 @@ Partial Module Module1
             '=======================
             Dim server_address As String = decod_txt(Trim(ztip1.xip))
             Dim instance_part As String
-            Dim point_ch As Integer
+            Dim backslash_position As Integer
             If InStr(1, Trim(server_name), "\") > 0 Then
-                point_ch = (InStr(1, Trim(server_name), "\"))
-                instance_part = Mid(Trim(server_name), point_ch, Len(Trim(server_name)) - point_ch + 1)
+                backslash_position = (InStr(1, Trim(server_name), "\"))
+                instance_part = Mid(Trim(server_name), backslash_position, Len(Trim(server_name)) - backslash_position + 1)
             Else
                 instance_part = ""
             End If

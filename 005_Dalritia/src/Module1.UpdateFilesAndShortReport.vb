@@ -87,7 +87,7 @@ Module Module1
         ftpRequest.Credentials = New _
             Net.NetworkCredential(xuser, xpass)
         ftpRequest.Method = Net.WebRequestMethods.Ftp.ListDirectoryDetails
-        On Error GoTo errLabel
+        On Error GoTo log_error
 
         Dim response As Net.FtpWebResponse = ftpRequest.GetResponse()
         Dim responseStream As Stream = response.GetResponseStream()
@@ -155,7 +155,7 @@ out2:
 
         Return read_f
 
-errLabel:
+log_error:
         write_log("get_file -- " & Err.Description)
 
 
@@ -175,7 +175,7 @@ errLabel:
         Dim xxver As ver_no, xver As Date
         Dim xmess As String
 
-        On Error GoTo errLabel
+        On Error GoTo log_error
 
 
         Dim ftpRequest As FtpWebRequest = FtpWebRequest.Create(Upd_Server)
@@ -240,7 +240,7 @@ errLabel:
                         ' Fixed layout after the prefix: yyyy?MM?dd?hh?mm with one separator
                         ' character each. With Len(yt) = 4, the year is characters 5-8, the month
                         ' 10-11, the day 13-14, the hour 16-17 and the minute 19-20. A non-numeric
-                        ' field makes CInt fail and jumps to errLabel.
+                        ' field makes CInt fail and jumps to log_error.
                         xyear = Mid(Trim(old_nfile), prefix_length + 1, 4)
                         xmonth = Mid(Trim(old_nfile), prefix_length + 6, 2)
                         xday = Mid(Trim(old_nfile), prefix_length + 9, 2)
@@ -328,7 +328,7 @@ errLabel:
 
         Return xmess
 
-errLabel:
+log_error:
         write_log("get_update --- " & Err.Description)
         Return "XXX" & up_file
 
@@ -345,7 +345,7 @@ errLabel:
         'Load begin file
         Dim old_nfile As String
 
-        On Error GoTo errLabel
+        On Error GoTo log_error
 
 
         Dim ftpRequest As FtpWebRequest = FtpWebRequest.Create(Upd_Server)
@@ -462,7 +462,7 @@ errLabel:
         response.Close()
         Exit Function
 
-errLabel:
+log_error:
         write_log("get_update --- " & Err.Description)
         get_updateT = "XXX" & up_file
 

@@ -100,9 +100,9 @@ Partial Module Module1
         xip = decod_txt(Trim(ucon.xip))
 
         If InStr(1, Trim(xserv), "\") > 0 Then
-            Dim x As Integer
-            x = InStr(1, Trim(xserv), "\")
-            instance_part = Mid(Trim(xserv), x, Len(Trim(xserv)) - x + 1)
+            Dim backslash_position As Integer
+            backslash_position = InStr(1, Trim(xserv), "\")
+            instance_part = Mid(Trim(xserv), backslash_position, Len(Trim(xserv)) - backslash_position + 1)
         Else
 
             instance_part = ""

@@ -7,7 +7,7 @@ Public Class FtpClientTests
     Const User As String = "updates@files.example", Pass As String = "<UPDATE_PASSWORD>", Url As String = "ftp://files.example/"
     Const LanUser As String = "backup@lan-server.example", LanPass As String = "<BACKUP_FTP_PASSWORD>"
     Const ActUser As String = "activation@files.example", ActPass As String = "<ACTIVATION_PASSWORD>"
-    ReadOnly T As String = "ftt" & Guid.NewGuid().ToString("N").Substring(0, 10)
+    ReadOnly Tag As String = "ftt" & Guid.NewGuid().ToString("N").Substring(0, 10)
     ReadOnly Client As New FtpClient
 
     Shared Sub New()
@@ -50,41 +50,41 @@ Public Class FtpClientTests
 
     <Fact>
     Public Sub each_upload_puts_the_file_under_the_given_name()
-        Dim local As String = LocalFile(T & "0.txt", "hello")
-        Assert.Equal("ok", Client.FtpUploadFile(local, Url & T & "1.txt", User, Pass))
+        Dim local As String = LocalFile(Tag & "0.txt", "hello")
+        Assert.Equal("ok", Client.FtpUploadFile(local, Url & Tag & "1.txt", User, Pass))
         Assert.True(Client.uploadFileUsingFTP("ftp://files.example", local, "", User, Pass))
-        Assert.True(Client.fast_upload(Url, local, T & "3.txt", User, Pass))
-        Assert.True(Client.fast_uploadf(Url, local, T & "4.txt", User, Pass))
-        Assert.True(Client.new_upload(Url, local, T & "5.txt", User, Pass))
-        Assert.True(Client.upload_file(Url, local, T & "6", User, Pass, ".txt"))
+        Assert.True(Client.fast_upload(Url, local, Tag & "3.txt", User, Pass))
+        Assert.True(Client.fast_uploadf(Url, local, Tag & "4.txt", User, Pass))
+        Assert.True(Client.new_upload(Url, local, Tag & "5.txt", User, Pass))
+        Assert.True(Client.upload_file(Url, local, Tag & "6", User, Pass, ".txt"))
         For Each i In {0, 1, 3, 4, 5, 6}
-            Assert.Equal("hello", File.ReadAllText(Path.Combine(FtpHome(User), T & i & ".txt")))
+            Assert.Equal("hello", File.ReadAllText(Path.Combine(FtpHome(User), Tag & i & ".txt")))
         Next
     End Sub
 
     <Fact>
     Public Sub uploads_through_a_window_or_with_a_message_report_a_refused_login()
-        Dim local As String = LocalFile(T & ".txt", "hello")
-        Assert.False(Client.new_upload(Url, local, T & ".txt", User, "wrong"))
-        Assert.False(Client.fast_upload(Url, local, T & ".txt", User, "wrong"))
+        Dim local As String = LocalFile(Tag & ".txt", "hello")
+        Assert.False(Client.new_upload(Url, local, Tag & ".txt", User, "wrong"))
+        Assert.False(Client.fast_upload(Url, local, Tag & ".txt", User, "wrong"))
         Dim result As Boolean = True
-        Assert.Equal(1, BoxesShown(Sub() result = Client.fast_uploadf(Url, local, T & ".txt", User, "wrong")))
+        Assert.Equal(1, BoxesShown(Sub() result = Client.fast_uploadf(Url, local, Tag & ".txt", User, "wrong")))
         Assert.False(result)
-        Assert.False(File.Exists(Path.Combine(FtpHome(User), T & ".txt")))
+        Assert.False(File.Exists(Path.Combine(FtpHome(User), Tag & ".txt")))
     End Sub
 
     <Fact>
     Public Sub files_and_folders_are_seen_and_made_on_the_server()
-        ServerFile(LanUser, T & ".dat")
-        Assert.True(Client.get_file("ftp://lan-server.example", LanUser, LanPass, "", "", T & ".dat"))
-        Assert.False(Client.get_file("ftp://lan-server.example", LanUser, LanPass, "", "", T & ".none"))
+        ServerFile(LanUser, Tag & ".dat")
+        Assert.True(Client.get_file("ftp://lan-server.example", LanUser, LanPass, "", "", Tag & ".dat"))
+        Assert.False(Client.get_file("ftp://lan-server.example", LanUser, LanPass, "", "", Tag & ".none"))
         Assert.True(Client.get_dir_list("ftp://lan-server.example", LanUser, LanPass))
-        Assert.Contains(T & ".dat", Client.Dirlist)
+        Assert.Contains(Tag & ".dat", Client.Dirlist)
         ' The folder server's address is the FolderServer setting, 127.0.0.1 in this project's App.config.
-        Assert.False(Client.chk_folder(T, LanPass, LanUser, "2121"))
-        Client.creat_folder(T, LanPass, LanUser, "2121")
-        Assert.True(Directory.Exists(Path.Combine(FtpHome(LanUser), T)))
-        Assert.True(Client.chk_folder(T, LanPass, LanUser, "2121"))
+        Assert.False(Client.chk_folder(Tag, LanPass, LanUser, "2121"))
+        Client.creat_folder(Tag, LanPass, LanUser, "2121")
+        Assert.True(Directory.Exists(Path.Combine(FtpHome(LanUser), Tag)))
+        Assert.True(Client.chk_folder(Tag, LanPass, LanUser, "2121"))
     End Sub
 
     <Fact>
@@ -102,93 +102,93 @@ Public Class FtpClientTests
 
     <Fact>
     Public Sub the_newest_dated_update_is_picked_and_compared_with_the_local_date()
-        ServerFile(User, T & "2024-05-17-10-30.rar")
-        ServerFile(User, T & "2023-11-02-08-15.rar")
+        ServerFile(User, Tag & "2024-05-17-10-30.rar")
+        ServerFile(User, Tag & "2023-11-02-08-15.rar")
         Dim folder As String = NewWorkFolder()
-        Assert.Equal(T & "2024-05-17-10-30.rar", Client.get_update(T, folder, 1))
+        Assert.Equal(Tag & "2024-05-17-10-30.rar", Client.get_update(Tag, folder, 1))
         WriteUpdateDate(folder, 1, #5/18/2024#)
-        Assert.Equal("XXX" & T & "2024-05-17-10-30.rar", Client.get_update(T, folder, 1))
+        Assert.Equal("XXX" & Tag & "2024-05-17-10-30.rar", Client.get_update(Tag, folder, 1))
         WriteUpdateDate(folder, 2, #5/1/2024#)
-        Assert.Equal(T & "2024-05-17-10-30.rar", Client.get_update(T, folder, 2))
+        Assert.Equal(Tag & "2024-05-17-10-30.rar", Client.get_update(Tag, folder, 2))
         ' The installed update itself (the time its name gives) is not older.
         WriteUpdateDate(folder, 3, #5/17/2024 10:30:00 AM#)
-        Assert.Equal("XXX" & T & "2024-05-17-10-30.rar", Client.get_update(T, folder, 3))
+        Assert.Equal("XXX" & Tag & "2024-05-17-10-30.rar", Client.get_update(Tag, folder, 3))
         ' A prefix that no file has brings no name from the call before.
-        Assert.Equal("XXX", Client.get_update(T & "none", folder, 3))
+        Assert.Equal("XXX", Client.get_update(Tag & "none", folder, 3))
 
         ' get_updateL reads the backup server's Updates folder at the UpdatesServer setting.
         FtpHome("backup@backup.example", "Updates")
-        ServerFile("backup@backup.example", "Updates/" & T & "2025-01-09-12-00.rar")
-        Assert.Equal(T & "2025-01-09-12-00.rar", Client.get_updateL(T, folder, 1))
-        Assert.Equal("XXX", Client.get_updateL(T & "none", folder, 1))
+        ServerFile("backup@backup.example", "Updates/" & Tag & "2025-01-09-12-00.rar")
+        Assert.Equal(Tag & "2025-01-09-12-00.rar", Client.get_updateL(Tag, folder, 1))
+        Assert.Equal("XXX", Client.get_updateL(Tag & "none", folder, 1))
     End Sub
 
     <Fact>
     Public Sub each_download_brings_the_file_into_the_folder()
-        ServerFile(User, T & ".sec", "sec-data")
+        ServerFile(User, Tag & ".sec", "sec-data")
         Dim folders As New List(Of String)
         For i = 0 To 5
             folders.Add(NewWorkFolder())
         Next
-        Assert.True(Client.get_sec(T, folders(0), 1, User, Pass))
-        Assert.True(Client.down_sec(T & ".sec", folders(1) & "/", User, Pass))
-        Assert.True(Client.down_file("ftp://files.example", T & ".sec", folders(2), User, Pass))
-        Assert.True(Client.down_updl(T & ".sec", folders(3) & "/", "ftp://files.example", User, Pass))
-        Assert.True(Client.down_upd(T & ".sec", folders(4) & "/"))
-        Assert.True(Client.down_updatep(Url, Path.Combine(folders(5), T & ".sec"), T & ".sec", User, Pass))
+        Assert.True(Client.get_sec(Tag, folders(0), 1, User, Pass))
+        Assert.True(Client.down_sec(Tag & ".sec", folders(1) & "/", User, Pass))
+        Assert.True(Client.down_file("ftp://files.example", Tag & ".sec", folders(2), User, Pass))
+        Assert.True(Client.down_updl(Tag & ".sec", folders(3) & "/", "ftp://files.example", User, Pass))
+        Assert.True(Client.down_upd(Tag & ".sec", folders(4) & "/"))
+        Assert.True(Client.down_updatep(Url, Path.Combine(folders(5), Tag & ".sec"), Tag & ".sec", User, Pass))
         For Each folder In folders
-            Assert.Equal("sec-data", File.ReadAllText(Path.Combine(folder, T & ".sec")))
+            Assert.Equal("sec-data", File.ReadAllText(Path.Combine(folder, Tag & ".sec")))
         Next
     End Sub
 
     <Fact>
     Public Sub a_missing_file_or_folder_is_no_download()
         Dim folder As String = NewWorkFolder()
-        Assert.False(Client.get_sec(T, folder, 1, User, Pass))
-        Assert.False(Client.down_sec(T & ".sec", folder & "/", User, Pass))
-        Assert.False(Client.down_updatep(Url, Path.Combine(folder, T), T, User, Pass))
-        Assert.False(Client.down_updl(T & ".sec", folder & "/", "ftp://files.example", User, Pass))
-        Assert.False(Client.down_upd(T & ".sec", folder & "/"))
-        ServerFile(User, T & ".sec")
-        Assert.False(Client.get_sec(T, Path.Combine(folder, "none"), 1, User, Pass))
+        Assert.False(Client.get_sec(Tag, folder, 1, User, Pass))
+        Assert.False(Client.down_sec(Tag & ".sec", folder & "/", User, Pass))
+        Assert.False(Client.down_updatep(Url, Path.Combine(folder, Tag), Tag, User, Pass))
+        Assert.False(Client.down_updl(Tag & ".sec", folder & "/", "ftp://files.example", User, Pass))
+        Assert.False(Client.down_upd(Tag & ".sec", folder & "/"))
+        ServerFile(User, Tag & ".sec")
+        Assert.False(Client.get_sec(Tag, Path.Combine(folder, "none"), 1, User, Pass))
         Assert.Empty(Directory.GetFiles(folder))
     End Sub
 
     <Fact>
     Public Sub a_name_that_leaves_the_folder_is_refused()
-        ServerFile(User, T & ".sec")
+        ServerFile(User, Tag & ".sec")
         Dim parent As String = NewWorkFolder()
         Dim folder As String = Path.Combine(parent, "in")
         Directory.CreateDirectory(folder)
-        Assert.False(Client.down_sec("../" & T & ".sec", folder & "/", User, Pass))
-        Assert.False(Client.down_file("ftp://files.example/x", "../" & T & ".sec", folder, User, Pass))
+        Assert.False(Client.down_sec("../" & Tag & ".sec", folder & "/", User, Pass))
+        Assert.False(Client.down_file("ftp://files.example/x", "../" & Tag & ".sec", folder, User, Pass))
         Assert.Empty(Directory.GetFiles(parent, "*", SearchOption.AllDirectories))
     End Sub
 
     <Fact>
     Public Sub files_are_renamed_and_deleted_on_the_server()
         Dim home As String = FtpHome(ActUser)
-        ServerFile(ActUser, T & ".a")
-        Assert.True(Client.RenameFileOnServer("ftp://files.example/", T & ".a", T & ".b"))
-        Assert.True(File.Exists(Path.Combine(home, T & ".b")) AndAlso Not File.Exists(Path.Combine(home, T & ".a")))
-        Assert.True(Client.DeleteFileOnServer("ftp://files.example/", T & ".b"))
-        ServerFile(User, T & ".c")
-        Client.deletefile(Url & T & ".c", Pass, User)
-        ServerFile(User, T & ".d")
-        Assert.True(Client.del_ftp_file("ftp://files.example", User, Pass, T & ".d"))
-        ServerFile(User, T & ".e")
-        ServerFile(User, T & ".f")
-        Assert.Equal(2, Client.get_del_file(T, "ftp://files.example", User, Pass))
-        Assert.False(File.Exists(Path.Combine(home, T & ".b")))
-        Assert.Empty(Directory.GetFiles(FtpHome(User), T & "*"))
+        ServerFile(ActUser, Tag & ".a")
+        Assert.True(Client.RenameFileOnServer("ftp://files.example/", Tag & ".a", Tag & ".b"))
+        Assert.True(File.Exists(Path.Combine(home, Tag & ".b")) AndAlso Not File.Exists(Path.Combine(home, Tag & ".a")))
+        Assert.True(Client.DeleteFileOnServer("ftp://files.example/", Tag & ".b"))
+        ServerFile(User, Tag & ".c")
+        Client.deletefile(Url & Tag & ".c", Pass, User)
+        ServerFile(User, Tag & ".d")
+        Assert.True(Client.del_ftp_file("ftp://files.example", User, Pass, Tag & ".d"))
+        ServerFile(User, Tag & ".e")
+        ServerFile(User, Tag & ".f")
+        Assert.Equal(2, Client.get_del_file(Tag, "ftp://files.example", User, Pass))
+        Assert.False(File.Exists(Path.Combine(home, Tag & ".b")))
+        Assert.Empty(Directory.GetFiles(FtpHome(User), Tag & "*"))
     End Sub
 
     <Fact>
     Public Sub a_missing_file_is_neither_renamed_nor_deleted()
-        Assert.False(Client.RenameFileOnServer("ftp://files.example/", T & ".a", T & ".b"))
-        Assert.False(Client.DeleteFileOnServer("ftp://files.example/", T & ".a"))
-        Assert.False(Client.del_ftp_file("ftp://files.example", User, Pass, T & ".a"))
-        Assert.Equal(0, Client.get_del_file(T, "ftp://files.example", User, Pass))
+        Assert.False(Client.RenameFileOnServer("ftp://files.example/", Tag & ".a", Tag & ".b"))
+        Assert.False(Client.DeleteFileOnServer("ftp://files.example/", Tag & ".a"))
+        Assert.False(Client.del_ftp_file("ftp://files.example", User, Pass, Tag & ".a"))
+        Assert.Equal(0, Client.get_del_file(Tag, "ftp://files.example", User, Pass))
     End Sub
 
     <Fact>
@@ -218,12 +218,12 @@ Public Class FtpClientTests
     <Fact>
     Public Sub the_mail_reaches_the_server_with_its_attachment()
         Dim spool As String = Environment.GetEnvironmentVariable("SMTP_SPOOL")
-        Dim attachment As String = LocalFile(T & ".log", "attached text")
-        Assert.True(Client.send_email("Report " & T, "support@example.com", "sender@example.com", "secret", "the body", attachment))
-        Dim mail As String = Directory.GetFiles(spool, "*.eml").Select(Function(f) File.ReadAllText(f)).Single(Function(m) m.Contains("Report " & T))
+        Dim attachment As String = LocalFile(Tag & ".log", "attached text")
+        Assert.True(Client.send_email("Report " & Tag, "support@example.com", "sender@example.com", "secret", "the body", attachment))
+        Dim mail As String = Directory.GetFiles(spool, "*.eml").Select(Function(f) File.ReadAllText(f)).Single(Function(m) m.Contains("Report " & Tag))
         Assert.Contains("X-Envelope-To: support@example.com", mail)
         Assert.Contains("X-Envelope-From: sender@example.com", mail)
-        Assert.Contains(T & ".log", mail)
+        Assert.Contains(Tag & ".log", mail)
         Assert.Contains(Convert.ToBase64String(Text.Encoding.ASCII.GetBytes("attached text")), mail)
     End Sub
 
